@@ -1,0 +1,2 @@
+Partial Module ModCommon
+End Module
