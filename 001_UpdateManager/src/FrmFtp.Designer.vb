@@ -19,11 +19,11 @@ Partial Class FrmFtp
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.LsvExFile = New UpdateManager.ListViewEx()
+        Me.LsvExFile = New ListViewEx()
         Me.PanBottom = New System.Windows.Forms.Panel()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.ButExOk = New UpdateManager.ButtonEx()
-        Me.ButExCancel = New UpdateManager.ButtonEx()
+        Me.ButExOk = New ButtonEx()
+        Me.ButExCancel = New ButtonEx()
         Me.PanBar = New System.Windows.Forms.Panel()
         Me.PanBottom.SuspendLayout()
         Me.TableLayoutPanel1.SuspendLayout()
@@ -33,7 +33,7 @@ Partial Class FrmFtp
         '
         Me.LsvExFile.CheckBoxes = True
         Me.LsvExFile.CheckboxFromSelected = False
-        Me.LsvExFile.CheckboxStyle = UpdateManager.ListViewEx.EnumCheckboxStyle.None
+        Me.LsvExFile.CheckboxStyle = ListViewEx.EnumCheckboxStyle.None
         Me.LsvExFile.FullRowSelect = True
         Me.LsvExFile.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
         Me.LsvExFile.HideSelection = False

@@ -100,7 +100,7 @@ Partial Class FrmOrg
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents LsvExOrg As UpdateManager.ListViewEx
+    Friend WithEvents LsvExOrg As ListViewEx
     Friend WithEvents LabProg As System.Windows.Forms.Label
     Friend WithEvents PicProg As System.Windows.Forms.PictureBox
     Friend WithEvents ChkAdminMode As System.Windows.Forms.CheckBox

@@ -23,17 +23,17 @@ Partial Class FrmSupport
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.PanBottom = New System.Windows.Forms.Panel()
-        Me.ButExTroubleReport = New UpdateManager.ButtonEx()
+        Me.ButExTroubleReport = New ButtonEx()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.ButExClose = New UpdateManager.ButtonEx()
+        Me.ButExClose = New ButtonEx()
         Me.PanBar = New System.Windows.Forms.Panel()
         Me.GbxFiles = New System.Windows.Forms.GroupBox()
         Me.LabFiles = New System.Windows.Forms.Label()
-        Me.LsvExFiles = New UpdateManager.ListViewEx()
+        Me.LsvExFiles = New ListViewEx()
         Me.GbxPeriod = New System.Windows.Forms.GroupBox()
         Me.LabPeriod = New System.Windows.Forms.Label()
         Me.GbxBulletins = New System.Windows.Forms.GroupBox()
-        Me.WebBroExBulletins = New UpdateManager.WebBrowserEx()
+        Me.WebBroExBulletins = New WebBrowserEx()
         Me.PanBottom.SuspendLayout()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.GbxFiles.SuspendLayout()
@@ -120,7 +120,7 @@ Partial Class FrmSupport
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.LsvExFiles.CheckboxFromSelected = False
-        Me.LsvExFiles.CheckboxStyle = UpdateManager.ListViewEx.EnumCheckboxStyle.None
+        Me.LsvExFiles.CheckboxStyle = ListViewEx.EnumCheckboxStyle.None
         Me.LsvExFiles.FullRowSelect = True
         Me.LsvExFiles.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
         Me.LsvExFiles.HideSelection = False
@@ -204,15 +204,15 @@ Partial Class FrmSupport
 
     End Sub
     Friend WithEvents PanBottom As System.Windows.Forms.Panel
-    Friend WithEvents ButExTroubleReport As UpdateManager.ButtonEx
+    Friend WithEvents ButExTroubleReport As ButtonEx
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents ButExClose As UpdateManager.ButtonEx
+    Friend WithEvents ButExClose As ButtonEx
     Friend WithEvents PanBar As System.Windows.Forms.Panel
-    Friend WithEvents LsvExFiles As UpdateManager.ListViewEx
+    Friend WithEvents LsvExFiles As ListViewEx
     Friend WithEvents GbxFiles As System.Windows.Forms.GroupBox
     Friend WithEvents LabFiles As System.Windows.Forms.Label
     Friend WithEvents GbxPeriod As System.Windows.Forms.GroupBox
     Friend WithEvents LabPeriod As System.Windows.Forms.Label
     Friend WithEvents GbxBulletins As System.Windows.Forms.GroupBox
-    Friend WithEvents WebBroExBulletins As UpdateManager.WebBrowserEx
+    Friend WithEvents WebBroExBulletins As WebBrowserEx
 End Class

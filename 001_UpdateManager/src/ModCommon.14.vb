@@ -66,7 +66,7 @@ Partial Module ModCommon
                 Case EnumOrgcodex.UPCSR, EnumOrgcodex.UPCJR
                     If RollUp Then 'roll up = to rollup to the base class (Alpha, Beta General)
                         Select Case Division
-                            Case EnumDivision.UPCJR_A, EnumDivision.UPCJR_B
+                            Case EnumDivision.UPCJR_Junior, EnumDivision.UPCJR_Beginner
                                 DivisionDescrip = "Junior"
                             Case EnumDivision.UPCSR_Intermediate, EnumDivision.UPCSR_Experienced
                                 DivisionDescrip = "Senior"
@@ -192,7 +192,7 @@ Partial Module ModCommon
         Dim Index As Integer
         Dim Found As Boolean
 
-        IniRead = Nothing
+        Dim Result() As String = Nothing
 
         IniFile = New FileInfo(File)
         If IniFile.Exists Then
@@ -205,12 +205,13 @@ Partial Module ModCommon
                     Case Argument.Substring(0, 1) = "["
                         If Found Then Exit For
                     Case Found
-                        ReDim Preserve IniRead(Index)
-                        IniRead(Index) = Argument
+                        ReDim Preserve Result(Index)
+                        Result(Index) = Argument
                         Index += 1
                 End Select
             Next
         End If
+        IniRead = Result
     End Function
 #End Region
 

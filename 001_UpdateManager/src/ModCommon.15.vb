@@ -101,6 +101,10 @@ Partial Module ModCommon
       CMA
       CMA_CMD
       CMA_WCD
+      JbqTwelve
+      JbqTwelveX
+      JbqTwenty
+      JbqTwentyX
    End Enum
 
    Public Function State(Code As String) As String
@@ -292,17 +296,18 @@ Partial Module ModCommon
 
 
    Public Function ArrayRandomize(Arg() As Integer) As Integer()
-      ArrayRandomize = Nothing
+      Dim Result() As Integer = Nothing
       If Arg IsNot Nothing Then
          ' Nothing in gives Nothing out. Otherwise the result has the same bounds as Arg, and
          ' every pick shares the same Used flags.
-         ReDim ArrayRandomize(Arg.GetUpperBound(0))
+         ReDim Result(Arg.GetUpperBound(0))
          Dim Used(Arg.GetUpperBound(0)) As Boolean
          For Ix As Integer = 0 To Arg.Length - 1
             Dim IxWhich As Integer = RandomGetUsed(0, Arg.Length - 1, Used, -1)
-            ArrayRandomize(Ix) = Arg(IxWhich)
+            Result(Ix) = Arg(IxWhich)
          Next
       End If
+      ArrayRandomize = Result
    End Function
 
    Public Function TagItemDataFromIndex(Arg As String, Index As Integer) As String

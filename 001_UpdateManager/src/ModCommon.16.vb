@@ -27,6 +27,8 @@ Partial Module ModCommon
         UpdateManager
         UpdateManagerFixer
         BibleBowlDemo
+        Admin
+        Georg
     End Enum
 
     ''' <summary>
@@ -57,6 +59,8 @@ Partial Module ModCommon
         ShortestToLongest
         LongestToShortest
         Listid
+        QuizProScoreByHigh
+        QuizProScoreByWho
     End Enum
 
     Public Enum EnumUserIs
@@ -91,6 +95,40 @@ Partial Module ModCommon
         [JBQ] = 40 'To solve ScoreMaster older file problem 20190201
         [GO] = 91
         [ZZ] = 99 'Made Up
+        [BAE] = 101
+        [BQB] = 102
+        [CLP] = 103
+        [CLW] = 104
+        [IVLF] = 105
+        [LCMS] = 106
+        [NSBA] = 107
+        [Selvetra] = 108
+        [Selvetra_Old] = 109
+        [SM] = 110
+        [SY] = 111
+        [VB] = 112
+        [WELS] = 113
+        [BBC] = 114
+        [BBX] = 115
+        [BQBH] = 116
+        [BQT] = 117
+        [CMX] = 118
+        [DB] = 119
+        [ELROREN] = 120
+        [FENVAZO] = 121
+        [GF] = 122
+        [GM] = 123
+        [GRHB] = 124
+        [JBQX] = 125
+        [MILEDEX] = 126
+        [NYI] = 127
+        [NYIX] = 128
+        [QuizBowl] = 129
+        [SOLVEDEX] = 130
+        [SYSAFEN] = 131
+        [TORTARIA] = 132
+        [Tournament] = 133
+        [ZALDANIA] = 134
     End Enum
 
     Public Enum EnumVerbiage

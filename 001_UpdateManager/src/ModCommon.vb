@@ -265,7 +265,7 @@ Partial Module ModCommon
             ' is this program expired?
             Dim DateExpired As Date = "#08/01/" & (Val(My.Application.Info.Version.Major) + 1).ToString & "#"
             If Date.Now > DateExpired Then
-                MessageBox.Show("This proprietary software has expired.", ProgTitle, vbOKOnly, MessageBoxIcon.Error)
+                MessageBox.Show("This proprietary software has expired.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End
             End If
         End If
@@ -371,7 +371,7 @@ Partial Module ModCommon
                 ' folder name nor a driver file matched, OrgCodex is still -1. Its text "-1" is
                 ' not in the list, so the program ends here.
                 If "/BBT/BBB/AG/PH/UPCJR/UPCSR/AACS/MACSA/OVBQ/FM/BQF/MLQ/CMA/NAZ/".Contains(OrgCodex.ToString) = False Then
-                    MessageBox.Show("Org control file Not compatible With this program.", ProgTitle, vbOKOnly, MessageBoxIcon.Error)
+                    MessageBox.Show("Org control file Not compatible With this program.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End
                 End If
         End Select
@@ -447,7 +447,7 @@ Partial Module ModCommon
                 ' DemoChapterMax stays 0 for UpdateManager and QuestionIndex.
                 Case Else
                     DemoChapterMax = 3
-                    MessageBox.Show("This special demo version only contains " & DemoChapterMax.ToString & " chapters. The full version containing all chapters can be purchased at:" & vbCrLf & vbCrLf & InternetSite(EnumInternetPage.Shop), ProgTitle, vbOKOnly, MessageBoxIcon.Information)
+                    MessageBox.Show("This special demo version only contains " & DemoChapterMax.ToString & " chapters. The full version containing all chapters can be purchased at:" & vbCrLf & vbCrLf & InternetSite(EnumInternetPage.Shop), ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Select
         End If
         ' CreateDirectory does nothing if the folder already exists, so repeated starts are fine.

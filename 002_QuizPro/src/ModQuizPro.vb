@@ -59,6 +59,7 @@ Module ModQuizPro
     MyScores
     InternetScores
     Test
+    Bibliobee
   End Enum
 
   Public Enum EnumQuizProStyle

@@ -2,7 +2,7 @@ Imports System.Data.SQLite
 Imports System.IO
 Imports QuizPro.ModCommon
 
-Public Module ModSql
+Module ModSql
 
   Public Const SqlDbPassword As String = "adanac"
 
