@@ -28,6 +28,29 @@ No announcements at this time<br>
     End Sub
 
     ''' <summary>
+    ''' The page shown; UpdateAnnouncements sets it. Empty shows nothing.
+    ''' </summary>
+    Public Property Url As String = ""
+
+    Private Sub Announcements_Load(sender As Object, e As EventArgs)
+
+        If Url <> "" Then WebBroAnnouncement.Navigate(Url)
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows the announcements at PathOrUrl, a page address (which is given the program and the
+    ''' organization as query values) or a local file.
+    ''' </summary>
+    Public Sub UpdateAnnouncements(PathOrUrl As String, ProgId As String, Orgcode As String)
+
+        Url = PathOrUrl
+        If Url.StartsWith("http", StringComparison.OrdinalIgnoreCase) Then Url &= "?ProgId=" & ProgId & "&Orgcode=" & Orgcode
+        Announcements_Load(Me, EventArgs.Empty)
+
+    End Sub
+
+    ''' <summary>
     ''' Clicking the group box reloads the announcement.
     ''' </summary>
     Private Sub GbxAnnouncements_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GbxAnnouncements.Click

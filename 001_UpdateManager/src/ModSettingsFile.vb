@@ -9,6 +9,11 @@ Module ModSettingsFile
         Font
         Color
     End Enum
+    ' The row (first index) of a settings array; each array here has one row.
+    Public Enum EnumSettingsArray
+        Ftp = 0
+        FileVersions = 0
+    End Enum
     Public Structure StructSettings
         Dim Key As String
         Dim Type As EnumSettingsType

@@ -12,6 +12,21 @@ Public Class TextBoxEx
     Private HoldNumericOnly As Boolean
     Private HoldTags As Boolean
 
+    ''' <summary>File: only characters that a Windows file name allows can be typed.</summary>
+    Public Enum EnumTextBoxExFilter
+        None
+        File
+    End Enum
+
+    Public Enum EnumTextBoxExCase
+        None
+        Upper
+        Lower
+    End Enum
+
+    Public Property TxtFilter As EnumTextBoxExFilter
+    Public Property TxtFilterCase As EnumTextBoxExCase
+
     Public Property LabText() As String
         Get
             Return Lab.Text
@@ -216,6 +231,11 @@ Public Class TextBoxEx
         End If
         If HoldNumericOnly = True Then
         End If
+        If TxtFilter = EnumTextBoxExFilter.File AndAlso "\/:*?""<>|".Contains(e.KeyChar) Then e.Handled = True
+        Select Case TxtFilterCase
+            Case EnumTextBoxExCase.Upper : e.KeyChar = Char.ToUpper(e.KeyChar)
+            Case EnumTextBoxExCase.Lower : e.KeyChar = Char.ToLower(e.KeyChar)
+        End Select
         ' This runs last, so uppercase overrides the lowercasing from TxtTags when both are set.
         If HoldUpperCase = True Then e.KeyChar = e.KeyChar.ToString.ToUpper
     End Sub

@@ -227,7 +227,7 @@ Module ModFtp2
                         If Not UseVersions Or FileRaw.LocalVersion < FileRaw.Version Then FtpResult = FtpResult.NeedsUpdating
                     End If
                 Next
-            Else
+            ElseIf FtpResult <> FtpResult.FolderDoesNotExist AndAlso FtpResult <> FtpResult.InternetError Then
                 FtpResult = FtpResult.NoManifest
             End If
         Else

@@ -1,0 +1,68 @@
+Public Class ControlTests
+
+    Private Shared Function NewList(Style As ListViewEx.EnumCheckboxStyle, Rows As Integer) As ListViewEx
+        Dim Lsv As New ListViewEx With {.CheckBoxes = True, .CheckboxStyle = Style, .View = View.Details}
+        ModCommon.LsvColAdd(Lsv, "Checkbox", "", 20, HorizontalAlignment.Left, "", False)
+        ModCommon.LsvColAdd(Lsv, "Hidden", "", 0, HorizontalAlignment.Left, "", False)
+        ModCommon.LsvColAdd(Lsv, "Name", "Name", 200, HorizontalAlignment.Left, "", False)
+        For i As Integer = 0 To Rows - 1
+            ModListViewEx.LsvSubitem(ModCommon.LsvItemAdd(Lsv), "Name", "Row " & i)
+        Next
+        Return Lsv
+    End Function
+
+    Private Shared Function Checked(Lsv As ListViewEx) As String
+        Return String.Join(",", Lsv.CheckedItems.Cast(Of ListViewItem).Select(Function(Item) Item.Index))
+    End Function
+
+    <Fact> Public Sub RadioKeepsOneTickAndSelectingARowTicksIt()
+        Using Frm As New Form, Lsv As ListViewEx = NewList(ListViewEx.EnumCheckboxStyle.Radio, 3)
+            Lsv.CheckboxFromSelected = True
+            Frm.Controls.Add(Lsv) : Frm.Show()
+            Dim SeenWhenTicked As New List(Of String)
+            AddHandler Lsv.ItemChecked, Sub(s, e) If e.Item.Checked Then SeenWhenTicked.Add(Checked(Lsv))
+            Lsv.Items(0).Checked = True
+            Lsv.Items(2).Checked = True
+            Assert.Equal("2", Checked(Lsv))
+            Lsv.Items(1).Selected = True
+            Assert.Equal("1", Checked(Lsv))
+            Assert.Equal({"0", "2", "1"}, SeenWhenTicked)
+        End Using
+    End Sub
+
+    <Fact> Public Sub AllClearsTheAllRowAndTheOthersClearEachOther()
+        Using Lsv As ListViewEx = NewList(ListViewEx.EnumCheckboxStyle.AllClears, 4)
+            Lsv.Items(1).Checked = True
+            Lsv.Items(3).Checked = True
+            Assert.Equal("1,3", Checked(Lsv))
+            Lsv.Items(0).Checked = True
+            Assert.Equal("0", Checked(Lsv))
+            Lsv.Items(2).Checked = True
+            Assert.Equal("2", Checked(Lsv))
+        End Using
+    End Sub
+
+    ''' <summary>Needs a printer (tests/servers/cups.sh): Mono previews only with one installed.</summary>
+    <Fact> Public Sub PrintRendersEveryRowUnderAHeaderOnEachPage()
+        Using Lsv As ListViewEx = NewList(ListViewEx.EnumCheckboxStyle.None, 100), Pdoc As New Drawing.Printing.PrintDocument
+            Dim Preview As New Drawing.Printing.PreviewPrintController
+            Pdoc.PrintController = Preview
+            Lsv.Print(Pdoc, Drawing.Printing.PrintAction.PrintToPrinter, False, False)
+            ' Text lines are counted as runs of pixel rows with ink: 100 rows plus one header a page.
+            Dim Lines = Preview.GetPreviewPageInfo().Select(Function(Page) TextLines(Page.Image)).ToList
+            Assert.Equal(2, Lines.Count)
+            Assert.Equal(102, Lines.Sum)
+        End Using
+    End Sub
+
+    Private Shared Function TextLines(Page As Drawing.Bitmap) As Integer
+        Dim Count As Integer, Before As Boolean
+        For Y As Integer = 0 To Page.Height - 1
+            Dim Ink As Boolean = Enumerable.Range(0, Page.Width \ 2).Any(Function(X) Page.GetPixel(X * 2, Y).GetBrightness < 0.9)
+            If Ink And Not Before Then Count += 1
+            Before = Ink
+        Next
+        Return Count
+    End Function
+
+End Class
