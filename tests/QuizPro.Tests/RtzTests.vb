@@ -1,0 +1,48 @@
+Public Class RtzTests
+
+    <Fact> Public Sub MarkupToPlainText()
+        ' Tags go, the data's »\…« form included; a move to a column becomes a tab.
+        Assert.Equal("A. Answer word", QuizPro.ModRtz.RtzFormatStrip("├\b1┤A.├\b0┤ ├Li40┤Answer »\ul1«word»\ul0«"))
+        Assert.Equal("1." & vbTab & "Who?" & vbLf & "A." & vbTab & "He", QuizPro.ModRtz.RtzToPlain("├ZTab0┤1.├Li20┤Who?" & vbLf & "├Halfline┤A.├ZTab40┤├\b1┤He├\b0┤"))
+    End Sub
+
+    <Fact> Public Sub MarkupToRtf()
+        Dim Rtf As String = QuizPro.ModRtz.RtzToRtf("├\b1┤Q├\b0┤├Li40┤├\ul1┤x├\ul0┤" & vbLf & "├Halfline┤{by A}—\tab ")
+        Assert.Equal("\b1 Q\b0 \fi-600\li600\tab \ul1 x\ul0 \par {\fs12\par}\{by A\}\u8212?\tab ", Rtf)
+        ' A font tag sets font, size in half points, bold, italic and underline; the half line follows its size.
+        Assert.Equal("\f2\fs20\b1\i0\ul0 {\fs10\par}", QuizPro.ModRtz.RtzToRtf(QuizPro.ModRtz.RtzFontx(2, 10, -1, 0, 0) & "├Halfline┤"))
+    End Sub
+
+    <Fact> Public Sub ParseWrapsAtWidthAndIndents()
+        Using Bmp As New Drawing.Bitmap(400, 400), g As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
+            QuizPro.ModRtz.PrintStart(False, QuizPro.ModPrint.EnumPaperSize.Letter, New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 10), 1, 0, 0, False)
+            Dim Top As Single = QuizPro.ModRtz.PrintY
+            Dim Text As String = "A.├Li30┤one two three four five six seven eight nine ten eleven twelve"
+            Dim Lines() As String = QuizPro.ModRtz.RtzParse(g, True, Text, 150, 0, 0, False, False)
+            Assert.True(Lines.Length > 2)
+            Assert.Equal(Text, String.Join(" ", Lines))
+            Assert.Equal(Top, QuizPro.ModRtz.PrintY)
+            ' Drawn with Advance, PrintY ends below the last line, and the lines after the first start at the indent.
+            QuizPro.ModRtz.RtzParse(g, True, Text, 150, 0, 0, True, True)
+            Assert.InRange(QuizPro.ModRtz.PrintY - Top, Lines.Length * 10, Lines.Length * 25)
+            Dim Inked As Boolean
+            For X As Integer = 0 To 5 + 29
+                Inked = Inked Or Bmp.GetPixel(X, CInt(QuizPro.ModRtz.PrintY) - 8).A > 0
+            Next
+            Assert.False(Inked)
+        End Using
+    End Sub
+
+    <Fact> Public Sub PictureBoxHiliteScrollsATallDrawing()
+        Using Pbh As New QuizPro.PictureBoxHilite
+            Pbh.Size = New Drawing.Size(200, 100)
+            Pbh.PicText.Height = 500
+            Pbh.VscManual.Maximum = Pbh.PicText.Height - Pbh.PanText.Height
+            Pbh.VscManual.Value = 300
+            Assert.Equal(-300, Pbh.PicText.Top)
+            Pbh.Clear()
+            Assert.Equal(0, Pbh.PicText.Top)
+        End Using
+    End Sub
+
+End Class
