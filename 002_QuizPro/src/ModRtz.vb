@@ -110,7 +110,7 @@ Module ModRtz
         Return RtzLayout(g, Wrap, Text, Width, X, Y, Draw, Advance, 0).ToArray
     End Function
 
-    Private Function RtzLayout(g As Graphics, Wrap As Boolean, Text As String, Width As Integer, X As Integer, Y As Integer, Draw As Boolean, Advance As Boolean, ByRef TextWidth As Single) As List(Of String)
+    Private Function RtzLayout(g As Graphics, Wrap As Boolean, Arg As String, Width As Integer, X As Integer, Y As Integer, Draw As Boolean, Advance As Boolean, ByRef TextWidth As Single) As List(Of String)
         Dim SaveX As Single = PrintX
         Dim SaveY As Single = PrintY
         Dim Lines As New List(Of String)
@@ -131,7 +131,7 @@ Module ModRtz
         PrintX = Left
         PrintY += Y
 
-        For Each Token As String In RtzTokens(Text)
+        For Each Token As String In RtzTokens(Arg)
             If Token = vbLf Then
                 Lines.Add(Line.ToString)
                 Line.Clear()
