@@ -15,8 +15,8 @@ Partial Module ModQues
     Public Sub QuesSellistCategory(ByVal LsvEx As ListViewEx, _
                                    ByVal Kind As Integer, ByVal AllFlag As Boolean, ByVal ShowCategorys As Boolean, _
                                    ByVal IncludeNoneFlag As Boolean, ByVal InitializeMe As Boolean, _
-                                   ByVal ShowKindImageFlag As Boolean, ByVal ShowCategoryImageFlag As Boolean, _
-                                   ByVal Categorys() As Integer)
+                                   Optional ByVal ShowKindImageFlag As Boolean = False, Optional ByVal ShowCategoryImageFlag As Boolean = False, _
+                                   Optional ByVal Categorys() As Integer = Nothing)
 
         Dim LsvItem As ListViewItem
         Dim CategoryList As List(Of Integer)

@@ -187,7 +187,7 @@ Partial Module ModQues
     ''' come from the organization and type.
     ''' </summary>
     Public Sub QuesSellistKind(ByRef LsvEx As ListViewEx, Tubo As EnumQuesTubo, CategoryFlag As Boolean, AllFlag As Boolean,
-                               InitializeMe As Boolean, Kinds() As Integer, Categorys() As Integer)
+                               InitializeMe As Boolean, Optional Kinds() As Integer = Nothing, Optional Categorys() As Integer = Nothing)
         Dim LsiX As ListViewItem
 
         If Kinds Is Nothing Then Kinds = QuesKinds(ModInfo.Orgcodex, Tubo)
