@@ -32,8 +32,11 @@ Partial Module ModQues
                             Optional Sql As String = "", Optional GetRefxOnly As Boolean = False) As String
         Dim RangeCondition As String = String.Empty
         If Range.Type <> EnumRangeType.None Then
-            RangeCondition = RangeSql(Range, "QuesRefxLow", False, False, False)
-            If Not GetRefxOnly Then RangeCondition = SqlAnd(RangeCondition, RangeSql(Range, "QuesRefxHigh", False, False, False))
+            If GetRefxOnly Then
+                RangeCondition = RangeSql(Range, "QuesRefxLow", False, False, False)
+            Else
+                RangeCondition = RangeSql(Range, "QuesRefx", True, False, False)
+            End If
         End If
         Return SqlAnd(SqlParen(RangeCondition), SqlParen(Sql))
     End Function

@@ -1,0 +1,117 @@
+''' <summary>
+''' ModQues's question file and query layer over the BQF sample, built from
+''' 002_QuizPro/src/Data/Questions BQF.qofficial.sql into a temporary program folder, with what
+''' CommonStart sets after the key check (org BQF, season 2025 fall, program folder).
+''' </summary>
+Public Class QuesTests
+    Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "QuizProQuesTests")
+    Private Shared ReadOnly QuesFile As String = Path.Combine(Folder, "Questions BQF.qofficial")
+
+    Shared Sub New()
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        Directory.CreateDirectory(Folder)
+        Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(Dir, "002_QuizPro", "src", "Data", "Questions BQF.qofficial.sql"))
+            Dir = Path.GetDirectoryName(Dir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Using Conn As New System.Data.SQLite.SQLiteConnection("Data Source=" & QuesFile)
+            Conn.Open()
+            Using Cmd = Conn.CreateCommand()
+                Cmd.CommandText = File.ReadAllText(Path.Combine(Dir, "002_QuizPro", "src", "Data", "Questions BQF.qofficial.sql"))
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
+        QuizPro.ModCommon.ModInfo.Orgcodex = QuizPro.ModCommon.EnumOrgcodex.BQF
+        QuizPro.ModCommon.ModInfo.Season = 2025
+        QuizPro.ModCommon.ModInfo.SeasonSub = "fall"
+        QuizPro.ModCommon.ProgInfo.Id = QuizPro.ModCommon.EnumProgId.QuizPro
+        ' Ranges are bounded by the verses of the text; the sample text has 17.
+        If QuizPro.ModSt.TextData.Verses Is Nothing Then ReDim QuizPro.ModSt.TextData.Verses(17)
+    End Sub
+
+    Private Shared Function Custom(Low As Integer, High As Integer) As QuizPro.ModSt.StructRange
+        Return New QuizPro.ModSt.StructRange With {.Type = QuizPro.ModSt.EnumRangeType.Custom, .CustomRefxLow = Low, .CustomRefxHigh = High}
+    End Function
+
+    Private Shared Function Keys(Qds() As QuizPro.ModQues.StructQuesQd) As Integer()
+        Return Qds.Select(Function(Qd) Qd.Key).ToArray
+    End Function
+
+    <Fact> Public Sub QuesStartOpensTheOfficialFile()
+        QuizPro.ModCommon.PathProgFiles = Folder
+        QuizPro.ModQues.QuesStart()
+        Assert.Equal(QuesFile, QuizPro.ModQues.QuesFileOfficial)
+        Dim Qi As QuizPro.ModQues.StructQuesQi = QuizPro.ModQues.QuesFileToQi(QuizPro.ModQues.QuesFileOfficial, False)
+        Assert.Equal("BQF sample questions", Qi.Descrip)
+        Assert.Equal(14, Qi.QuesMax)
+    End Sub
+
+    ''' <summary>
+    ''' As FrmStart.StartSelectQues: the false answers take the filters alone, the questions the
+    ''' filters and the range (tested on QuesRefxLow).
+    ''' </summary>
+    <Fact> Public Sub RangeAndFiltersSelectTheirQuestionsOnly()
+        Dim Sql As String = QuizPro.ModSql.SqlAnd(QuizPro.ModSql.SqlParen("QuesKind=0 OR QuesKind=6"), QuizPro.ModSql.SqlParen(""))
+        Dim FromSql As String = QuizPro.ModQues.QuesSql(Nothing, Nothing, False, False, Sql, True)
+        Dim Qds() As QuizPro.ModQues.StructQuesQd = QuizPro.ModQues.QuesRangeToQd({QuesFile}, FromSql, False, QuizPro.ModCommon.EnumSortOrder.Chrono)
+        Assert.Equal({1, 13, 2, 14}, Keys(Qds))
+
+        FromSql = QuizPro.ModSql.SqlAnd(QuizPro.ModQues.QuesSql(Custom(1, 6), Nothing, False, False, Sql, True), Sql)
+        Qds = QuizPro.ModQues.QuesRangeToQd({QuesFile}, FromSql, False, QuizPro.ModCommon.EnumSortOrder.Chrono)
+        Assert.Equal({1, 13}, Keys(Qds))
+        Assert.Equal("Who carried a basket of bread and cheese?", Qds(0).Question)
+        Assert.Equal("Tobin [her brother]", Qds(0).Answer)
+        Assert.Equal(3, Qds(0).RefxLow)
+        Assert.Equal(CInt(QuizPro.ModQues.EnumQuesKindBQF.Q_Quote), Qds(1).Kind)
+
+        FromSql = QuizPro.ModQues.QuesSql(Custom(13, 17), Nothing, False, False, Sql, True)
+        Assert.Null(QuizPro.ModQues.QuesRangeToQd({QuesFile}, FromSql, False, QuizPro.ModCommon.EnumSortOrder.Chrono))
+    End Sub
+
+    <Fact> Public Sub OnlyTheLowVerseMustBeInTheRangeWithGetRefxOnly()
+        ' Question 11 covers verses 5-6.
+        Dim Qds() As QuizPro.ModQues.StructQuesQd = QuizPro.ModQues.QuesRangeToQd({QuesFile}, QuizPro.ModQues.QuesSql(Custom(1, 5), Nothing, False, False, "", True), False, QuizPro.ModCommon.EnumSortOrder.Key)
+        Assert.Contains(11, Keys(Qds))
+        Qds = QuizPro.ModQues.QuesRangeToQd({QuesFile}, QuizPro.ModQues.QuesSql(Custom(1, 5), Nothing, False, False, "", False), False, QuizPro.ModCommon.EnumSortOrder.Key)
+        Assert.Equal({1, 3, 5, 7, 9, 13}, Keys(Qds))
+    End Sub
+
+    ''' <summary>
+    ''' As FrmStart.Load and StartSelectQues for BQF: the kind list with its counts for the range,
+    ''' then two kinds checked instead of All.
+    ''' </summary>
+    <Fact> Public Sub KindListFiltersAndCountsAsFrmStartSetsIt()
+        Dim Lsv0 As New QuizPro.ListViewEx With {.CheckBoxes = True, .Width = 200}
+        Dim Lsv1 As New QuizPro.ListViewEx With {.CheckBoxes = True}
+        QuizPro.ModQues.QuesSellistCols(Lsv0, True, True, True, , True, True)
+        QuizPro.ModQues.QuesSellistKind(Lsv0, QuizPro.ModQues.EnumQuesTubo.Tossup, False, True, True)
+        QuizPro.ModQues.QuesSellistCounts({QuesFile}, Lsv0, 0, QuizPro.ModQues.QuesSql(Custom(7, 12), Nothing, False, False))
+        Assert.Equal(8, Lsv0.Items.Count)
+        Assert.True(Lsv0.Items(0).Checked)
+        Assert.Equal("7", Lsv0.Items(0).SubItems("Total").Text)
+        Assert.Equal("Who/Whom/Whose", Lsv0.Items("Kind0").SubItems("Title").Text)
+        Assert.Equal("1", Lsv0.Items("Kind0").SubItems("Total").Text)
+
+        Lsv0.Items("Kind1").Checked = True
+        Lsv0.Items("Kind5").Checked = True
+        Lsv0.Items(0).Checked = False
+        Dim Sql As String = QuizPro.ModSql.SqlAnd(QuizPro.ModSql.SqlParen(QuizPro.ModSql.SqlLsv(Lsv0)), QuizPro.ModSql.SqlParen(QuizPro.ModSql.SqlLsv(Lsv1)))
+        Dim FromSql As String = QuizPro.ModSql.SqlAnd(QuizPro.ModQues.QuesSql(Custom(7, 12), Nothing, False, False, Sql, True), Sql)
+        Assert.Equal({4, 12}, Keys(QuizPro.ModQues.QuesRangeToQd({QuesFile}, FromSql, False, QuizPro.ModCommon.EnumSortOrder.Chrono)))
+    End Sub
+
+    <Fact> Public Sub QdComparerOrdersAsItsCallersSort()
+        Dim Qds() As QuizPro.ModQues.StructQuesQd = {
+            New QuizPro.ModQues.StructQuesQd With {.Key = 1, .RefxLow = 9, .RefxHigh = 9, .Question = "where", .Answer = "A longer answer"},
+            New QuizPro.ModQues.StructQuesQd With {.Key = 2, .RefxLow = 4, .RefxHigh = 6, .Question = "What", .Answer = "Short"},
+            New QuizPro.ModQues.StructQuesQd With {.Key = 3, .RefxLow = 4, .RefxHigh = 5, .Question = "when", .Answer = "Mid answer"},
+            New QuizPro.ModQues.StructQuesQd With {.Key = 4, .RefxLow = 4, .RefxHigh = 5, .Question = "Who", .Answer = "Short"}}
+        Array.Sort(Qds, New QuizPro.ModQues.IComparerSortQuesQd(QuizPro.ModCommon.EnumSortOrder.Chrono))
+        Assert.Equal({3, 4, 2, 1}, Keys(Qds))
+        Array.Sort(Qds, New QuizPro.ModQues.IComparerSortQuesQd(QuizPro.ModCommon.EnumSortOrder.Alpha))
+        Assert.Equal({2, 3, 1, 4}, Keys(Qds))
+        Array.Sort(Qds, New QuizPro.ModQues.IComparerSortQuesQd(QuizPro.ModCommon.EnumSortOrder.Length))
+        Assert.Equal({2, 4, 3, 1}, Keys(Qds))
+    End Sub
+End Class
