@@ -371,38 +371,34 @@ Partial Module ModQues
 
     ''' <summary>
     ''' Draws the formatted question, wrapped to the panel's width, into the picture box, which
-    ''' takes the height of the text. With ScrollToBottom the end of a question taller than the
-    ''' panel is shown.
+    ''' takes the height of the text: ModRtz lays it out once to measure (PrintY ends below it) and
+    ''' once to draw. With ScrollToBottom the end of a question taller than the panel is shown.
     ''' </summary>
     Public Sub QuesPic(Pan As Panel, Pic As PictureBox, Qi As StructQuesQi, Qd As StructQuesQd, NbrText As String, FormatSettings As StructQuesFormatSettings, ScrollToBottom As Boolean)
         Dim Width As Integer = NotLessThan(Pan.ClientSize.Width - 5, 1)
-        Dim PicFont As New Font(SettingsFonts(0, FormatSettings.Fontx).Font.Name, FormatSettings.FontSize)
+        ModRtz.PrintFont = New Font(SettingsFonts(0, FormatSettings.Fontx).Font.Name, FormatSettings.FontSize)
+        ModRtz.PrintMarginLeft = 0
+        ModRtz.PrintY = 0
         Dim Bmp As New Bitmap(Width, 1)
         Dim g As Graphics = Graphics.FromImage(Bmp)
         FormatSettings.Width = Width
-        If FormatSettings.Tabs Is Nothing Then FormatSettings.Tabs = QuesFormatTabs(g, PicFont, 0, Width)
-        ModRtz.PrintFont = PicFont
-        Dim Lines() As String = ModRtz.RtzParse(g, True, QuesFormat(ModRtz.EnumMarkupScheme.Rtz, g, Qi, Qd, NbrText, FormatSettings), Width, 0, 0, False, False)
+        If FormatSettings.Tabs Is Nothing Then FormatSettings.Tabs = QuesFormatTabs(g, ModRtz.PrintFont, 0, Width)
+        Dim Text As String = QuesFormat(ModRtz.EnumMarkupScheme.Rtz, g, Qi, Qd, NbrText, FormatSettings)
+        ModRtz.RtzParse(g, True, Text, Width, 0, 0, False, True)
+        Dim Height As Integer = NotLessThan(CInt(ModRtz.PrintY) + 1, 1)
         g.Dispose()
         Bmp.Dispose()
 
-        Dim LineHeight As Integer = PicFont.Height
-        Bmp = New Bitmap(Width, NotLessThan(Lines.Length * LineHeight + LineHeight \ 2, 1))
+        Bmp = New Bitmap(Width, Height)
         g = Graphics.FromImage(Bmp)
         g.Clear(Color.White)
-        For LineX As Integer = 0 To Lines.Length - 1
-            ' A line keeps the indent of the position tags it starts with.
-            Dim X As Integer
-            For Each Tag As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Lines(LineX), "\G├(?:Li|ZTab|X)(\d+)┤")
-                X = CInt(Tag.Groups(1).Value)
-            Next
-            g.DrawString(ModRtz.RtzToPlain(Lines(LineX)), PicFont, Brushes.Black, X, LineX * LineHeight)
-        Next
+        ModRtz.PrintY = 0
+        ModRtz.RtzParse(g, True, Text, Width, 0, 0, True, False)
         g.Dispose()
 
         Pic.Image = Bmp
         Pic.Width = Width
-        Pic.Height = Bmp.Height
+        Pic.Height = Height
         Pic.Top = 0
         If ScrollToBottom AndAlso Pic.Height > Pan.Height Then Pic.Top = Pan.Height - Pic.Height
     End Sub
