@@ -136,7 +136,8 @@ Partial Module ModQues
     ''' Splits the question text into paragraphs, one per non-empty line. A line starting "--" is
     ''' an answer, "=&lt;" a comment at the left margin, "=" (or "=&gt;") a comment under the
     ''' answers, any other line question text. A question line followed by answer lines is a
-    ''' question of the map; the text lines before the first one are the lead-in. Map.Question is
+    ''' question of the map; the text lines before the first one are the lead-in. Each answer is
+    ''' placed on the verse words it gives (QuesMapLocation). Map.Question is
     ''' the first question's text (all the text when there is no answer line) and Map.Answer the
     ''' answer field, or else the answer lines.
     ''' </summary>
@@ -188,12 +189,16 @@ Partial Module ModQues
                     Dim QuestionX As Integer = Questions.Count - 1
                     Dim Answer As New StructQuesMap.StructMapAnswer With {.ParX = ParX, .QuestionX = QuestionX}
                     Answer.Edit = BracketsDelete("[]", Par.Text).Trim
-                    Answer.Location.Refx = Qd.RefxLow
+                    Dim RefxLow As Integer = Qd.RefxLow
+                    Dim RefxHigh As Integer = Qd.RefxHigh
                     If Par.Text.Contains("[") Then
                         Dim Refs() As ModSt.StructRef = ModSt.RefGet(Par.Text, True, False, False)
-                        If Refs IsNot Nothing AndAlso Refs.Length > 0 Then Answer.Location.Refx = Refs(0).RefxLow
+                        If Refs IsNot Nothing AndAlso Refs.Length > 0 Then
+                            RefxLow = Refs(0).RefxLow
+                            RefxHigh = Refs(0).RefxHigh
+                        End If
                     End If
-                    Answer.Location.Wlen = StringWordCount(Answer.Edit)
+                    Answer.Location = QuesMapLocation(Answer.Edit, RefxLow, RefxHigh)
                     Dim Question As StructQuesMap.StructMapQuestion = Questions(QuestionX)
                     If Question.AnswerX = -1 Then Question.AnswerX = Answers.Count
                     Question.Nans += 1
@@ -211,6 +216,37 @@ Partial Module ModQues
         Map.Question = If(Questions.Count > 0, Pars(Questions(0).ParX).Text, Text)
         Map.Answer = If(Qd.Answer <> "", Qd.Answer, AnswerLines)
         Return Map
+    End Function
+
+    ''' <summary>
+    ''' Where the answer's words stand in the verses RefxLow to RefxHigh: the first verse and word
+    ''' position (from 1) at which they all appear in order, ignoring case. An answer not found in
+    ''' the text keeps RefxLow and position 0. Wlen is the answer's word count.
+    ''' </summary>
+    Private Function QuesMapLocation(Edit As String, RefxLow As Integer, RefxHigh As Integer) As ModSt.StructLocation
+        Dim Location As New ModSt.StructLocation With {.Refx = RefxLow}
+        Dim Words() As StructParse = ModSt.ParseText(Edit, False, 0, False)
+        Location.Wlen = Words.Length - 1
+        For Refx As Integer = NotLessThan(RefxLow, 1) To NotGreaterThan(NotLessThan(RefxHigh, RefxLow), ModSt.TextData.Verses.GetUpperBound(0))
+            Dim Verse() As StructParse = ModSt.ParseText(ModSt.TextData.Verses(Refx).Text, False, 0, False)
+            For Wpos As Integer = 1 To Verse.Length - Location.Wlen
+                Dim Matched As Boolean = Location.Wlen > 0
+                For W As Integer = 1 To Location.Wlen
+                    If Not String.Equals(Verse(Wpos + W - 1).Word, Words(W).Word, StringComparison.OrdinalIgnoreCase) Then
+                        Matched = False
+                        Exit For
+                    End If
+                Next
+                If Matched Then
+                    Location.Refx = Refx
+                    Location.Wpos = Wpos
+                    Exit For
+                End If
+            Next
+            If Location.Wpos > 0 Then Exit For
+        Next
+        If Location.Refx >= 1 And Location.Refx <= ModSt.TextData.Verses.GetUpperBound(0) Then Location.Ref = ModSt.TextData.Verses(Location.Refx).Ref
+        Return Location
     End Function
 
     ''' <summary>
