@@ -25,6 +25,8 @@ Public Class QuesTests
         QuizPro.ModCommon.ModInfo.Orgcodex = QuizPro.ModCommon.EnumOrgcodex.BQF
         QuizPro.ModCommon.ModInfo.Season = 2025
         QuizPro.ModCommon.ModInfo.SeasonSub = "fall"
+        QuizPro.ModCommon.Season = 2025
+        QuizPro.ModCommon.SeasonSub = "fall"
         QuizPro.ModCommon.ProgInfo.Id = QuizPro.ModCommon.EnumProgId.QuizPro
         ' Ranges are bounded by the verses of the text; the sample text has 17.
         If QuizPro.ModSt.TextData.Verses Is Nothing Then ReDim QuizPro.ModSt.TextData.Verses(17)
@@ -39,6 +41,10 @@ Public Class QuesTests
     End Function
 
     <Fact> Public Sub QuesStartOpensTheOfficialFile()
+        ' QuesStart shows a message box when the file does not pass this check, so it is made
+        ' first without one.
+        Dim Message As String = String.Empty
+        Assert.True(QuizPro.ModSql.SQLiteDbControlCheck("", "", QuesFile, True, False, False, Nothing, "", Message), Message)
         QuizPro.ModCommon.PathProgFiles = Folder
         QuizPro.ModQues.QuesStart()
         Assert.Equal(QuesFile, QuizPro.ModQues.QuesFileOfficial)
