@@ -20,7 +20,7 @@ Public Class FrmSupport
         ' Polls every half second with no time limit until the FTP check leaves the Connecting
         ' state.
         Do Until ModFtp2.FtpResult <> ModFtp2.EnumFtpResult.Connecting
-            ModCommon.Wait(1 / 2)
+            ModCommon.Wait(1 / 2, True)
         Loop
 
         If ModFtp2.UserVersionCheckFiles.Count > 0 Then
@@ -28,10 +28,10 @@ Public Class FrmSupport
             Dim ImlSmall As New ImageList
             ImlSmall.Images.Add(My.Resources.UpdateOutdated)
             LsvExFiles.SmallImageList = ImlSmall
-            ModCommon.LsvColAdd(Me.LsvExFiles, "FileLocal", "File")
+            ModCommon.LsvColAdd(Me.LsvExFiles, "FileLocal", "File", 0, HorizontalAlignment.Left, -1, False)
             ModCommon.LsvColAdd(Me.LsvExFiles, "VersionLocal", "Your Version", 75, HorizontalAlignment.Center, -1, False)
             ModCommon.LsvColAdd(Me.LsvExFiles, "VersionRemote", "New Version", 75, HorizontalAlignment.Center, -1, False)
-            ModCommon.LsvColWidth(Me.LsvExFiles, "FileLocal")
+            ModCommon.LsvColWidth(Me.LsvExFiles, "FileLocal", False)
 
             For Each Ftp2Fil In ModFtp2.UserVersionCheckFiles
 

@@ -243,14 +243,14 @@ Partial Module ModCommon
         End If
     End Function
 
-    Public Sub UpdateMessage(ShowFlag As Boolean, Message As String)
+    Public Sub UpdateMessage(ShowFlag As Boolean, Message As String, Optional DoEventsFlag As Boolean = True)
         If ShowFlag AndAlso StatusBarLabelMessage IsNot Nothing Then
             Dim Current = Cursor.Current
             Message = MessageText(Message)
             If Message <> StatusBarLabelMessage.Text Then
                 StatusBarLabelMessage.Text = Message
                 StatusBarLabelMessage.Visible = True
-                Application.DoEvents()
+                If DoEventsFlag Then Application.DoEvents()
             End If
             UpdateCursor(True, Current)
         End If

@@ -157,7 +157,7 @@ Friend Class FrmGame
         Try
             If SettingsGlobal(0, Settings1k.AutoVoice).Bool Then
                 Speech = New SpeechSynthesizer
-                SpeechInit(Speech, SettingsGlobal(0, Settings1k.AutoRate).Int, SettingsGlobal(0, Settings1k.AutoVolume).Int)
+                SpeechInit(Speech, SettingsGlobal(0, Settings1k.AutoVoicex).Int, SettingsGlobal(0, Settings1k.AutoRate).Int)
             End If
         Catch ex As Exception
             ' If the voice cannot start, AutoVoice is switched off and saved, so later code gated
@@ -178,7 +178,7 @@ Friend Class FrmGame
         LabScore.Visible = ((Not PublicTool = EnumQuizProTool.Study) And (Not PublicTool = EnumQuizProTool.Test))
 
         'Initiate font drop down and set defaults
-        TrkFontsize.Value = SettingsLocal(0, Settings2k.GameFontChoice).Int
+        TrkFontsize.Value = SettingsLocal(0, EnumSettingsLocal.ScrambleFontsize).Int
         LabRangeDescrip.Text = TimeDescrip
         LabRangeDescrip.Visible = True
 
@@ -238,13 +238,13 @@ Friend Class FrmGame
             ' seconds, and Study and Test keep 0.
             TimeQuote = 3600
             Select Case PublicTool
-                Case EnumQuizProTool.Practice : TimeQuiz = 60 * SettingsLocal(0, Settings2k.PracticeTime).Int
+                Case EnumQuizProTool.Practice : TimeQuiz = 60 * SettingsLocal(0, EnumSettingsLocal.TimerMinutes).Int
                 Case EnumQuizProTool.Compete : TimeQuiz = 300
             End Select
         End If
 
         'Initiate type writer flag (set to false for QuadWords)
-        TypeWriterFlag = SettingsLocal(0, Settings2k.CompeteKeyboard2).Bool
+        TypeWriterFlag = SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool
         Select Case PublicAnswerStyle
             Case EnumQuizProAnswerStyle.QuadWords
                 TypeWriterFlag = False
@@ -284,9 +284,9 @@ Friend Class FrmGame
                 ButHalt.Visible = (SettingsGlobal(0, Settings1k.AutoVoice).Bool And (PublicTarget = EnumQuizProTarget.Questions) And (PublicStyle = EnumQuizProStyle.Quizmaster))
                 Select Case PublicTool
                     Case EnumQuizProTool.Study, EnumQuizProTool.Practice
-                        LstWordBank.Visible = (Not SettingsLocal(0, Settings2k.GameHideWordBank).Bool)
-                        ButCompress.Visible = (Not SettingsLocal(0, Settings2k.GameHideWordBank).Bool)
-                        TrkFontsize.Visible = (Not SettingsLocal(0, Settings2k.GameHideWordBank).Bool)
+                        LstWordBank.Visible = (Not SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool)
+                        ButCompress.Visible = (Not SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool)
+                        TrkFontsize.Visible = (Not SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool)
                 End Select
         End Select
 
@@ -295,7 +295,7 @@ Friend Class FrmGame
             Case EnumQuizProTool.Study, EnumQuizProTool.Test
                 Select Case PublicTool
                     Case EnumQuizProTool.Study
-                        ChkStudyAutoNext.Checked = SettingsLocal(0, Settings2k.StudyAutoNext).Bool
+                        ChkStudyAutoNext.Checked = SettingsLocal(0, EnumSettingsLocal.StudyAutoNextFlag).Bool
                         ButStudy.Image = ImageListGetImage(FrmBitmaps.Iml16x16, "FillUpHS")
                         ButQuiz.Image = ImageListGetImage(FrmBitmaps.Iml16x16, "FillDownHS")
                         ButQuiz.Visible = True
@@ -457,7 +457,7 @@ Friend Class FrmGame
         Dim S As Integer
 
         'Save settings
-        SettingsLocal(0, Settings2k.GameFontChoice).Int = TrkFontsize.Value
+        SettingsLocal(0, EnumSettingsLocal.ScrambleFontsize).Int = TrkFontsize.Value
         SettingsSave(0, SettingsLocalFile, SettingsLocal)
 
         'Control fonts
@@ -498,7 +498,7 @@ Friend Class FrmGame
     End Sub
 
     Private Sub ChkStudyAutoNext_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkStudyAutoNext.CheckedChanged
-        SettingsLocal(0, Settings2k.StudyAutoNext).Bool = ChkStudyAutoNext.Checked
+        SettingsLocal(0, EnumSettingsLocal.StudyAutoNextFlag).Bool = ChkStudyAutoNext.Checked
         SettingsSave(0, SettingsLocalFile, SettingsLocal)
     End Sub
 
@@ -769,7 +769,7 @@ Friend Class FrmGame
             TimerGame.Stop()
             QuizproTimer(True)
         Else
-            Dim AutoNext As Boolean = SettingsLocal(0, Settings2k.StudyAutoNext).Bool
+            Dim AutoNext As Boolean = SettingsLocal(0, EnumSettingsLocal.StudyAutoNextFlag).Bool
             Select Case True
                 Case PublicTool = EnumQuizProTool.Practice,
                      PublicTool = EnumQuizProTool.Compete
@@ -1372,14 +1372,14 @@ Friend Class FrmGame
         SpeechCharacterPositionLast = 0
 
         ' Past the last item the game wraps to the first and marks the run Repeated. It reshuffles
-        ' unless HardCoreMode is on.
+        ' unless repeat mode is on.
         If Advance Then
             If SelIndex < LsvExIndex.Items.Count - 1 Then
                 SelIndex += 1
             Else
                 SelIndex = 0
                 Repeated = True
-                If Not SettingsLocal(0, Settings2k.HardCoreMode).Bool Then QuizproRandom()
+                If Not SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool Then QuizproRandom()
             End If
 
             'If there is a scroll, reset the start of the scroll listview back to the first selected item
@@ -1466,7 +1466,7 @@ Friend Class FrmGame
         LabTime.Text = TimeMin.ToString & ":" & TimeSec.ToString("00")
 
         'If time is up
-        If SettingsLocal(0, Settings2k.NoSkipMode).Bool And TimeMin = 1 And TimeSec = 0 Then
+        If SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool And TimeMin = 1 And TimeSec = 0 Then
             LstWordBank.BackColor = Color.LightGray
         End If
         ' This goes on only when the quote is finished, or, in other styles, when the countdown
@@ -1492,7 +1492,7 @@ Friend Class FrmGame
         Select Case PublicTool
             Case EnumQuizProTool.Practice
                 Select Case True
-                    Case SettingsLocal(0, Settings2k.HardCoreMode).Bool
+                    Case SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool
                         If MessageBox.Show("Your score was: " & ScoreI.ToString & "." & ControlChars.CrLf & ControlChars.CrLf &
                                            "Click OK to repeat this practice session.", ProgTitle, MessageBoxButtons.OKCancel,
                                            MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
@@ -1524,7 +1524,7 @@ Friend Class FrmGame
                             .Score = ScoreI
                             .QuizDateTime = Date.Now
                         End With
-                        SettingsLocal(0, Settings2k.ScoreDocumentDefault).Str = SettingsLocal(0, Settings2k.HostName).Str & "-" & SettingsLocal(0, Settings2k.UserName).Str
+                        SettingsLocal(0, EnumSettingsLocal.ScoreDocumentDefault).Str = SettingsLocal(0, EnumSettingsLocal.HostName).Str & "-" & SettingsLocal(0, EnumSettingsLocal.UserName).Str
                         SettingsSave(0, SettingsLocalFile, SettingsLocal)
                         QuizproScoreFile = QuizproScoreFileSave(PublicScore)
                         ' The game window is hidden while the modal score list is open, then
@@ -1995,9 +1995,9 @@ Friend Class FrmGame
 
                 'Toast show here if ready to be show n the toast is waiting
                 If Not TimesUp AndAlso ToastMessages.Count > 0 Then
-                    ' FunTimesMode shows the bonus in the status message instead of a toast
+                    ' Suppressing popups shows the bonus in the status message instead of a toast
                     ' window.
-                    If SettingsLocal(0, Settings2k.FunTimesMode).Bool Then
+                    If SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool Then
                         UpdateMessage(True, Join(ToastMessages.ToArray, " / "), False)
                         SoundPlay(SettingsGlobal(0, Settings1k.GroupApplause).Str, AudioPlayMode.Background, False)
                     Else

@@ -361,7 +361,7 @@ Friend Class FrmScores
                 RemoteScores.Add(RemoteScore)
             Next
             ' Uploads are sent before the replaced remote files are deleted.
-            FtpUpload(FtpFilesUp, False, "", "")
+            FtpUpload(FtpFilesUp, False)
         End If
         If ReplacementFilenamesList.Count > 0 Then
             Dim FtpFilesDelete As New List(Of StructFtpFile)
@@ -373,7 +373,7 @@ Friend Class FrmScores
                 End With
                 FtpFilesDelete.Add(OFtpFileX)
             Next
-            FtpDelete(FtpFilesDelete, "", "")
+            FtpDelete(FtpFilesDelete, False)
         End If
 
         If LocalIgnoreFilenamesList.Count > 0 Then

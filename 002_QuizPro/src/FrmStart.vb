@@ -30,8 +30,8 @@ Friend Class FrmStart
         ' The target list is filled with Initialized off so LsvExTarget_ItemChecked ignores the
         ' items being added. It must be switched back on before an item is checked.
         LsvExTarget.Initialized = False
-        LsvColAdd(LsvExTarget, "", "", 0, HorizontalAlignment.Left, -1)
-        LsvColWidth(LsvExTarget, 0)
+        LsvColAdd(LsvExTarget, "", "", 0, HorizontalAlignment.Left, -1, False)
+        LsvColWidth(LsvExTarget, 0, False)
         Dim Targets As List(Of ModQuizPro.EnumQuizProTarget) = ModQuizPro.QuizProTargetsGet(PublicTool)
         For Each Target As ModQuizPro.EnumQuizProTarget In Targets
             With LsvItemAdd(LsvExTarget, False)
@@ -51,7 +51,7 @@ Friend Class FrmStart
         'Initialize the Range control
         Select Case PublicTool
             Case ModQuizPro.EnumQuizProTool.Compete
-                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, 19).Str)
+                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, 19).Str, False)
                 CboExRanges.Visible = True
             Case Else
                 Range1.Visible = True
@@ -91,13 +91,13 @@ Friend Class FrmStart
         ChkQuoteBeeMode.Visible = CBool(PublicTool = ModQuizPro.EnumQuizProTool.Study) And OrgcodexIn(EnumOrgcodex.PH)
         ChkSuppressPopups.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
         ChkMemoryPrompt.Visible = OrgcodexIn({EnumOrgcodex.BBT, EnumOrgcodex.BBB})
-        ChkTypewriter.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal9Typewriter).Bool
-        ChkAnswerStyleWordBankHide.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal10AnswerStyleWordBankHide).Bool
-        ChkMinuteWarning.Checked = SettingsLocal(0, EnumSettingsLocal11OptionsMinuteWarning).Bool
-        ChkRepeatMode.Checked = SettingsLocal(0, EnumSettingsLocal12OptionsRepeatMode).Bool
-        ChkQuoteBeeMode.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal13QuoteBeeMode).Bool
-        ChkSuppressPopups.Checked = SettingsLocal(0, EnumSettingsLocal14OptionsSuppressPopups).Bool
-        ChkMemoryPrompt.Checked = SettingsLocal(0, EnumSettingsLocal15OptionsMemoryPrompt).Bool
+        ChkTypewriter.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal.TypewriterFlag).Bool
+        ChkAnswerStyleWordBankHide.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal.HideWordBankFlag).Bool
+        ChkMinuteWarning.Checked = SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool
+        ChkRepeatMode.Checked = SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool
+        ChkQuoteBeeMode.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal.QuoteBeeModeFlag).Bool
+        ChkSuppressPopups.Checked = SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool
+        ChkMemoryPrompt.Checked = SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool
         ' Fits the options group to the flow panel, which grows and shrinks with its visible check
         ' boxes. The timer group is then placed just below it.
         GbxOptions.Height = FlwOptions.Top + FlwOptions.Height + 3
@@ -105,7 +105,7 @@ Friend Class FrmStart
         GbxTimer.Visible = PublicTool = ModQuizPro.EnumQuizProTool.Practice
         ' The spinner accepts 1 to 20. A stored value outside that range makes NumericUpDown throw
         ' ArgumentOutOfRangeException.
-        UpdOptionsTimerMinutes.Value = SettingsLocal(0, EnumSettingsLocal18OptionsTimerMinutes).Int
+        UpdOptionsTimerMinutes.Value = SettingsLocal(0, EnumSettingsLocal.TimerMinutes).Int
         GbxQuesFilter.Visible = (PublicTarget = ModQuizPro.EnumQuizProTarget.Questions)
         Select Case ModCommon.ModInfo.Orgcodex
             Case ModCommon.EnumOrgcodex.PH, ModCommon.EnumOrgcodex.BQF, ModCommon.EnumOrgcodex.NAZ, ModCommon.EnumOrgcodex.JBQ
@@ -114,7 +114,7 @@ Friend Class FrmStart
                         QuesSellistCols(LsvExQuesFilter0, True, True, True, , True)
                         QuesSellistPoints(LsvExQuesFilter0)
                         QuesSellistCols(LsvExQuesFilter1, True, True, True, , True)
-                        QuesSellistCategory(LsvExQuesFilter1, -1, False, True, True, True)
+                        QuesSellistCategory(LsvExQuesFilter1, -1, False, True, True, True, False, False, Nothing)
                         ' Stretches the filter group up to the options column, keeping the same
                         ' inner margin on the right as the first list has on the left.
                         GbxQuesFilter.Width = GbxOptions.Left - GbxQuesFilter.Left - LsvExQuesFilter0.Left
@@ -124,11 +124,11 @@ Friend Class FrmStart
                         QuesSellistCols(LsvExQuesFilter0, True, True, True, , True)
                         QuesSellistPoints(LsvExQuesFilter0)
                         QuesSellistCols(LsvExQuesFilter1, True, True, True, , True)
-                        QuesSellistCategory(LsvExQuesFilter1, -1, False, True, True, True)
+                        QuesSellistCategory(LsvExQuesFilter1, -1, False, True, True, True, False, False, Nothing)
                     Case ModCommon.EnumOrgcodex.BQF
                         LsvExQuesFilter0.Width = 200
                         QuesSellistCols(LsvExQuesFilter0, True, True, True, , True, True)
-                        QuesSellistKind(LsvExQuesFilter0, EnumQuesTubo.Tossup, False, True, True)
+                        QuesSellistKind(LsvExQuesFilter0, EnumQuesTubo.Tossup, False, True, True, Nothing, Nothing)
                         ' The counts shown in the kind list use the range loaded at this moment.
                         ' Later range changes do not refresh them.
                         Dim Sql As String = ModQues.QuesSql(Range1.ed, Nothing, False, False)
@@ -152,8 +152,8 @@ Friend Class FrmStart
     ''' </summary>
     Private Sub RadAnswerStyle_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadAnswerStyleQuadWords.CheckedChanged, RadAnswerStyleWordBank.CheckedChanged
         Select Case True
-            Case RadAnswerStyleQuadWords.Checked : SettingsLocal(0, ModMain.EnumSettingsLocal8AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.QuadWords
-            Case RadAnswerStyleWordBank.Checked : SettingsLocal(0, ModMain.EnumSettingsLocal8AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
+            Case RadAnswerStyleQuadWords.Checked : SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.QuadWords
+            Case RadAnswerStyleWordBank.Checked : SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
         End Select
         UpdateEnabled()
     End Sub
@@ -207,8 +207,8 @@ Friend Class FrmStart
                 ' The style list is rebuilt for each target, since the styles on offer depend on
                 ' both target and tool. Checking item 0 afterwards raises LsvExStyle_ItemChecked
                 ' and sets PublicStyle, so at least one style must come back.
-                LsvColAdd(LsvExStyle, "", "", 0, HorizontalAlignment.Left, -1)
-                LsvColWidth(LsvExStyle, 0)
+                LsvColAdd(LsvExStyle, "", "", 0, HorizontalAlignment.Left, -1, False)
+                LsvColWidth(LsvExStyle, 0, False)
                 LsvExStyle.Items.Clear()
                 LsvExStyle.Initialized = False
                 Dim Styles As List(Of ModQuizPro.EnumQuizProStyle) = ModMain.QuizProStylesGet(PublicTarget, PublicTool)
@@ -308,15 +308,15 @@ Friend Class FrmStart
         End Select
         ' The stored answer-style setting decides the final value. The radio handler keeps it in
         ' step with the radios.
-        PublicAnswerStyle = ModMain.SettingsLocal(0, ModMain.EnumSettingsLocal8AnswerStyle).Int
-        SettingsLocal(0, EnumSettingsLocal10AnswerStyleWordBankHide).Bool = CBool(ChkAnswerStyleWordBankHide.Checked)
-        SettingsLocal(0, EnumSettingsLocal9Typewriter).Bool = CBool(ChkTypewriter.Checked)
-        SettingsLocal(0, EnumSettingsLocal11OptionsMinuteWarning).Bool = CBool(ChkMinuteWarning.Checked)
-        SettingsLocal(0, EnumSettingsLocal12OptionsRepeatMode).Bool = CBool(ChkRepeatMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal13QuoteBeeMode).Bool = CBool(ChkQuoteBeeMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal14OptionsSuppressPopups).Bool = CBool(ChkSuppressPopups.Checked)
-        SettingsLocal(0, EnumSettingsLocal15OptionsMemoryPrompt).Bool = CBool(ChkMemoryPrompt.Checked)
-        SettingsLocal(0, EnumSettingsLocal18OptionsTimerMinutes).Int = UpdOptionsTimerMinutes.Value
+        PublicAnswerStyle = ModMain.SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int
+        SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool = CBool(ChkAnswerStyleWordBankHide.Checked)
+        SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool = CBool(ChkTypewriter.Checked)
+        SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool = CBool(ChkMinuteWarning.Checked)
+        SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = CBool(ChkRepeatMode.Checked)
+        SettingsLocal(0, EnumSettingsLocal.QuoteBeeModeFlag).Bool = CBool(ChkQuoteBeeMode.Checked)
+        SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool = CBool(ChkSuppressPopups.Checked)
+        SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool = CBool(ChkMemoryPrompt.Checked)
+        SettingsLocal(0, EnumSettingsLocal.TimerMinutes).Int = UpdOptionsTimerMinutes.Value
         ' Settings are saved before gathering, so the choices are kept even if nothing is found
         ' and the dialog stays open.
         SettingsSave(0, SettingsLocalFile, SettingsLocal)
@@ -358,7 +358,7 @@ Friend Class FrmStart
                             DialogResult = .DialogResult
                             Select Case .DialogResult
                                 Case System.Windows.Forms.DialogResult.OK
-                                    If ModMain.SettingsLocal(0, EnumSettingsLocal4ProfileName).Str = "YourName" Or ModMain.SettingsLocal(0, EnumSettingsLocal3ProfileState).Str = "ZZ" Then
+                                    If ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileName).Str = "YourName" Or ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileState).Str = "ZZ" Then
                                         MessageBox.Show("Please enter valid state/province and name.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                         DialogResult = DialogResult.Abort
                                     Else
@@ -548,14 +548,14 @@ Friend Class FrmStart
                 End Select
         End Select
         ChkAnswerStyleWordBankHide.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-        ChkAnswerStyleWordBankHide.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal8AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
+        ChkAnswerStyleWordBankHide.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
         ' Hiding the word bank requires first-letter typing, so that option is forced on and
         ' locked.
         If ChkAnswerStyleWordBankHide.Checked Then
             ChkTypewriter.Checked = True
             ChkTypewriter.Enabled = False
         Else
-            ChkTypewriter.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal8AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
+            ChkTypewriter.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
         End If
         ChkMemoryPrompt.Enabled = CBool(PublicTarget = ModQuizPro.EnumQuizProTarget.Memorys)
     End Sub

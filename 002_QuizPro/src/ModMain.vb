@@ -52,6 +52,9 @@ Public Enum EnumSettingsLocal
    ScoresSynch
    UserIds
    BeeGamesTimerMinutes
+   ScoreDocumentDefault
+   HostName
+   UserName
 End Enum
 Public SettingsLocal(0, [Enum].GetNames(GetType(EnumSettingsLocal)).Length - 1) As ModSettingsFile.StructSettings
 Public SettingsLocalFile As String
@@ -83,6 +86,9 @@ Public Sub SettingsLocalInit()
    Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.ScoresSynch, ModSettingsFile.EnumSettingsType.Bool, False)
    Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.UserIds, ModSettingsFile.EnumSettingsType.Str, "~")
    Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.BeeGamesTimerMinutes, ModSettingsFile.EnumSettingsType.Int, 5)
+   Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.ScoreDocumentDefault, ModSettingsFile.EnumSettingsType.Str, "")
+   Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.HostName, ModSettingsFile.EnumSettingsType.Str, ComputerId)
+   Call ModSettingsFile.SettingsField(0, SettingsLocal, EnumSettingsLocal.UserName, ModSettingsFile.EnumSettingsType.Str, ModCommon.GetUserName())
 
 End Sub
 

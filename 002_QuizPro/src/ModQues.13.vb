@@ -11,7 +11,7 @@ Partial Module ModQues
   Public QuesHomographs As List(Of ModSt.StructEntry)
   Public QuesHomophones As List(Of ModSt.StructEntry)
   Public QuesNaughtys() As String
-  Public QuesVersionCheckFiles As List(Of StructFtpFile)
+  Public QuesVersionCheckFiles As List(Of Ftp2File)
 
   Public Function QuesFilePost(Frm As Form, Control As StructSqlControl, Qi As StructQuesQi, LocalFile As String, RemoteFile As String, RemoteRoute As String, VersionFlag As Boolean, Author As String, ShowMessages As Boolean) As Boolean
     Dim bResult As Boolean
@@ -27,11 +27,8 @@ Partial Module ModQues
 
     SQLiteDbControlSave(fiFile.FullName, Control, False)
 
-    Dim fiVersion As New FileInfo(LocalFile)
-
     Dim sRemoteRoute As String = RemoteRoute & "/" & ModInfo.SeasonAndSub
-    ' The version name sent with the upload is the local file's name, not RemoteFile.
-    bResult = FtpUpload(EnumFtpConnectTo.BrideRexCom, fiFile, sRemoteRoute, RemoteFile, False, fiVersion.Name, "")
+    bResult = FtpSend(Frm, EnumConnectToSite.BrideRexComFtp, fiFile.FullName, sRemoteRoute, RemoteFile, False, ShowMessages)
 
     If bResult Then
       Dim sbBody As New System.Collections.Generic.List(Of String)
@@ -52,7 +49,7 @@ Partial Module ModQues
       End If
       ' The notice goes out only after a successful upload. The function's result reflects only
       ' the upload, because the EmailSend result is not checked.
-      EmailSend(EnumFtpConnectTo.BrideRexComEmail, ProgInfo.Id.ToString, sEmailTo, sEmailFrom, "File Posted", Join(sbBody.ToArray, "<br>"), False, True, False)
+      EmailSend(ProgInfo.Id.ToString, sEmailFrom, sEmailTo, "File Posted", Join(sbBody.ToArray, "<br>"), False, True, False)
 
       Return True
 
@@ -500,10 +497,10 @@ Partial Module ModQues
 
   Public Sub QuesVersionCheckDoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
 
-    Dim sFilenameMatch As String = FtpStartsWithSeasonAndOrgcode() & "*"
     ' This runs on the worker thread and touches no controls. The label is updated in the
-    ' completion handler.
-    QuesVersionCheckFiles = ModFtp.FtpUpdatesFindFiles(ModInfo.Drivers, EnumFtpConnectTo.BrideRexCom, "/Question-Pro/" & ModInfo.SeasonAndSub, sFilenameMatch, PathAppDataDownloads, "", False)
+    ' completion handler. Files in /Question-Pro/<SeasonAndSub> that start with the org prefix are
+    ' compared, prefix and version cut off, with the versions recorded for PathAppDataDownloads.
+    QuesVersionCheckFiles = ModFtp2.Ftp2UpdatesFind(ModInfo.Drivers, EnumUpdateCheckFolder.QuestionPro, FtpStartsWithSeasonAndOrgcode(), "*", PathAppDataDownloads, "", True, False, False)
 
   End Sub
 
@@ -517,11 +514,11 @@ Partial Module ModQues
       Dim fiFileOfficial As New System.IO.FileInfo(QuesFileOfficial)
       Dim sFilenameOnly As String = fiFileOfficial.Name
 
-      For Each File As StructFtpFile In QuesVersionCheckFiles
+      For Each File As Ftp2File In QuesVersionCheckFiles
         ' Filenames match without regard to case, and the last match wins. With no match
         ' UpToDateVersion stays 0, which shows as up to date.
-        If File.RemoteFilenameEdit.ToLower = sFilenameOnly.ToLower Then
-          UpToDateVersion = File.RemoteVersion
+        If File.NameEdited.ToLower = sFilenameOnly.ToLower Then
+          UpToDateVersion = File.Version
           LocalVersion = File.LocalVersion
         End If
       Next
