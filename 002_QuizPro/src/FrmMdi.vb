@@ -70,63 +70,68 @@ Friend Class FrmMdi
     End Sub
 
     ''' <summary>
-    ''' FrmStart chooses what to play; on OK its choices go to a new FrmGame. Practice and Compete
-    ''' size themselves to this window and centre on the screen, so they open as their own
-    ''' windows; Study and Test open inside this one.
+    ''' FrmStart chooses what to play; on OK its choices go to a new game.
     ''' </summary>
     Private Sub ToolStart(Tool As EnumQuizProTool, Title As String, Image As Image)
         Using Start As New FrmStart
             Start.PublicTool = Tool
             Start.PublicTitle = Title
             Start.PublicImage = Image
-            If Start.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Dim Game As New FrmGame
-            With Game
-                .PublicTool = Tool
-                .PublicTitle = Title
-                .PublicTarget = Start.PublicTarget
-                .PublicStyle = Start.PublicStyle
-                .PublicAnswerStyle = Start.PublicAnswerStyle
-                .PublicRange = Start.Range1.ed
-                .PublicQuesFile = GameQuesFile
-                .PublicPassages = Start.PublicPassages
-                .PublicQds = Start.PublicQds
-                .PublicFalseQds = Start.PublicFalseQds
-                Select Case .PublicTarget
-                    Case EnumQuizProTarget.Verses, EnumQuizProTarget.Memorys : .PublicSelectedMax = .PublicPassages.Length
-                    Case Else : .PublicSelectedMax = .PublicQds.Length
-                End Select
-                Select Case Tool
-                    Case EnumQuizProTool.Compete
-                        .PublicScore = New StructQuizProScore With {
-                            .SeasonAndSub = ModInfo.SeasonAndSub,
-                            .RangeCode = SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str,
-                            .Target = Start.PublicTarget,
-                            .Style = Start.PublicStyle,
-                            .Person = SettingsLocal(0, EnumSettingsLocal.ProfilePerson).Int,
-                            .Who = SettingsLocal(0, EnumSettingsLocal.ProfileName).Str & " " & Brackets(SettingsLocal(0, EnumSettingsLocal.ProfileState).Str),
-                            .Orgcode = ModInfo.Orgcodex.ToString,
-                            .PostSource = EnumQuizProPostSource.DeskWin}
-                    Case EnumQuizProTool.Test
-                        ' One choice of four per item: the question's answer, or a passage's first
-                        ' word.
-                        ReDim .PublicMultipleChoices(.PublicSelectedMax - 1)
-                        For I As Integer = 0 To .PublicSelectedMax - 1
-                            If .PublicPassages Is Nothing Then
-                                .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, .PublicQds(I).Answer, .PublicQds(I).Keywordx)
-                            Else
-                                .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(1).Word, 0)
-                            End If
-                        Next
-                End Select
-                Select Case Tool
-                    Case EnumQuizProTool.Practice, EnumQuizProTool.Compete : .Show(Me)
-                    Case Else
-                        .MdiParent = Me
-                        .Show()
-                End Select
-            End With
+            If Start.ShowDialog(Me) = DialogResult.OK Then GameShow(Start)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Copies the choices of Start to a new FrmGame and shows it. Practice and Compete size
+    ''' themselves to this window and centre on the screen, so they open as their own windows;
+    ''' Study and Test open inside this one.
+    ''' </summary>
+    Private Sub GameShow(Start As FrmStart)
+        Dim Tool As EnumQuizProTool = Start.PublicTool
+        Dim Passages As Boolean = (Start.PublicTarget = EnumQuizProTarget.Verses Or Start.PublicTarget = EnumQuizProTarget.Memorys)
+        Dim Game As New FrmGame
+        With Game
+            .PublicTool = Tool
+            .PublicTitle = Start.PublicTitle
+            .PublicTarget = Start.PublicTarget
+            .PublicStyle = Start.PublicStyle
+            .PublicAnswerStyle = Start.PublicAnswerStyle
+            .PublicRange = Start.Range1.ed
+            .PublicQuesFile = GameQuesFile
+            .PublicPassages = Start.PublicPassages
+            .PublicQds = Start.PublicQds
+            .PublicFalseQds = Start.PublicFalseQds
+            .PublicSelectedMax = If(Passages, .PublicPassages.Length, .PublicQds.Length)
+            Select Case Tool
+                Case EnumQuizProTool.Compete
+                    .PublicScore = New StructQuizProScore With {
+                        .SeasonAndSub = ModInfo.SeasonAndSub,
+                        .RangeCode = SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str,
+                        .Target = Start.PublicTarget,
+                        .Style = Start.PublicStyle,
+                        .Person = SettingsLocal(0, EnumSettingsLocal.ProfilePerson).Int,
+                        .Who = SettingsLocal(0, EnumSettingsLocal.ProfileName).Str & " " & Brackets(SettingsLocal(0, EnumSettingsLocal.ProfileState).Str),
+                        .Orgcode = ModInfo.Orgcodex.ToString,
+                        .PostSource = EnumQuizProPostSource.DeskWin}
+                Case EnumQuizProTool.Test
+                    ' One choice of four per item: the question's answer, or a passage's first
+                    ' word.
+                    ReDim .PublicMultipleChoices(.PublicSelectedMax - 1)
+                    For I As Integer = 0 To .PublicSelectedMax - 1
+                        If Passages Then
+                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(1).Word, 0)
+                        Else
+                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, .PublicQds(I).Answer, .PublicQds(I).Keywordx)
+                        End If
+                    Next
+            End Select
+            Select Case Tool
+                Case EnumQuizProTool.Practice, EnumQuizProTool.Compete : .Show(Me)
+                Case Else
+                    .MdiParent = Me
+                    .Show()
+            End Select
+        End With
     End Sub
 
     Private Sub MnuBlitz_Click(sender As Object, e As EventArgs) Handles MnuBlitz.Click, TsbBlitz.Click
