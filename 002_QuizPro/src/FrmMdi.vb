@@ -1,6 +1,6 @@
 ''' <summary>
-''' The main window. Its menu and tool bar start each tool; games and score lists open inside it,
-''' and its status bar shows messages, progress and the result of the update check.
+''' The main window. Its menu and tool bar start each tool; score lists and the Study and Test
+''' games open inside it, and its status bar shows messages, progress and the update check.
 ''' </summary>
 Friend Class FrmMdi
     Private WithEvents BgwVersionCheck As New ComponentModel.BackgroundWorker
