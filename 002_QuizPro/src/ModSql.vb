@@ -5,6 +5,8 @@ Imports QuizPro.ModCommon
 Module ModSql
 
   Public Const SqlDbPassword As String = "adanac"
+  ''' <summary>The databases are not encrypted (design), so no password is added.</summary>
+  Public SqlAllowPassword As Boolean = False
 
   ''' <summary>
   ''' Doubling each tick keeps a quote inside the value from ending the literal, so O'Neil becomes
