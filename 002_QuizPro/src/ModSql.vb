@@ -166,7 +166,8 @@ Module ModSql
     '       Password - True to add a password; FALSE to not (for error test)
     'Output:         - configured connection string
 
-    Dim Temp As String = "Data Source=" & Quotes(File)
+    ' The native SQLite library takes no backslash paths outside Windows (MONO_IOMAP covers managed file calls only).
+    Dim Temp As String = "Data Source=" & Quotes(File.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
     ' A password is added only when the global switch and the argument both allow it.
     If SqlAllowPassword And Password Then

@@ -136,6 +136,19 @@ Public Class FtpTests
         End Using
     End Sub
 
+    <Fact> Public Sub FtpListRefusesATickOnARowWithAnError()
+        Using Frm As New FrmFtp With {.PublicUseVersions = True}
+            MessagesShown(Sub() Frm.Show())
+            ' A row as FrmFtp_Load fills it for a program that is running.
+            Dim Item As ListViewItem = LsvItemAdd(Frm.LsvExFile, False, "")
+            For Each Col As ColumnHeader In Frm.LsvExFile.Columns
+                LsvSubitem(Item, Col.Index, If(Col.Name = "Error", "RUNNING", "QuizPro.exe"), If(Col.Name = "Error", "Error", "Blank"))
+            Next
+            Assert.Equal("You cannot download a file with an error.", Assert.Single(MessagesShown(Sub() Item.Checked = True)))
+            Assert.False(Item.Checked)
+        End Using
+    End Sub
+
     ' Runs Action, closing each message box it shows; returns their texts (Mono keeps one in msgbox_text).
     Private Shared Function MessagesShown(Action As Action) As List(Of String)
         Dim Shown As New List(Of String)
