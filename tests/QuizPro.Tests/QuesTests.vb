@@ -1,35 +1,11 @@
 ''' <summary>
-''' ModQues's question file and query layer over the BQF sample, built from
-''' 002_QuizPro/src/Data/Questions BQF.qofficial.sql into a temporary program folder, with what
-''' CommonStart sets after the key check (org BQF, season 2025 fall, program folder).
+''' ModQues's question file and query layer over the BQF sample, behind the key check (QpEnv).
 ''' </summary>
 Public Class QuesTests
-    Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "QuizProQuesTests")
-    Private Shared ReadOnly QuesFile As String = Path.Combine(Folder, "Questions BQF.qofficial")
+    Private Shared ReadOnly QuesFile As String = Path.Combine(QpEnv.ProgFolder, "Questions BQF.qofficial")
 
     Shared Sub New()
-        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
-        Directory.CreateDirectory(Folder)
-        Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(Dir, "002_QuizPro", "src", "Data", "Questions BQF.qofficial.sql"))
-            Dir = Path.GetDirectoryName(Dir.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Using Conn As New System.Data.SQLite.SQLiteConnection("Data Source=" & QuesFile)
-            Conn.Open()
-            Using Cmd = Conn.CreateCommand()
-                Cmd.CommandText = File.ReadAllText(Path.Combine(Dir, "002_QuizPro", "src", "Data", "Questions BQF.qofficial.sql"))
-                Cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
-        QuizPro.ModCommon.ModInfo.Orgcodex = QuizPro.ModCommon.EnumOrgcodex.BQF
-        QuizPro.ModCommon.ModInfo.Season = 2025
-        QuizPro.ModCommon.ModInfo.SeasonSub = "fall"
-        QuizPro.ModCommon.Season = 2025
-        QuizPro.ModCommon.SeasonSub = "fall"
-        QuizPro.ModCommon.ProgInfo.Id = QuizPro.ModCommon.EnumProgId.QuizPro
-        ' Ranges are bounded by the verses of the text; the sample text has 17.
-        If QuizPro.ModSt.TextData.Verses Is Nothing Then ReDim QuizPro.ModSt.TextData.Verses(17)
+        QpEnv.Init()
     End Sub
 
     Private Shared Function Custom(Low As Integer, High As Integer) As QuizPro.ModSt.StructRange
@@ -41,12 +17,9 @@ Public Class QuesTests
     End Function
 
     <Fact> Public Sub QuesStartOpensTheOfficialFile()
-        ' QuesStart shows a message box when the file does not pass this check, so it is made
-        ' first without one.
+        ' QpEnv.Init ran QuesStart as the program's start does.
         Dim Message As String = String.Empty
         Assert.True(QuizPro.ModSql.SQLiteDbControlCheck("", "", QuesFile, True, False, False, Nothing, "", Message), Message)
-        QuizPro.ModCommon.PathProgFiles = Folder
-        QuizPro.ModQues.QuesStart()
         Assert.Equal(QuesFile, QuizPro.ModQues.QuesFileOfficial)
         Dim Qi As QuizPro.ModQues.StructQuesQi = QuizPro.ModQues.QuesFileToQi(QuizPro.ModQues.QuesFileOfficial, False)
         Assert.Equal("BQF sample questions", Qi.Descrip)

@@ -1,27 +1,9 @@
 ''' <summary>
-''' ModSt and the Range control over the St BQF sample, built from Data/St BQF.sql into a temporary
-''' program folder, with what CommonStart sets after the key check (org BQF, season 2025, paths).
+''' ModSt and the Range control over the St BQF sample, behind the key check (QpEnv).
 ''' </summary>
 Public Class StTests
     Shared Sub New()
-        Dim Folder As String = Path.Combine(Path.GetTempPath(), "QuizProStTests")
-        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
-        Directory.CreateDirectory(Folder)
-        Dim Db As String = Path.Combine(Folder, "St BQF.datadb")
-        Using Conn As New System.Data.SQLite.SQLiteConnection("Data Source=" & Db)
-            Conn.Open()
-            Using Cmd = Conn.CreateCommand()
-                Cmd.CommandText = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "St BQF.sql"))
-                Cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
-        QuizPro.ModCommon.ModInfo.Orgcodex = QuizPro.ModCommon.EnumOrgcodex.BQF
-        QuizPro.ModCommon.ModInfo.Season = 2025
-        QuizPro.ModCommon.ModInfo.SeasonSub = "fall"
-        QuizPro.ModCommon.PathProgFiles = Folder
-        QuizPro.ModCommon.PathAppDataSettings = Folder
-        QuizPro.ModSt.TextStart()
+        QpEnv.Init()
     End Sub
 
     Private Shared Function Chapters(List As String) As QuizPro.ModSt.StructRange
