@@ -5,8 +5,8 @@
 set -u
 cd "$(dirname "$0")"
 ROOT=$PWD
-APPS=(001_UpdateManager/src/UpdateManager.vbproj)
-TESTS=(tests/UpdateManager.Tests/UpdateManager.Tests.vbproj)
+APPS=(001_UpdateManager/src/UpdateManager.vbproj 002_QuizPro/src/QuizPro.vbproj)
+TESTS=(tests/UpdateManager.Tests/UpdateManager.Tests.vbproj tests/QuizPro.Tests/QuizPro.Tests.vbproj)
 INSTALL="$ROOT/build/2025fall BQF Quiz"
 export MONO_IOMAP=all
 
@@ -38,7 +38,8 @@ layout() {
   local sql
   for sql in 002_QuizPro/src/Data/*.sql; do
     [ -f "$sql" ] || continue
-    local db="$INSTALL/$(basename "${sql%.sql}").datadb"
+    local db="$INSTALL/$(basename "${sql%.sql}")"
+    [[ "$(basename "$db")" == *.* ]] || db="$db.datadb"
     rm -f "$db"
     sqlite3 "$db" < "$sql" || exit 1
   done

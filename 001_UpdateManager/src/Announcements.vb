@@ -45,7 +45,7 @@ No announcements at this time<br>
     Public Sub UpdateAnnouncements(PathOrUrl As String, ProgId As String, Orgcode As String)
 
         Url = PathOrUrl
-        If Url.StartsWith("http", StringComparison.OrdinalIgnoreCase) Then Url &= "?ProgId=" & ProgId & "&Orgcode=" & Orgcode
+        If Url.StartsWith("http", StringComparison.OrdinalIgnoreCase) Then Url &= If(Url.Contains("?"), "&", "?") & "ProgId=" & ProgId & "&Orgcode=" & Orgcode
         Announcements_Load(Me, EventArgs.Empty)
 
     End Sub

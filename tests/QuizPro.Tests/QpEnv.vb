@@ -69,4 +69,31 @@ Friend Module QpEnv
         QuesStart()
         QuizProRangesPop()
     End Sub
+    ''' <summary>
+    ''' Runs Act while a timer, ticking in the message loop of each dialog Act opens, hands every
+    ''' other visible form to Handle and answers each message box with Yes or OK. Returns the boxes'
+    ''' texts (Mono keeps one in msgbox_text); an exception in a form's event fails the caller.
+    ''' </summary>
+    Public Function Drive(Act As Action, Optional Handle As Action(Of Form) = Nothing) As List(Of String)
+        Dim Shown As New List(Of String), Err As Exception = Nothing
+        Dim OnError As Threading.ThreadExceptionEventHandler = Sub(S, E) If Err Is Nothing Then Err = E.Exception
+        AddHandler Application.ThreadException, OnError
+        Using Tmr As New Timer With {.Interval = 50}
+            AddHandler Tmr.Tick, Sub()
+                                     For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                         If Frm.GetType.Name = "MessageBoxForm" Then
+                                             Shown.Add(Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm))
+                                             Frm.Controls.OfType(Of Button).First(Function(B) B.Text = "Yes" Or B.Text = "OK").PerformClick()
+                                         ElseIf Frm.Visible And Handle IsNot Nothing Then
+                                             Handle(Frm)
+                                         End If
+                                     Next
+                                 End Sub
+            Tmr.Start()
+            Act()
+        End Using
+        RemoveHandler Application.ThreadException, OnError
+        If Err IsNot Nothing Then Throw New InvalidOperationException("Form event failed", Err)
+        Return Shown
+    End Function
 End Module

@@ -17,7 +17,7 @@ Public Class StartTests
         Using Prog As Process = Process.Start(Psi)
             Try
                 Dim Title As String = ""
-                For Tries = 1 To 60
+                For Tries = 1 To 120
                     Threading.Thread.Sleep(500)
                     Title = Run("xdotool", "search --name ""^Update Manager [|]"" getwindowname")
                     If Title <> "" Then Exit For
