@@ -149,6 +149,7 @@ Partial Module ModCommon
     ''' </summary>
     Public Function BracketsDelete(Brackets As String, Arg As String, Optional ByRef Deleted As String = "", Optional Start As Integer = 0, Optional Count As Integer = -1, Optional KeepBrackets As Boolean = False) As String
         Deleted = String.Empty
+        Arg = If(Arg, String.Empty)
         Do While Count <> 0
             Dim IxOpen As Integer = Arg.IndexOf(Brackets(0), Start)
             If IxOpen < 0 Then Exit Do

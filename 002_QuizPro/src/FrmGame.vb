@@ -225,6 +225,8 @@ Friend Class FrmGame
                 LsvColAdd(LsvExIndex, "Nbr", "", 25, HorizontalAlignment.Right, -1, False)
                 Qi = QuesFileToQi(GameQuesFile, False)
         End Select
+        ' The Test tool marks each item answered, whatever the target.
+        If PublicTool = EnumQuizProTool.Test And PublicTarget <> EnumQuizProTarget.Test Then LsvColAdd(LsvExIndex, "Answered", "", 18, HorizontalAlignment.Left, -1, True)
         LsvAutoSizeWidth(LsvExIndex)
         LsvExIndex.HideSelection = True
         LsvExIndex.Initialized = True
@@ -576,15 +578,16 @@ Friend Class FrmGame
         VerseWordsTarget = -1
         Hinting = True
         WordBankHint()
+        If PublicAnswerStyle = EnumQuizProAnswerStyle.QuadWords Then QuadWordsProcess()
         UpdateScore()
         Hinting = False
     End Sub
 
     Private Sub ButPass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButPass.Click
         Dim FirstLimit As Integer
-        ' The penalty is 10 points for each word not yet answered. With a target of 20 and 12
-        ' right, 80 points are taken off.
-        FirstLimit = VerseWordsTarget - VerseWordsRight
+        ' The penalty is 10 points for each word not yet answered. With 20 words and the 13th
+        ' due, 80 points are taken off.
+        FirstLimit = WordsMax - WordsCount + 1
         ScoreCount -= (10 * FirstLimit)
         CorrectWordCount = 0
         VerseWordsTarget = -1

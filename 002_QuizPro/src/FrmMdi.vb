@@ -121,7 +121,9 @@ Friend Class FrmMdi
                         If Passages Then
                             .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(1).Word, 0)
                         Else
-                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, .PublicQds(I).Answer, .PublicQds(I).Keywordx)
+                            ' Rapid Fire questions hold their answers in the question, on lines starting with "--".
+                            Dim Answer As String = If(.PublicQds(I).Answer, .PublicQds(I).Question.Split(vbLf).First(Function(L) L.StartsWith("--")).Substring(2))
+                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, Answer, .PublicQds(I).Keywordx)
                         End If
                     Next
             End Select

@@ -356,6 +356,7 @@ Friend Class FrmStart
                         With FrmProfile
                             .ShowDialog()
                             DialogResult = .DialogResult
+                            .Dispose()
                             Select Case .DialogResult
                                 Case System.Windows.Forms.DialogResult.OK
                                     If ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileName).Str = "YourName" Or ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileState).Str = "ZZ" Then
@@ -368,7 +369,6 @@ Friend Class FrmStart
                                     DialogResult = DialogResult.Abort
                                     Exit Do
                             End Select
-                            .Dispose()
                         End With
                     Case Else : Exit Do
                 End Select
@@ -478,6 +478,8 @@ Friend Class FrmStart
     End Sub
     Private Sub StartSelectSq()
         PublicQds = ModQues.QuesQdsFromSqs(Range1.ed)
+        ' The word bank takes its false answers from the question file's answers, as for Questions.
+        PublicFalseQds = ModQues.QuesRangeToQd({ModQues.QuesFileOfficial}, ModQues.QuesSql(Nothing, Nothing, False, False), False, EnumSortOrder.Chrono)
     End Sub
     ''' <summary>
     ''' Loads two question sets. PublicFalseQds is every question matching the filters with no range

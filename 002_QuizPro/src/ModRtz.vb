@@ -207,7 +207,7 @@ Module ModRtz
     Private Function RtzTokens(Arg As String) As List(Of String)
         Dim Tokens As New List(Of String)
         Dim I As Integer
-        Do While I < Arg.Length
+        Do While I < Len(Arg)
             Dim C As Char = Arg(I)
             Dim J As Integer
             If C = RtzBeg Or (C = "»"c AndAlso I + 1 < Arg.Length AndAlso Arg(I + 1) = "\"c) Then

@@ -27,6 +27,9 @@ Friend Module QpEnv
                 End Using
             End Using
         Next
+        For Each Wav As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.wav")
+            File.Copy(Wav, Path.Combine(ProgFolder, Path.GetFileName(Wav)))
+        Next
 
         ProgInfo.Id = EnumProgId.QuizPro
         ProgInfo.Orgcodes = "/BBT/BBB/AG/PH/UPCJR/UPCSR/AACS/MACSA/OVBQ/FM/BQF/CMA/NAZ/"
@@ -72,7 +75,8 @@ Friend Module QpEnv
     ''' <summary>
     ''' Runs Act while a timer, ticking in the message loop of each dialog Act opens, hands every
     ''' other visible form to Handle and answers each message box with Yes or OK. Returns the boxes'
-    ''' texts (Mono keeps one in msgbox_text); an exception in a form's event fails the caller.
+    ''' texts (Mono keeps one in msgbox_text). An exception in a form's event, which My.Application
+    ''' reports in FrmException, fails the caller.
     ''' </summary>
     Public Function Drive(Act As Action, Optional Handle As Action(Of Form) = Nothing) As List(Of String)
         Dim Shown As New List(Of String), Err As Exception = Nothing
@@ -84,6 +88,9 @@ Friend Module QpEnv
                                          If Frm.GetType.Name = "MessageBoxForm" Then
                                              Shown.Add(Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm))
                                              Frm.Controls.OfType(Of Button).First(Function(B) B.Text = "Yes" Or B.Text = "OK").PerformClick()
+                                         ElseIf TypeOf Frm Is FrmException Then
+                                             Err = If(Err, DirectCast(Frm, FrmException).PublicException)
+                                             Frm.Close()
                                          ElseIf Frm.Visible And Handle IsNot Nothing Then
                                              Handle(Frm)
                                          End If
@@ -96,4 +103,12 @@ Friend Module QpEnv
         If Err IsNot Nothing Then Throw New InvalidOperationException("Form event failed", Err)
         Return Shown
     End Function
+    ''' <summary>Runs the message loop until Done, for at most 20 seconds.</summary>
+    Public Sub Pump(Done As Func(Of Boolean))
+        Dim Until As Date = Date.Now.AddSeconds(20)
+        Do Until Done() Or Date.Now > Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
 End Module

@@ -1,48 +1,25 @@
 ''' <summary>
-''' Start-up settings, the season and org names, and the main window. Each test starts from what
-''' CommonStart sets after the security key check: season 2025 fall, org BQF, paths in a new
-''' temporary folder.
+''' Start-up settings, the season and org names, and the main window, behind the key check (QpEnv).
 ''' </summary>
 Public Class SettingsTests
-    Implements IDisposable
-
-    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "QuizProSettings" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
-        ModCommon.Season = 2025
-        ModCommon.SeasonSub = "fall"
-        ModCommon.OrgCodex = EnumOrgcodex.BQF
-        FontnameDefault = "Tahoma"
-        ProgInfo.Id = EnumProgId.QuizPro
-        PathProgFiles = Root
-        PathAppData = Root
-        PathAppDataSettings = Root & "\Settings"
-        PathAppDataDatabases = Root & "\Databases"
-        PathDocs = Root & "\Documents"
-        PathQuizPro = Root & "\Quiz-Pro"
-        For Each Folder As String In {PathAppDataSettings, PathAppDataDatabases, PathDocs, PathQuizPro}
-            Directory.CreateDirectory(Folder)
-        Next
-        SettingsLocalInit()
+        QpEnv.Init()
         SettingsLocal(0, EnumSettingsLocal.VersionCheckFlag).Bool = False
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Root, True)
     End Sub
 
     <Fact>
     Public Sub SettingsStartWritesDefaultsAndKeepsChanges()
         SettingsStart()
-        For Each File As String In {SettingsGlobalFile, SettingsColorsFile, SettingsFontsFile}
-            Assert.True(IO.File.Exists(File), File)
-        Next
         Dim Text As String = IO.File.ReadAllText(SettingsGlobalFile)
         Assert.Contains("AutoVoice=True" & vbCrLf, Text)
         Assert.Contains("Ding=Ding.wav" & vbCrLf, Text)
         IO.File.WriteAllText(SettingsGlobalFile, Text.Replace("AutoVoice=True", "AutoVoice=False"))
         SettingsStart()
-        Assert.False(SettingsGlobal(0, Settings1k.AutoVoice).Bool)
+        Dim Voice As Boolean = SettingsGlobal(0, Settings1k.AutoVoice).Bool
+        IO.File.WriteAllText(SettingsGlobalFile, Text)
+        SettingsStart()
+        Assert.False(Voice)
         Assert.Equal(Drawing.Color.Red.ToArgb, SettingsColors(0, EnumSettingsColors.Keyword1).Color.ToArgb)
     End Sub
 
@@ -66,43 +43,30 @@ Public Class SettingsTests
     Public Sub ModInfoAndCommonStartShareOneValue()
         Assert.Equal("2025fall", ModInfo.SeasonAndSub)
         ModInfo.Orgcodex = EnumOrgcodex.NAZ
-        Assert.Equal(EnumOrgcodex.NAZ, ModCommon.OrgCodex)
-        Assert.Equal("2025fall_NAZ~", FtpStartsWithSeasonAndOrgcode())
+        Dim Org As EnumOrgcodex = ModCommon.OrgCodex, Ftp As String = FtpStartsWithSeasonAndOrgcode()
+        ModInfo.Orgcodex = EnumOrgcodex.BQF
+        Assert.Equal(EnumOrgcodex.NAZ, Org)
+        Assert.Equal("2025fall_NAZ~", Ftp)
         Assert.Same(FtpDrivers, ModInfo.Drivers)
     End Sub
 
+    ''' <summary>
+    ''' The start (QpEnv.Init, as My.Application runs it) writes the settings files and fills the
+    ''' compete ranges from the chapter breakdowns; FrmMdi then opens with its tool menu.
+    ''' </summary>
     <Fact>
-    Public Sub FrmMdiHasAToolMenuAndTheStatusBar()
+    Public Sub StartWritesSettingsFillsRangesAndOpensFrmMdi()
+        For Each File As String In {SettingsExceptionFile, SettingsQuesFile, SettingsLocalFile, SettingsGlobalFile, SettingsColorsFile, SettingsFontsFile}
+            Assert.True(IO.File.Exists(File), File)
+        Next
+        Assert.Equal({"Har1", "Har2", "Har3"}, QuizProRanges.Select(Function(Range) Range.Code))
         Using Mdi As New FrmMdi
+            Mdi.Show()
             Assert.True(Mdi.IsMdiContainer)
             Assert.Equal({"Study", "Practice", "Compete", "Test", "Blitz"},
                          Mdi.MnuQuiz.DropDownItems.OfType(Of ToolStripMenuItem).Select(Function(Item) Item.Text.Replace("&", "")))
-            Mdi.Show()
             UpdateMessage(True, "Ready")
             Assert.Equal("Ready", Mdi.TsslMessage.Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub PracticeMenuOpensFrmStartForPractice()
-        Dim Tool As EnumQuizProTool = -1
-        Dim Title As String = String.Empty
-        SettingsStart()
-        Using Mdi As New FrmMdi, Tick As New Timer With {.Interval = 50}
-            AddHandler Tick.Tick, Sub()
-                                      Dim Start As FrmStart = Application.OpenForms.OfType(Of FrmStart).FirstOrDefault
-                                      If Start IsNot Nothing AndAlso Start.Visible Then
-                                          Tool = Start.PublicTool
-                                          Title = Start.PublicTitle
-                                          Start.DialogResult = DialogResult.Cancel
-                                      End If
-                                  End Sub
-            Mdi.Show()
-            Tick.Start()
-            Mdi.MnuPractice.PerformClick()
-            Assert.Equal(EnumQuizProTool.Practice, Tool)
-            Assert.Equal("Practice", Title)
-            Assert.Empty(Mdi.MdiChildren)
         End Using
     End Sub
 

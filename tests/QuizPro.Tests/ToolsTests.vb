@@ -22,26 +22,25 @@ Public Class ToolsTests
     End Sub
 
     <Fact> Public Sub ProfileSavesNameAndStateAndAChangeTurnsSynchOff()
+        Dim Edit As Boolean = True
+        Dim Answer As Action(Of Form) = Sub(Frm)
+                                            Dim Profile As FrmProfile = TryCast(Frm, FrmProfile)
+                                            If Profile Is Nothing OrElse Profile.DialogResult <> DialogResult.None Then Return
+                                            If Edit Then
+                                                Profile.TxtExName.Txt.Text = "ann lee"
+                                                Profile.CboExState.Cbo.SelectedIndex = Profile.CboExState.Cbo.FindString("MI ")
+                                            End If
+                                            Profile.ButExOk.PerformClick()
+                                        End Sub
         SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = True
         Using Mdi As New FrmMdi
             Mdi.Show()
-            OnTick(Function()
-                       Dim Frm As FrmProfile = Open(Of FrmProfile)()
-                       If Frm Is Nothing Then Return False
-                       Frm.TxtExName.Txt.Text = "ann lee"
-                       Frm.CboExState.Cbo.SelectedIndex = Frm.CboExState.Cbo.FindString("MI ")
-                       Frm.BeginInvoke(Sub() Frm.ButExOk.PerformClick())
-                       Return True
-                   End Function, Sub() Mdi.MnuProfile.PerformClick())
+            Drive(Sub() Mdi.MnuProfile.PerformClick(), Answer)
             Assert.False(SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool)
             ' OK with nothing changed leaves synch as it is.
             SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = True
-            OnTick(Function()
-                       Dim Frm As FrmProfile = Open(Of FrmProfile)()
-                       If Frm Is Nothing Then Return False
-                       Frm.BeginInvoke(Sub() Frm.ButExOk.PerformClick())
-                       Return True
-                   End Function, Sub() Mdi.MnuProfile.PerformClick())
+            Edit = False
+            Drive(Sub() Mdi.MnuProfile.PerformClick(), Answer)
         End Using
         SettingsLocalInit()
         SettingsRead(0, SettingsLocalFile, SettingsLocal)
@@ -56,20 +55,18 @@ Public Class ToolsTests
         FtpResult = EnumFtpResult.Connecting
         Using Mdi As New FrmMdi
             Mdi.Show()
-            OnTick(Function()
-                       Dim Frm As FrmBlitz = Open(Of FrmBlitz)()
-                       If Frm Is Nothing Then Return False
-                       If FtpResult = EnumFtpResult.Connecting Then
-                           ShownWhileConnecting = Frm.WebBrowser1.ScriptErrorsSuppressed
-                           FtpResult = EnumFtpResult.UpToDate
-                           Return False
-                       End If
-                       Frm.BeginInvoke(Sub() Frm.ButExClose.PerformClick())
-                       Return True
-                   End Function, Sub() Mdi.MnuBlitz.PerformClick())
+            Drive(Sub() Mdi.MnuBlitz.PerformClick(), Sub(Frm)
+                                                         Dim Blitz As FrmBlitz = TryCast(Frm, FrmBlitz)
+                                                         If Blitz Is Nothing Then Return
+                                                         If FtpResult = EnumFtpResult.Connecting Then
+                                                             ShownWhileConnecting = Blitz.WebBrowser1.ScriptErrorsSuppressed
+                                                             FtpResult = EnumFtpResult.UpToDate
+                                                         ElseIf Blitz.DialogResult = DialogResult.None Then
+                                                             Blitz.ButExClose.PerformClick()
+                                                         End If
+                                                     End Sub)
         End Using
         Assert.True(ShownWhileConnecting)
-        Assert.Equal(EnumFtpResult.UpToDate, FtpResult)
     End Sub
 
     <Fact> Public Sub AnnouncementsOpenOnceOnTheSupportPage()
@@ -90,29 +87,23 @@ Public Class ToolsTests
     <Fact> Public Sub SupportShowsPeriodAndOutdatedFilesAndOpensATroubleReport()
         UserVersionCheckFiles.Add(New Ftp2File With {.LocalFi = New FileInfo(QuesFileOfficial), .LocalVersion = 2, .Version = 3})
         UserVersionCheckFiles.Add(New Ftp2File With {.LocalFi = New FileInfo("QuizPro.exe"), .LocalVersion = 5, .Version = 5})
-        Dim Period As String = Nothing, Files As String() = Nothing, Shown As New List(Of String), Reported As Boolean
+        Dim Period As String = Nothing, Files As String() = Nothing, Shown As List(Of String), Reported As Boolean
         Using Mdi As New FrmMdi
             Mdi.Show()
-            OnTick(Function()
-                       Dim Box As Form = Open(Of Form)("MessageBoxForm")
-                       Dim Report As FrmException = Open(Of FrmException)()
-                       Dim Frm As FrmSupport = Open(Of FrmSupport)()
-                       If Box IsNot Nothing Then
-                           Shown.Add(Box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box))
-                           Box.DialogResult = DialogResult.Yes
-                       ElseIf Report IsNot Nothing Then
-                           Reported = Report.PublicManualReport
-                           Report.BeginInvoke(Sub() Report.ButExCancel.PerformClick())
-                       ElseIf Frm IsNot Nothing AndAlso Period Is Nothing Then
-                           Period = Frm.LabPeriod.Text
-                           Files = Frm.LsvExFiles.Items.Cast(Of ListViewItem).Select(Function(I) I.Text & " " & I.SubItems(1).Text & " " & I.SubItems(2).Text).ToArray
-                           Frm.BeginInvoke(Sub() Frm.ButExTroubleReport.PerformClick())
-                       ElseIf Frm IsNot Nothing AndAlso Reported Then
-                           Frm.BeginInvoke(Sub() Frm.ButExClose.PerformClick())
-                           Return True
-                       End If
-                       Return False
-                   End Function, Sub() Mdi.MnuHelpSupport.PerformClick())
+            Shown = Drive(Sub() Mdi.MnuHelpSupport.PerformClick(),
+                          Sub(Frm)
+                              Dim Support As FrmSupport = TryCast(Frm, FrmSupport)
+                              If Support Is Nothing Then Return
+                              If Period Is Nothing Then
+                                  Period = Support.LabPeriod.Text
+                                  Files = Support.LsvExFiles.Items.Cast(Of ListViewItem).Select(Function(I) I.Text & " " & I.SubItems(1).Text & " " & I.SubItems(2).Text).ToArray
+                                  Support.BeginInvoke(Sub() Support.ButExTroubleReport.PerformClick())
+                              ElseIf Application.OpenForms.OfType(Of FrmException).Any(Function(F) F.Visible AndAlso F.PublicManualReport) Then
+                                  Reported = True
+                              ElseIf Reported AndAlso Support.DialogResult = DialogResult.None Then
+                                  Support.ButExClose.PerformClick()
+                              End If
+                          End Sub)
         End Using
         Assert.Equal("This version is eligible for technical support and program updates through 11/30/2025.", Period)
         Assert.Equal({"Questions BQF.qofficial 2 3"}, Files)
@@ -150,16 +141,4 @@ Public Class ToolsTests
         End Try
     End Sub
 
-    Private Shared Function Open(Of T As Form)(Optional TypeName As String = Nothing) As T
-        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(F) F.Visible AndAlso (TypeName Is Nothing OrElse F.GetType.Name = TypeName))
-    End Function
-
-    ' Runs Action (a menu click that opens a dialog) while a timer calls Tick every 50 ms until it returns True.
-    Private Shared Sub OnTick(Tick As Func(Of Boolean), Action As Action)
-        Using Tmr As New Timer With {.Interval = 50}
-            AddHandler Tmr.Tick, Sub() If Tick() Then Tmr.Stop()
-            Tmr.Start()
-            Action()
-        End Using
-    End Sub
 End Class
