@@ -373,7 +373,7 @@ End Sub
                Dim wordx As Integer = RandomGet(0, TextData.Wordxs.GetUpperBound(0))
                If Array.IndexOf(HotWords, TextData.Wordxs(wordx).Word) = -1 Then 'Not HotWord
                   If Not Result.Contains(TextData.Wordxs(wordx).Word) Then
-                     If HotLetter = "" Or TextData.Wordxs(wordx).Word.Substring(0, 1) = HotLetter Or loops = 500 Then
+                     If HotLetter = "" Or TextData.Wordxs(wordx).Word.Substring(0, 1) = HotLetter Or loops >= 500 Then
                         Result.Add(TextData.Wordxs(wordx).Word)
                         Exit Do
                      End If

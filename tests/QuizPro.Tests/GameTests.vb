@@ -89,12 +89,13 @@ Public Class GameTests
             For I As Integer = 1 To Words + 1
                 Quad(Game, If(I = 11, "0", "1")).PerformClick()
             Next
-            Assert.Equal(Words * 107 + 10 - 50, CInt(Game.LabScore.Text))
+            Dim Tenths As Integer = 10 * (1 + (Words - 10) \ 10) ' every tenth right in a row; the wrong 11th starts the count again
+            Assert.Equal(Words * 107 + Tenths - 50, CInt(Game.LabScore.Text))
             Dim Word As String = Quad(Game, "1").Text
             Game.ButHint.PerformClick()
             Assert.NotEqual(Word, Quad(Game, "1").Text)
             Game.ButPass.PerformClick()
-            Assert.Equal(Words * 107 - 40 - 25 - 10 * (Words - 1), CInt(Game.LabScore.Text))
+            Assert.Equal(Words * 107 + Tenths - 50 - 25 - 10 * (Words - 1), CInt(Game.LabScore.Text))
         End Using
     End Sub
 
