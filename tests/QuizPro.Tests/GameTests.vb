@@ -78,8 +78,8 @@ Public Class GameTests
     End Sub
 
     ''' <summary>
-    ''' Practice on the range's one memory verse: +100 a right word, +10 the tenth right in a row,
-    ''' -50 a wrong one and, at the end, +7 a right word for one wrong; on its repeat -25 a hint
+    ''' Practice on the range's memory verses: +100 a right word, +10 the tenth right in a row,
+    ''' -50 a wrong one and, at the end, +7 a right word for one wrong; on the next verse -25 a hint
     ''' (the four choices move on to the next word) and -10 a word left on a pass.
     ''' </summary>
     <Fact>
@@ -92,10 +92,11 @@ Public Class GameTests
             Dim Tenths As Integer = 10 * (1 + (Words - 10) \ 10) ' every tenth right in a row; the wrong 11th starts the count again
             Assert.Equal(Words * 107 + Tenths - 50, CInt(Game.LabScore.Text))
             Dim Word As String = Quad(Game, "1").Text
+            Dim NextWords As Integer = Game.LstWordBank.Items.Count ' the next memory verse of the range
             Game.ButHint.PerformClick()
             Assert.NotEqual(Word, Quad(Game, "1").Text)
             Game.ButPass.PerformClick()
-            Assert.Equal(Words * 107 + Tenths - 50 - 25 - 10 * (Words - 1), CInt(Game.LabScore.Text))
+            Assert.Equal(Words * 107 + Tenths - 50 - 25 - 10 * (NextWords - 1), CInt(Game.LabScore.Text))
         End Using
     End Sub
 
