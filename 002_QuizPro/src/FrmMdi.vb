@@ -115,11 +115,11 @@ Friend Class FrmMdi
                         .PostSource = EnumQuizProPostSource.DeskWin}
                 Case EnumQuizProTool.Test
                     ' One choice of four per item: the question's answer, or a passage's first
-                    ' word.
+                    ' hidden word (Completion shows the first three).
                     ReDim .PublicMultipleChoices(.PublicSelectedMax - 1)
                     For I As Integer = 0 To .PublicSelectedMax - 1
                         If Passages Then
-                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(1).Word, 0)
+                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(If(.PublicStyle = EnumQuizProStyle.Completion, 4, 1)).Word, 0)
                         Else
                             ' Rapid Fire questions hold their answers in the question, on lines starting with "--".
                             Dim Answer As String = If(.PublicQds(I).Answer, .PublicQds(I).Question.Split(vbLf).First(Function(L) L.StartsWith("--")).Substring(2))
