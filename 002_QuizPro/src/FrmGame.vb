@@ -59,7 +59,7 @@ Friend Class FrmGame
     Private VerseStartX() As Long
     Private VerseStartY() As Long
     Private UsedQuiz() As Boolean
-    Private GameParse() As ModCommon.StructParse
+    Friend GameParse() As ModCommon.StructParse
     Private GameParseMax As Integer
     Private GameQd As ModQues.StructQuesQd
     Private ButQuads(3) As Button
@@ -968,7 +968,7 @@ Friend Class FrmGame
         End Select
     End Sub
 
-    Private Sub QuizproInitText(ByVal Pbh As PictureBoxHilite, ByVal Studying As Boolean, ByVal Style As EnumQuizProStyle, ByVal Passage As ModSt.StructPassage)
+    Friend Sub QuizproInitText(ByVal Pbh As PictureBoxHilite, ByVal Studying As Boolean, ByVal Style As EnumQuizProStyle, ByVal Passage As ModSt.StructPassage)
         Dim PasseOutput As Drawing.Bitmap
         Dim PasseGraphic As Graphics
         Dim RefWordCount As Integer

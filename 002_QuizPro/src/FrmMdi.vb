@@ -114,12 +114,13 @@ Friend Class FrmMdi
                         .Orgcode = ModInfo.Orgcodex.ToString,
                         .PostSource = EnumQuizProPostSource.DeskWin}
                 Case EnumQuizProTool.Test
-                    ' One choice of four per item: the question's answer, or a passage's first
-                    ' hidden word (Completion shows the first three).
+                    ' One choice of four per item: the question's answer, or the first word the
+                    ' game asks of the passage in this style, laid out as the game lays it out.
                     ReDim .PublicMultipleChoices(.PublicSelectedMax - 1)
                     For I As Integer = 0 To .PublicSelectedMax - 1
                         If Passages Then
-                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, ParseGeneric(.PublicPassages(I).Text, 0, True, "")(If(.PublicStyle = EnumQuizProStyle.Completion, 4, 1)).Word, 0)
+                            .QuizproInitText(.PictureBoxHiliteGame, False, .PublicStyle, .PublicPassages(I))
+                            .PublicMultipleChoices(I) = QuadWordsProcessGet(Tool, .GameParse(1).Word, .GameParse(1).WordxKey)
                         Else
                             ' Rapid Fire questions hold their answers in the question, on lines starting with "--".
                             Dim Answer As String = If(.PublicQds(I).Answer, .PublicQds(I).Question.Split(vbLf).First(Function(L) L.StartsWith("--")).Substring(2))

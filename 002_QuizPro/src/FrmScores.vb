@@ -47,6 +47,7 @@ Friend Class FrmScores
 
         ScoresGet()
         ScoresList()
+        UpdateEnabled()
         ' Loaded is set only after the first load, so setting ChkSynch.Checked above does not
         ' prompt or reload, and combo events during the first fill are ignored.
         Loaded = True

@@ -127,6 +127,7 @@ Partial Class FrmStart
         Me.FlwOptions.Name = "FlwOptions"
         Me.FlwOptions.Size = New System.Drawing.Size(267, 85)
         Me.FlwOptions.TabIndex = 3
+        Me.FlwOptions.WrapContents = False
         '
         'ChkPredictedScore
         '

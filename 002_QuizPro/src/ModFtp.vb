@@ -68,7 +68,7 @@ Module ModFtp
         Dim Success As Boolean = True
         For Each Site As EnumFtpConnectTo In Files.Select(Function(F) F.ConnectTo).Distinct
             Dim Ftp As Chilkat.Ftp2 = Ftp2Connect(CType(Site, EnumConnectToSite), False, ShowMessages, False)
-            If Ftp Is Nothing Then Return False
+            If Ftp Is Nothing Then FtpResult = EnumFtpResult.InternetError : Return False
             Success = Success And FtpEachFile(Ftp, Files.Where(Function(F) F.ConnectTo = Site).ToList, Upload, ShowMessages)
             Ftp2Disconnect(Ftp)
         Next

@@ -70,11 +70,24 @@ Public Class GameTests
     Public Sub TestCountsCorrectAndIncorrectItems()
         For Each Play In Plays
             Using Game As FrmGame = Open(Mdi.MnuTest, Play.Target, Play.Style)
-                Quad(Game, CStr(Array.IndexOf(Game.PublicMultipleChoices(0).Correct, -1))).PerformClick()
+                Dim Right As Integer = Array.IndexOf(Game.PublicMultipleChoices(0).Correct, -1)
+                ' A passage's right choice is the first word the game hides of it in that style.
+                If Game.PublicPassages IsNot Nothing Then Assert.Equal(Game.GameParse(1).Word.ToUpper, Game.PublicMultipleChoices(0).Answers(Right))
+                Quad(Game, CStr(Right)).PerformClick()
                 Dim Shown As List(Of String) = Drive(AddressOf Game.ButTestComplete.PerformClick)
                 Assert.Equal("Correct: 1" & vbCrLf & "Incorrect: " & (Game.LsvExIndex.Items.Count - 1), Shown.Last)
             End Using
         Next
+    End Sub
+
+    ''' <summary>Practice offers four options; each lies inside the Options box.</summary>
+    <Fact>
+    Public Sub StartShowsEveryOption()
+        Dim Shown As String() = Nothing
+        Using Open(Mdi.MnuPractice, EnumQuizProTarget.Verses, EnumQuizProStyle.Completion,
+                   Sub(Start) Shown = Start.FlwOptions.Controls.OfType(Of CheckBox).Where(Function(C) C.Visible AndAlso Start.GbxOptions.ClientRectangle.Contains(Start.GbxOptions.RectangleToClient(C.RectangleToScreen(C.ClientRectangle)))).Select(Function(C) C.Text).ToArray)
+        End Using
+        Assert.Equal({"Show predicted score", "Show 1 minute warning", "Repeat mode", "Suppress popups"}, Shown)
     End Sub
 
     ''' <summary>

@@ -121,6 +121,7 @@ Public Class ScoresTests
             Assert.Equal({"Verses / Completion 1 1200 " & Anna, "Verses / Completion 2 900 " & Anna,
                           "Verses / Quote 1 01:35 " & Anna, "Verses / Quote 2 02:05 " & Anna}, Rows(Scores))
             Assert.Equal({Anna, "BEN COX (TX)"}, Scores.CboExWhos.Cbo.Items.Cast(Of Object).Select(Function(I) I.ToString).ToArray)
+            Assert.False(Scores.ButDelete.Enabled)
             Scores.LsvExScores.Items(1).Selected = True
             Assert.True(Scores.ButDelete.Enabled)
             Assert.Equal({"Delete the selected file?"}, Drive(AddressOf Scores.ButDelete.PerformClick))
@@ -145,6 +146,8 @@ Public Class ScoresTests
                 Drive(AddressOf Mdi.MnuInternetScores.PerformClick)
                 Assert.True(Mdi.MdiChildren.OfType(Of FrmScores).Single.ChkSynch.Checked)
             End Using
+            ' No longer Connecting, which Support and Blitz wait on.
+            Assert.Equal(EnumFtpResult.InternetError, FtpResult)
             Assert.Equal({Cara}, OnServer())
             ' Behind it: the other player's score that QuizProScoresGetRemoteFiles reads from the list,
             ' then the upload of the local score and the delete of a replaced one, as ScoresGetRemote makes them.
