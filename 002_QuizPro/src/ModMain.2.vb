@@ -61,12 +61,6 @@ Partial Module ModMain
       If Index >= 0 Then UserIsWho(Entries(Index).Substring(Account.Length + 1))
    End Sub
 
-   ''' <summary>
-   ''' Stands in for the ad service, which is not part of this program: it shows nothing.
-   ''' </summary>
-   Public Sub AdShow()
-   End Sub
-
 #End Region
 
 End Module

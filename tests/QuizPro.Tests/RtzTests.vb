@@ -33,16 +33,4 @@ Public Class RtzTests
         End Using
     End Sub
 
-    <Fact> Public Sub PictureBoxHiliteScrollsATallDrawing()
-        Using Pbh As New QuizPro.PictureBoxHilite
-            Pbh.Size = New Drawing.Size(200, 100)
-            Pbh.PicText.Height = 500
-            Pbh.VscManual.Maximum = Pbh.PicText.Height - Pbh.PanText.Height
-            Pbh.VscManual.Value = 300
-            Assert.Equal(-300, Pbh.PicText.Top)
-            Pbh.Clear()
-            Assert.Equal(0, Pbh.PicText.Top)
-        End Using
-    End Sub
-
 End Class

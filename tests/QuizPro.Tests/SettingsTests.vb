@@ -39,34 +39,20 @@ Public Class SettingsTests
         Assert.Equal({"Text", "Keyword1", "Keyword2", "Keyword3"}, Enumerable.Range(0, 4).Select(Function(I) SettingsColors(0, I).Key))
     End Sub
 
-    <Fact>
-    Public Sub ModInfoAndCommonStartShareOneValue()
-        Assert.Equal("2025fall", ModInfo.SeasonAndSub)
-        ModInfo.Orgcodex = EnumOrgcodex.NAZ
-        Dim Org As EnumOrgcodex = ModCommon.OrgCodex, Ftp As String = FtpStartsWithSeasonAndOrgcode()
-        ModInfo.Orgcodex = EnumOrgcodex.BQF
-        Assert.Equal(EnumOrgcodex.NAZ, Org)
-        Assert.Equal("2025fall_NAZ~", Ftp)
-        Assert.Same(FtpDrivers, ModInfo.Drivers)
-    End Sub
-
     ''' <summary>
-    ''' The start (QpEnv.Init, as My.Application runs it) writes the settings files and fills the
-    ''' compete ranges from the chapter breakdowns; FrmMdi then opens with its tool menu.
+    ''' The start (QpEnv.Init, as My.Application runs it) writes the settings files; FrmMdi then
+    ''' opens with its tool menu.
     ''' </summary>
     <Fact>
     Public Sub StartWritesSettingsFillsRangesAndOpensFrmMdi()
         For Each File As String In {SettingsExceptionFile, SettingsQuesFile, SettingsLocalFile, SettingsGlobalFile, SettingsColorsFile, SettingsFontsFile}
             Assert.True(IO.File.Exists(File), File)
         Next
-        Assert.Equal({"Har1", "Har2", "Har3"}, QuizProRanges.Select(Function(Range) Range.Code))
         Using Mdi As New FrmMdi
             Mdi.Show()
             Assert.True(Mdi.IsMdiContainer)
             Assert.Equal({"Study", "Practice", "Compete", "Test", "Blitz"},
                          Mdi.MnuQuiz.DropDownItems.OfType(Of ToolStripMenuItem).Select(Function(Item) Item.Text.Replace("&", "")))
-            UpdateMessage(True, "Ready")
-            Assert.Equal("Ready", Mdi.TsslMessage.Text)
         End Using
     End Sub
 

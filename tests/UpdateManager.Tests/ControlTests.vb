@@ -42,27 +42,4 @@ Public Class ControlTests
         End Using
     End Sub
 
-    ''' <summary>Needs a printer (tests/servers/cups.sh): Mono previews only with one installed.</summary>
-    <Fact> Public Sub PrintRendersEveryRowUnderAHeaderOnEachPage()
-        Using Lsv As ListViewEx = NewList(ListViewEx.EnumCheckboxStyle.None, 100), Pdoc As New Drawing.Printing.PrintDocument
-            Dim Preview As New Drawing.Printing.PreviewPrintController
-            Pdoc.PrintController = Preview
-            Lsv.Print(Pdoc, Drawing.Printing.PrintAction.PrintToPrinter, False, False)
-            ' Text lines are counted as runs of pixel rows with ink: 100 rows plus one header a page.
-            Dim Lines = Preview.GetPreviewPageInfo().Select(Function(Page) TextLines(Page.Image)).ToList
-            Assert.Equal(2, Lines.Count)
-            Assert.Equal(102, Lines.Sum)
-        End Using
-    End Sub
-
-    Private Shared Function TextLines(Page As Drawing.Bitmap) As Integer
-        Dim Count As Integer, Before As Boolean
-        For Y As Integer = 0 To Page.Height - 1
-            Dim Ink As Boolean = Enumerable.Range(0, Page.Width \ 2).Any(Function(X) Page.GetPixel(X * 2, Y).GetBrightness < 0.9)
-            If Ink And Not Before Then Count += 1
-            Before = Ink
-        Next
-        Return Count
-    End Function
-
 End Class

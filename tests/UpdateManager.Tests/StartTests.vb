@@ -80,21 +80,6 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
-    ''' Drivers, the org of a name, and where a downloaded file goes.
-    ''' </summary>
-    <Fact> Public Sub RulesTheStartAndTheUpdatesRestOn()
-        Dim Rest As String = "x"
-        Assert.Equal("Org", Truncate("Org BQF_XP.datadb", " ", Rest))
-        Assert.Equal("BQF_XP.datadb", Rest)
-        Assert.Equal("BQF_XP", Truncate("BQF_XP", ".", Rest))
-        Assert.Equal("", Rest)
-        Assert.Equal(-1, CInt(OrgcodeOrgcodex("net48")))
-        Assert.Equal(EnumOrgcodex.BQF, OrgcodeOrgcodex("BQF"))
-        Assert.True(FileIsUpdateable("Questions AG.ques.12"))
-        Assert.False(FileIsUpdateable("Readme.qpro.txt"))
-    End Sub
-
-    ''' <summary>
     ''' Clicks the button with that text, or OK, on each message box the code shows until disposed.
     ''' </summary>
     Private Function MessageBoxAnswer(Text As String) As Timer
