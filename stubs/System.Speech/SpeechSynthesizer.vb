@@ -37,11 +37,14 @@ Namespace Global.System.Speech.Synthesis
             VoiceFile = GetInstalledVoices.First(Function(V) V.VoiceInfo.Name = Name).VoiceInfo.File
         End Sub
 
-        ''' <summary>Queues Text; prompts are spoken one after another.</summary>
+        ''' <summary>
+        ''' Queues Text; prompts are spoken one after another, each on a thread of its own (LongRunning),
+        ''' so that it starts at once, as the framework's does, and not when the thread pool has a thread free.
+        ''' </summary>
         Public Sub SpeakAsync(Text As String)
             SyncLock Gate
                 Dim Generation As Integer = CancelCount
-                Prompts = Prompts.ContinueWith(Sub(T) Speak(Text, Generation))
+                Prompts = Prompts.ContinueWith(Sub(T) Speak(Text, Generation), TaskContinuationOptions.LongRunning)
             End SyncLock
         End Sub
 
