@@ -63,12 +63,13 @@ case "${1:-}" in
     for t in "${TESTS[@]}"; do
       name=$(basename "$t" .vbproj)
       # Mono's libgdiplus can crash the whole runner when a finalizer frees a font while fontconfig
-      # is busy (double free in GdipDeleteFont); a run that ends without a summary is run again.
+      # is busy (double free in GdipDeleteFont); a run that ends without a summary, or hangs past
+      # the time limit, is run again.
       for attempt in 1 2 3; do
-        out=$(on_display timeout 1200 mono "$XC" "$(dirname "$t")/bin/Release/net48/$name.dll" -noshadow 2>&1); trc=$?
+        out=$(on_display timeout -k 10 300 mono "$XC" "$(dirname "$t")/bin/Release/net48/$name.dll" -noshadow 2>&1); trc=$?
         echo "$out"
         read -r tt e f s < <(echo "$out" | sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' | tail -1)
-        [ -z "${tt:-}" ] && [ $trc -ne 124 ] && [ $attempt -lt 3 ] && { echo "(runner ended without a summary: run $((attempt + 1)))"; continue; }
+        [ -z "${tt:-}" ] && [ $attempt -lt 3 ] && { echo "(runner ended without a summary: run $((attempt + 1)))"; continue; }
         break
       done
       [ $trc -eq 0 ] || rc=1
