@@ -12,7 +12,7 @@ Partial Module ModCommon
     ''' </summary>
     Public Function FilesCompare(FileFullPath1 As String, FileFullPath2 As String) As Boolean
         Dim Md5 As New MD5CryptoServiceProvider
-        Dim Encoder As New ASCIIEncoding
+        Dim Encoder As Encoding = Encoding.GetEncoding("iso-8859-1")
         If Not File.Exists(FileFullPath1) Then Throw New Exception(FileFullPath1 & " doesn't exist")
         If Not File.Exists(FileFullPath2) Then Throw New Exception(FileFullPath2 & " doesn't exist")
         Dim Bytes1() As Byte, Bytes2() As Byte
@@ -21,14 +21,14 @@ Partial Module ModCommon
         Dim Fs As FileStream
         Dim mRet As Boolean
         Try
-            Fs = New FileStream(FileFullPath1, FileMode.Open)
-            Reader = New StreamReader(Fs)
+            Fs = New FileStream(FileFullPath1, FileMode.Open, FileAccess.Read)
+            Reader = New StreamReader(Fs, Encoder, False)
             Bytes1 = Encoder.GetBytes(Reader.ReadToEnd())
             Hash1 = Encoder.GetString(Md5.ComputeHash(Bytes1))
             Reader.Close()
             Fs.Close()
-            Fs = New FileStream(FileFullPath2, FileMode.Open)
-            Reader = New StreamReader(Fs)
+            Fs = New FileStream(FileFullPath2, FileMode.Open, FileAccess.Read)
+            Reader = New StreamReader(Fs, Encoder, False)
             Bytes2 = Encoder.GetBytes(Reader.ReadToEnd())
             Hash2 = Encoder.GetString(Md5.ComputeHash(Bytes2))
             mRet = Hash1 = Hash2

@@ -42,4 +42,14 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact> Public Sub FilesCompareTellsApartFilesThatDifferInNonAsciiBytes()
+        TestEnv.Init()
+        Dim A As String = PathAppDataTemp & "/a.bin", B As String = PathAppDataTemp & "/b.bin"
+        File.WriteAllBytes(A, {&H41, &HE9})
+        File.WriteAllBytes(B, {&H41, &HE8})
+        Assert.False(ModCommon.FilesCompare(A, B))
+        File.WriteAllBytes(B, {&H41, &HE9})
+        Assert.True(ModCommon.FilesCompare(A, B))
+    End Sub
+
 End Class
