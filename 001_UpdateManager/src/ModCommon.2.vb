@@ -884,11 +884,13 @@ Partial Module ModCommon
         'Shows items in popup windows (Selected and > indicator)
         'Uses drawstring
 
-        Dim bBrush As New SolidBrush(Backcolor)
+        Dim bBrush As SolidBrush
         Dim fBrush As SolidBrush
         If (e.State And DrawItemState.Selected) Then
-            fBrush = New SolidBrush(Forecolor)
+            bBrush = New SolidBrush(Forecolor)
+            fBrush = New SolidBrush(Backcolor)
         Else
+            bBrush = New SolidBrush(Backcolor)
             fBrush = New SolidBrush(Forecolor)
         End If
         ' The background is filled first so the text lands on a clean cell. The border, text and
@@ -899,8 +901,10 @@ Partial Module ModCommon
         e.Graphics.DrawRectangle(Pens.Blue, e.Bounds)
 
         Dim rec As New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
-        e.Graphics.DrawString(Cbo.Items(e.Index).ToString, FontTemp, fBrush, rec)
+        If e.Index >= 0 Then e.Graphics.DrawString(Cbo.Items(e.Index).ToString, FontTemp, fBrush, rec)
         e.DrawFocusRectangle()
+        bBrush.Dispose()
+        fBrush.Dispose()
 
     End Sub
 

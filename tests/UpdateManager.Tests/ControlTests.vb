@@ -42,6 +42,13 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact> Public Sub ComboDrawsItsEmptyBoxWithNoItem()
+        Using Cbo As New ComboBox, Bmp As New Drawing.Bitmap(100, 20), G As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
+            ModCommon.CboDrawitem(Cbo, Cbo.Font, Drawing.Color.White, Drawing.Color.Black, New DrawItemEventArgs(G, Cbo.Font, New Drawing.Rectangle(0, 0, 100, 20), -1, DrawItemState.None))
+            Assert.Equal(Drawing.Color.White.ToArgb, Bmp.GetPixel(50, 10).ToArgb)
+        End Using
+    End Sub
+
     <Fact> Public Sub FilesCompareTellsApartFilesThatDifferInNonAsciiBytes()
         TestEnv.Init()
         Dim A As String = PathAppDataTemp & "/a.bin", B As String = PathAppDataTemp & "/b.bin"
