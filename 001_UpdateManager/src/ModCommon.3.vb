@@ -192,7 +192,7 @@ Partial Module ModCommon
                     If Grd.Rows(RowIndex).Cells(i).Visible And Not Grd.Rows(RowIndex).Cells(i).ReadOnly Then
                         'Ignoring current cell in this rowcolumn?
                         If Not IgnoreCurrent Or (i <> Grd.SelectedCells(0).ColumnIndex Or RowIndex <> Grd.SelectedCells(0).RowIndex) Then
-                            Grd.Rows(RowIndex).Cells(i).Selected = True
+                            Grd.CurrentCell = Grd.Rows(RowIndex).Cells(i)
                             Grd.Focus()
                             Exit Sub
                         End If

@@ -49,6 +49,18 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact> Public Sub GridNextValidMovesTheOneSelectedCell()
+        Using Frm As New Form, Grd As New DataGridView With {.AllowUserToAddRows = False, .ColumnCount = 2, .RowCount = 2}
+            Frm.Controls.Add(Grd) : Frm.Show()
+            Grd.CurrentCell = Grd.Rows(0).Cells(0)
+            For Each Want In {Grd.Rows(0).Cells(1), Grd.Rows(1).Cells(0)}
+                ModCommon.GrdSelectNextValid(Grd, True)
+                Assert.Equal({Want}, Grd.SelectedCells.Cast(Of DataGridViewCell))
+                Assert.Same(Want, Grd.CurrentCell)
+            Next
+        End Using
+    End Sub
+
     <Fact> Public Sub FilesCompareTellsApartFilesThatDifferInNonAsciiBytes()
         TestEnv.Init()
         Dim A As String = PathAppDataTemp & "/a.bin", B As String = PathAppDataTemp & "/b.bin"
