@@ -270,7 +270,7 @@ Partial Module ModCommon
         If Not Args Is Nothing Then
 
             For I As Integer = 0 To Args.Length - 1
-                If X = -1 Or Args(i) < X Then
+                If N = -1 Or Args(i) < X Then
                     X = Args(i)
                     N = i
                 End If

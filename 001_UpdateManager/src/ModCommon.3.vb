@@ -381,8 +381,8 @@ Partial Module ModCommon
         For Each Ext As EnumExt In Exts
             Lsv.Groups.Add(New ListViewGroup(ExtDescrip(Ext), HorizontalAlignment.Left))
             ' The tag is the enum name with a dot, e.g. EnumExt.txt gives ".txt", which
-            ' LsvGroupTagFind looks for in file names.
-            Lsv.Groups(Lsv.Groups.Count - 1).Tag = "." & Ext.ToString
+            ' LsvGroupTagFind looks for in file names; None gets an empty tag, the catch-all.
+            Lsv.Groups(Lsv.Groups.Count - 1).Tag = If(Ext = EnumExt.None, "", "." & Ext.ToString)
         Next
     End Sub
     Public Sub LsvGroupTagFind(ByRef Item As ListViewItem, Arg As String) 'Arg = Filename 

@@ -17,10 +17,10 @@ Partial Module ModCommon
             Try
                 fields = parser.ReadFields()
                 If Not HasHeadings Or RowIdx > 0 Then rows.Add(fields) ' skip Headings
-                RowIdx += 1
             Catch ex As Exception
 
             End Try
+            RowIdx += 1
         End While
         parser.Close()
         Return rows

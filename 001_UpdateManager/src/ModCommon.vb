@@ -590,12 +590,12 @@ Partial Module ModCommon
     End Function
 
     ''' <summary>
-    ''' This adds Length - Arg.Length + 1 spaces, so "ab" padded to 5 comes back as 6 characters. An
-    ''' Arg already longer than Length is returned unchanged.
+    ''' This adds Length - Arg.Length spaces, so "ab" padded to 5 comes back as 5 characters. An
+    ''' Arg already as long as Length or longer is returned unchanged.
     ''' </summary>
     Public Function StringPad(ByVal Arg As String, ByVal Length As Integer) As String
         Dim Result As String = Arg
-        For I As Integer = Arg.Length To Length
+        For I As Integer = Arg.Length To Length - 1
             Result &= " "
         Next I
         Return Result
