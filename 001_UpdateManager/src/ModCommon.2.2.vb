@@ -137,14 +137,14 @@ Partial Module ModCommon
                     If MessageBox.Show(chk.Name & vbCrLf & vbCrLf & "WARNING: This file already exists and will be overwritten" &
                          " if you continue. Do you want to overwrite this file?",
                          ProgTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
-                        ' Deletion is retried without limit while pumping messages, so OK is
-                        ' returned only after the old file is gone.
+                        ' A failed delete is retried while the user asks for it, else Cancel is
+                        ' returned, so OK is returned only after the old file is gone.
                         Do
                             Try
                                 chk.Delete()
                             Catch ex As Exception
-                                Application.DoEvents()
-                                Continue Do
+                                If MessageBox.Show(ex.Message, ProgTitle, MessageBoxButtons.RetryCancel, MessageBoxIcon.Exclamation) = DialogResult.Retry Then Continue Do
+                                Ans = DialogResult.Cancel
                             End Try
                             Exit Do
                         Loop
