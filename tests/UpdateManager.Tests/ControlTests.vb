@@ -61,14 +61,17 @@ Public Class ControlTests
         End Using
     End Sub
 
-    <Fact> Public Sub FilesCompareTellsApartFilesThatDifferInNonAsciiBytes()
+    <Fact> Public Sub FilesCompareTellsNonAsciiBytesApartAndReadsFilesOpenElsewhere()
         TestEnv.Init()
         Dim A As String = PathAppDataTemp & "/a.bin", B As String = PathAppDataTemp & "/b.bin"
         File.WriteAllBytes(A, {&H41, &HE9})
         File.WriteAllBytes(B, {&H41, &HE8})
         Assert.False(ModCommon.FilesCompare(A, B))
         File.WriteAllBytes(B, {&H41, &HE9})
-        Assert.True(ModCommon.FilesCompare(A, B))
+        ' A file open elsewhere for reading can still be compared.
+        Using Reader As New FileStream(A, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.True(ModCommon.FilesCompare(A, B))
+        End Using
     End Sub
 
 End Class
