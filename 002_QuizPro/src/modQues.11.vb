@@ -65,8 +65,6 @@ Partial Module ModQues
                     FormatSettings.Tabs(3) = FormatSettings.Tabs(2)
                     FormatSettings.Tabs(2) = FormatSettings.Tabs(1)
                     FormatSettings.Tabs(1) = 0
-                Else
-                    QuesFormat_NZ = QuesFormat_NZ & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
                 End If
 
                 QuesFormat_NZ = QuesFormat_NZ & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
@@ -147,7 +145,6 @@ Partial Module ModQues
                 QuesFormat_EFC = QuesFormat_EFC & "\tab " & RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) &
                     Qd.Question & vbLf
             Case ModRtz.EnumMarkupScheme.Rtz
-                If QuesNbr <> "" Then QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
                 QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
                 QuesFormat_EFC = QuesFormat_EFC & "├Li" & FormatSettings.Tabs(2).ToString & "┤" &
                     RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) &
