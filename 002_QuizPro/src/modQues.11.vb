@@ -310,8 +310,8 @@ Partial Module ModQues
         For I As Integer = 0 To Items - 1
 
             ' Slot 0 holds the question text of both columns on one row. Slot K+1 holds the K-th
-            ' ansverse of both columns, so each row has room for only two ansverses per question.
-            Dim LineParts(2) As String  'Left margin, 2 card columns
+            ' ansverse of both columns, so there is a slot for as many ansverses as the map has.
+            Dim LineParts(Map.Answers.Length) As String  'Question row, then one row per ansverse
             For J As Integer = 0 To 1
                 Dim Index As Integer = I + Items * J
                 If Index > Map.Questions.Length - 1 Then Exit For
@@ -347,7 +347,7 @@ Partial Module ModQues
                     Next
                 End If
             Next
-            For J As Integer = 0 To 2
+            For J As Integer = 0 To LineParts.Length - 1
                 ' Empty slots are skipped, so a question without ansverses adds no blank row.
                 If LineParts(J) <> "" Then Lines.Add(LineParts(J))
             Next

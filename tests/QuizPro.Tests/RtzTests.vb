@@ -33,4 +33,49 @@ Public Class RtzTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' As QuesPic lays out a numbered question in the layouts of other organisations (NAZ, and EFC
+    ''' for BBT): the header line carries the number once.
+    ''' </summary>
+    <Fact> Public Sub NumberedHeaderLineCarriesTheNumberOnce()
+        QpEnv.Init()
+        Dim Qd As New QuizPro.ModQues.StructQuesQd With {.Question = "Who went to the orchard?", .Answer = ""}
+        Dim FormatSettings As New QuizPro.ModQues.StructQuesFormatSettings With {.Tabs = {0, 20, 40, 60, 80, 100}, .Width = 400}
+        Dim Org As QuizPro.ModCommon.EnumOrgcodex = QuizPro.ModCommon.OrgCodex
+        Try
+            For Each Layout As QuizPro.ModCommon.EnumOrgcodex In {QuizPro.ModCommon.EnumOrgcodex.NAZ, QuizPro.ModCommon.EnumOrgcodex.BBT}
+                QuizPro.ModCommon.OrgCodex = Layout
+                Dim Header As String = QuizPro.ModQues.QuesFormat(QuizPro.ModRtz.EnumMarkupScheme.Rtz, Nothing, Nothing, Qd, "7.", FormatSettings).Split(CChar(vbLf))(0)
+                Assert.Equal(1, Header.Split({"7."}, StringSplitOptions.None).Length - 1)
+                Assert.EndsWith("├ZTab20┤7.├Li40┤" & QuizPro.ModRtz.RtzColorx(QuizPro.ModSettings.EnumSettingsColors.Used0, False) & Qd.Question, Header)
+            Next
+        Finally
+            QuizPro.ModCommon.OrgCodex = Org
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A BBT chapter ID card in competition format (two card columns): each of its three answers
+    ''' gets a row.
+    ''' </summary>
+    <Fact> Public Sub ChapterIdCardKeepsEveryAnswer()
+        QpEnv.Init()
+        Dim Qd As New QuizPro.ModQues.StructQuesQd With {.Kind = QuizPro.ModQues.EnumQuesKindBBX.ID, .Category = QuizPro.ModQues.EnumQuesType.ChapterId,
+            .RefxLow = 1, .RefxHigh = 1, .Question = "Name the chapter:" & vbLf & "-- Seeds" & vbLf & "-- Rain" & vbLf & "-- Harvest", .Answer = ""}
+        Dim FormatSettings As New QuizPro.ModQues.StructQuesFormatSettings With {.CompetitionFormat = True, .Tabs = {0, 20, 40, 60, 80, 100}, .Width = 400}
+        Dim Org As QuizPro.ModCommon.EnumOrgcodex = QuizPro.ModCommon.OrgCodex
+        Try
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BBT
+            Dim Map As QuizPro.ModQues.StructQuesMap = QuizPro.ModQues.QuesMap(Qd)
+            Dim Lines() As String = QuizPro.ModQues.QuesAnsverses(Nothing, QuizPro.ModRtz.EnumMarkupScheme.Rtz, FormatSettings, Qd, Map, True, False, False, "", "").Split(CChar(vbLf))
+            Assert.Equal(4, Lines.Length)
+            Assert.EndsWith("Name the chapter:", Lines(0))
+            For Each Answer As String In {"Seeds", "Rain", "Harvest"}
+                Assert.Single(Lines, Function(Line) Line.Contains("├\b1┤" & Answer & "├\b0┤"))
+            Next
+        Finally
+            QuizPro.ModCommon.OrgCodex = Org
+        End Try
+    End Sub
+
 End Class
