@@ -181,8 +181,8 @@ Partial Module ModQues
                End If
 
             Case Is = ColNameQuesPartsSortX
-               ' A two-part header sorts first ("0"), then tossups ("1"), then the rest ("2").
-               If (Qd.Header.Contains(QuesTwoPartTagBbx)) Then
+               ' A two-part question sorts first ("0"), then tossups ("1"), then the rest ("2").
+               If (Qd.Question.Contains(QuesTwoPartTagBbx)) Then
                   DataText = "0"
                ElseIf Tubo = EnumQuesTubo.Tossup Then
                   DataText = "1"
@@ -250,8 +250,7 @@ Partial Module ModQues
                      If Qd.ModdCheck(EnumQuesModd.AG_Application) Then ImageKey = QuesImageModd(EnumQuesModd.AG_Application)
                   Case EnumQuesModd.AG_Complete.ToString
                      If Qd.ModdCheck(EnumQuesModd.AG_Complete) Then ImageKey = QuesImageModd(EnumQuesModd.AG_Complete)
-                     ' This check comes after AG_Complete, so when both flags are set the
-                     ' ChapterAnalysis icon is the one shown.
+                  Case EnumQuesModd.AG_ChapterAnalysis.ToString
                      If Qd.ModdCheck(EnumQuesModd.AG_ChapterAnalysis) Then ImageKey = QuesImageModd(EnumQuesModd.AG_ChapterAnalysis)
                   Case EnumQuesModd.FM_M.ToString
                      If Qd.XPartsQ > 1 Then ImageKey = QuesImageModd(EnumQuesModd.FM_M)
@@ -366,7 +365,7 @@ Partial Module ModQues
                Dim Ques As String
                ' Jeopardy segments list the header in place of the question text.
                If (Qi.Segs = EnumQuesSegs.Jeopardy) Then
-                  Ques = Qd.Header
+                  Ques = If(Qd.Header, "")
                Else
                   Ques = Qd.Question
                End If

@@ -93,4 +93,18 @@ Public Class QuesTests
         Array.Sort(Qds, New QuizPro.ModQues.IComparerSortQuesQd(QuizPro.ModCommon.EnumSortOrder.Length))
         Assert.Equal({2, 4, 3, 1}, Keys(Qds))
     End Sub
+
+    ''' <summary>
+    ''' As FrmQuesList fills a row, for a question with no header in a Jeopardy file (the list
+    ''' shows the header in place of the question): the row holds empty text, not a failure.
+    ''' </summary>
+    <Fact> Public Sub ListRowOfAQuestionWithoutHeader()
+        Dim Lsv As ListView = New QuizPro.ListViewEx
+        QuizPro.ModCommon.LsvColAdd(Lsv, QuizPro.ModQues.ColNameQuesPartsSortX, "", 40, HorizontalAlignment.Left, "", False)
+        QuizPro.ModCommon.LsvColAdd(Lsv, QuizPro.ModQues.ColNameQuesQues, "Question", 400, HorizontalAlignment.Left, "", False)
+        Dim Item As ListViewItem = QuizPro.ModCommon.LsvItemAdd(Lsv)
+        Dim Qi As New QuizPro.ModQues.StructQuesQi With {.Segs = QuizPro.ModQues.EnumQuesSegs.Jeopardy}
+        QuizPro.ModQues.QuesIndexData(Item, New QuizPro.ModQues.StructQuesQd With {.Question = "Who?"}, Qi, False)
+        Assert.Equal({"2", ""}, Item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text).ToArray)
+    End Sub
 End Class
