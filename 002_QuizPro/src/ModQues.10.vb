@@ -319,6 +319,8 @@ Partial Module ModQues
                     ' using a small scratch drawing surface.
                     Buffer &= ModRtz.RtzJustify(g2, HorizontalAlignment.Right, QuesNbr, 0, FormatSettings.Tabs(1), "")
                     g2.Dispose()
+                    bm.Dispose()
+                    writex.Dispose()
                 End If
 
                 Buffer &= "├Li" & TabsQues(2).ToString & "┤"
@@ -353,7 +355,7 @@ Partial Module ModQues
                     End If
                 End If
 
-                Buffer &= "├ZTab" & TabsQues(2).ToString & "┤" & BoldBegin & "ANS." & "├Li" & FormatSettings.Tabs(3).ToString & "┤" & Answerx & BoldEnd
+                Buffer &= "├ZTab" & TabsQues(2).ToString & "┤" & BoldBegin & "ANS." & "├Li" & TabsQues(3).ToString & "┤" & Answerx & BoldEnd
 
                 Buffer &= AnswersFormatted
 
@@ -691,6 +693,8 @@ Partial Module ModQues
                 Dim g As Graphics
                 g = ModCommon.GraphicsInit(PictureWidth, PictureWidth, Color.White, bm)
                 Buffer &= ModRtz.RtzJustify(g, HorizontalAlignment.Right, QuesNbr.ToString, FormatSettings.Tabs(1), PictureWidth, "")
+                g.Dispose()
+                bm.Dispose()
                 Buffer &= "├Li" & FormatSettings.Tabs(2).ToString & "┤" & ModRtz.RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) & Qdx.Question & vbLf
         End Select
 
