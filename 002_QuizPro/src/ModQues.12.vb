@@ -328,7 +328,7 @@ Partial Module ModQues
                     If qd.Setx = Setx Then
                         ' low = 0 means "not yet set", so the first matching question always sets
                         ' it.
-                        If qd.RefxHigh < low Or low = 0 Then low = qd.RefxHigh
+                        If qd.RefxLow < low Or low = 0 Then low = qd.RefxLow
                         If qd.RefxHigh > high Then high = qd.RefxHigh
                     End If
                 Next
@@ -467,6 +467,9 @@ Partial Module ModQues
                 rtb.SaveFile(outFile.FullName, streamType)
                 If ShowFile Then ProcessStart(outFile)
         End Select
+        gr.Dispose()
+        rtb.Dispose()
+        printFont.Dispose()
     End Sub
 
 #End Region
