@@ -200,7 +200,7 @@ Partial Module ModQues
         End If
 
         ' Tildes are removed from the header before it is printed.
-        Qd.Header = Qd.Header.Replace("~", "")
+        Qd.Header = If(Qd.Header, "").Replace("~", "")
 
         ' Trim removes the leading or trailing spaces left when the number or category is empty.
         Dim Parenthetical As String = QuesNbr & CategoryTitle & Forx & Qd.Header

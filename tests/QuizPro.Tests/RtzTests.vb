@@ -78,4 +78,20 @@ Public Class RtzTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A question without header (as QuesQdsFromSqs makes for Rapid Fire) in the PH layout.
+    ''' </summary>
+    <Fact> Public Sub QuestionWithoutHeaderInPhLayout()
+        QpEnv.Init()
+        Dim Qd As New QuizPro.ModQues.StructQuesQd With {.Question = "Who went to the orchard?"}
+        Dim FormatSettings As New QuizPro.ModQues.StructQuesFormatSettings With {.Tabs = {0, 20, 40, 60, 80, 100}, .Width = 400}
+        Dim Org As QuizPro.ModCommon.EnumOrgcodex = QuizPro.ModCommon.OrgCodex
+        Try
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.PH
+            Assert.Contains("┤Who went to the orchard?", QuizPro.ModQues.QuesFormat(QuizPro.ModRtz.EnumMarkupScheme.Rtz, Nothing, Nothing, Qd, "", FormatSettings))
+        Finally
+            QuizPro.ModCommon.OrgCodex = Org
+        End Try
+    End Sub
+
 End Class
