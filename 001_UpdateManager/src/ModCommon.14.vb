@@ -470,7 +470,7 @@ Partial Module ModCommon
         Try
             Smtp = New SmtpClient
             With Smtp
-                .Credentials = New System.Net.NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
+                .Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("SmtpUser"), System.Configuration.ConfigurationManager.AppSettings("SmtpPassword"))
                 .Port = 587
                 .Host = "sm04.internetmailserver.net"
                 .EnableSsl = True
