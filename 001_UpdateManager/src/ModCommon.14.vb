@@ -490,9 +490,13 @@ Partial Module ModCommon
                 If FromEmailAndReplyToEmail <> "" Then .ReplyToList.Add(FromEmailAndReplyToEmail)
                 Smtp.Send(Mail)
             End With
+            EmailSend = True
             If ShowMessage Then MessageBox.Show(Message & vbNewLine & vbNewLine & "Sent successfully.", ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             If ShowMessage Then MessageBox.Show(Message & vbNewLine & vbNewLine & "NOT sent successfully:" & vbNewLine & "From: " & FromEmailAndReplyToEmail & vbNewLine & "To: " & Join(AddressTos.ToArray, vbNewLine) & vbNewLine & ex.ToString, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Mail IsNot Nothing Then Mail.Dispose()
+            If Smtp IsNot Nothing Then Smtp.Dispose()
         End Try
         UpdateCursor(True, Cursors.Default)
     End Function

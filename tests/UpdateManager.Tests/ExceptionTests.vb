@@ -60,6 +60,12 @@ Public Class ExceptionTests
         Assert.Contains("Last SQL: SELECT * FROM Ques WHERE QuesKey=@QuesKey", Message)
     End Sub
 
+    <Fact> Public Sub EmailSendReturnsTrueForAMailSent()
+        Dim Token As String = Guid.NewGuid.ToString("N")
+        Assert.True(EmailSend("Pat Tester", "pat@example.com", EmailTroubleReport, "Report " & Token, "Body", False, False, False))
+        MailWith(Token)
+    End Sub
+
     ''' <summary>
     ''' While the report dialog is open: fills it, clicks Send Report, and closes the message box
     ''' EmailSend shows.
