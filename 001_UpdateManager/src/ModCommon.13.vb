@@ -145,7 +145,7 @@ Partial Module ModCommon
             For LineIdx As Integer = 0 To ary.Length - 1
                 idx += 1
                 cnt += ary(LineIdx).Length + 1
-                If cnt >= Selstart Then Exit For
+                If cnt > Selstart Then Exit For
             Next
             ' If Selstart lies past the end, the last line is returned.
             mRet = ary(idx)
@@ -238,7 +238,7 @@ Partial Module ModCommon
         Dim nLevel As List(Of StructXmlNode)
         Dim nEach As StructXmlNode
         Dim strMain As String()
-        strMain = My.Computer.FileSystem.ReadAllText(PathProgFiles & "\Tourn.xml").Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        strMain = My.Computer.FileSystem.ReadAllText(File).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         If strMain Is Nothing Then Return mRet
         nLevel = New List(Of StructXmlNode)
         ' The parser expects one element per line and one level of grouping. Empty lines were
@@ -246,9 +246,9 @@ Partial Module ModCommon
         For Each i As String In strMain
             i = i.Trim()
             Select Case True
-                ' Any closing-only line ends the current group and adds it to the result.
-                Case i.StartsWith("<?"), i = "<Root>"
-                    'expected head lines
+                ' Any other closing-only line ends the current group and adds it to the result.
+                Case i.StartsWith("<?"), i = "<Root>", i = "</Root>"
+                    'expected head lines and the root's close
                 Case i.StartsWith("</")
                     'Expect only </Node>
                     mRet.Add(nLevel)
@@ -319,7 +319,10 @@ Partial Module ModCommon
             ' match itself, so it is removed too.
             tStop = tStop.Replace("//", "/")
             idxStop = Arg.IndexOf(tStop, idxStart)
-            If idxStop = -1 Then Diagnostics.Debugger.Break()
+            If idxStop = -1 Then
+                ' A self-closing or unmatched element has no closing tag: only its own tag goes.
+                idxStop = Arg.IndexOf(">", idxStart) + 1 - tStop.Length
+            End If
             idxStop += tStop.Length
             Arg = MidEquals(Arg, idxStart, idxStop - idxStart, "")
         Loop

@@ -34,7 +34,7 @@ Partial Module ModCommon
         DivisionSub = String.Empty
 
         Lista = Division.ToString.Split("_")
-        DivisionSub = Lista(1)
+        If Lista.Length > 1 Then DivisionSub = Lista(1)
     End Function
 
     Public Function DivisionMain() As EnumDivision
@@ -327,7 +327,7 @@ Partial Module ModCommon
             Size = g.MeasureString(Arg, TempFont)
             Textwidth = Size.Width
         Else
-            If Arg.Substring(Arg.Length - 1) = " " Then Arg = " " & Arg.Trim
+            If Arg.EndsWith(" ") Then Arg = " " & Arg.Trim
             Size = g.MeasureString(Arg, TempFont, Int32.MaxValue, StringFormat.GenericTypographic)
             Textwidth = Size.Width
         End If

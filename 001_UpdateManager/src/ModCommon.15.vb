@@ -286,7 +286,7 @@ Partial Module ModCommon
             If TargetStartsWithTag <> "" Then Line = Line.Substring(TargetStartsWithTag.Length)
             ' This runs after the leading tag is cut, so it only removes further copies of the tag
             ' inside the line.
-            If RemoveTag Then Line = Line.Replace(TargetStartsWithTag, "")
+            If RemoveTag And TargetStartsWithTag <> "" Then Line = Line.Replace(TargetStartsWithTag, "")
             ArrayFilter.Add(Line)
             If Ix = -1 Then Ix = LineNumber
          End If

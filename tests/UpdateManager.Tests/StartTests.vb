@@ -79,6 +79,27 @@ Public Class StartTests
         TestEnv.Init()
     End Sub
 
+    ' Shared helpers of ModCommon on plain input.
+    <Fact> Public Sub XmlReadReadsTheGivenFileAndXmlRemoveDropsASelfClosingElement()
+        TestEnv.Init()
+        Dim File As String = PathAppDataTemp & "/Groups.xml"
+        FileWriteAllText(File, Join({"<?xml version=""1.0""?>", "<Root>", XmlFormat(1, True, "Node", ""), XmlFormat(2, False, "Name", "A"), XmlFormat(1, False, "Node", ""),
+                                     XmlFormat(1, True, "Node", ""), XmlFormat(2, False, "Name", "B"), XmlFormat(1, False, "Node", ""), "</Root>"}, vbCrLf), False)
+        Assert.Equal({"A", "B"}, XmlRead(File).Select(Function(Nodes) XmlGet(Nodes, "Name")))
+        Assert.Equal("Line one, line two.", XmlRemove("Line one,<img src=""a.png"" /> line <b>x</b>two."))
+    End Sub
+
+    <Fact> Public Sub TextHelpersTakeAnEmptyTagOrTextAndALineStart()
+        Using Rtx As New RichTextBox With {.Text = "ab" & vbLf & "cd"}
+            Assert.Equal("cd", RtxParText(Rtx, 3))
+        End Using
+        Assert.Equal({"x", "y"}, ArrayFilter({"x", "y"}, "", True, 0))
+        Assert.Equal("", DivisionSub(EnumDivision.CMA))
+        Using Bmp As New Drawing.Bitmap(1, 1), G As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp), Fnt As New Drawing.Font("DejaVu Sans", 10)
+            Assert.Equal(0.0F, MeasureTextHeight(G, "", Fnt))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Clicks the button with that text, or OK, on each message box the code shows until disposed.
     ''' </summary>
