@@ -371,7 +371,9 @@ Partial Module ModCommon
       ComputerNameGet = String.Empty
       Dim WI As Security.Principal.WindowsIdentity = Security.Principal.WindowsIdentity.GetCurrent
       Dim Pivot() As String
-      Dim Name As String = WI.Name
+      ' The identity's first part names the account's domain, which is the computer only for a
+      ' local account, so the name is the computer's own.
+      Dim Name As String = Environment.MachineName
       Name = Name.Replace("\", "~")
       Name = Name.Replace("/", "~")
       Pivot = Name.Split("~")

@@ -79,6 +79,10 @@ Public Class StartTests
         TestEnv.Init()
     End Sub
 
+    <Fact> Public Sub ComputerIdIsTheComputersName()
+        Assert.Equal(New String(Environment.MachineName.Where(Function(C) Char.IsLetterOrDigit(C)).ToArray), ComputerNameGet)
+    End Sub
+
     ' Shared helpers of ModCommon on plain input.
     <Fact> Public Sub XmlReadReadsTheGivenFileAndXmlRemoveDropsASelfClosingElement()
         TestEnv.Init()
