@@ -192,7 +192,7 @@ Partial Module ModCommon
       Dim Interval As Integer = CInt(Seconds * 100.0F)
       For Ix As Integer = 0 To Interval
          System.Threading.Thread.Sleep(IndexColWidthImageMid)
-         Application.DoEvents()
+         If DoDoevents Then Application.DoEvents()
       Next
    End Sub
 
@@ -233,7 +233,7 @@ Partial Module ModCommon
          If Line.Length >= Targ.Length Then
             If Line.Substring(0, Targ.Length) = Targ Then
                Dim Index As Integer = Line.IndexOf("=")
-               QuerystringValue = Line.Substring(Index + 1)
+               If Index >= 0 Then QuerystringValue = Line.Substring(Index + 1)
                Exit For
             End If
          End If
