@@ -34,7 +34,7 @@ Partial Module ModCommon
         DivisionSub = String.Empty
 
         Lista = Division.ToString.Split("_")
-        DivisionSub = Lista(1)
+        If Lista.Length > 1 Then DivisionSub = Lista(1)
     End Function
 
     Public Function DivisionMain() As EnumDivision
@@ -327,7 +327,7 @@ Partial Module ModCommon
             Size = g.MeasureString(Arg, TempFont)
             Textwidth = Size.Width
         Else
-            If Arg.Substring(Arg.Length - 1) = " " Then Arg = " " & Arg.Trim
+            If Arg.EndsWith(" ") Then Arg = " " & Arg.Trim
             Size = g.MeasureString(Arg, TempFont, Int32.MaxValue, StringFormat.GenericTypographic)
             Textwidth = Size.Width
         End If
@@ -470,7 +470,7 @@ Partial Module ModCommon
         Try
             Smtp = New SmtpClient
             With Smtp
-                .Credentials = New System.Net.NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
+                .Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("SmtpUser"), System.Configuration.ConfigurationManager.AppSettings("SmtpPassword"))
                 .Port = 587
                 .Host = "sm04.internetmailserver.net"
                 .EnableSsl = True
@@ -490,9 +490,13 @@ Partial Module ModCommon
                 If FromEmailAndReplyToEmail <> "" Then .ReplyToList.Add(FromEmailAndReplyToEmail)
                 Smtp.Send(Mail)
             End With
+            EmailSend = True
             If ShowMessage Then MessageBox.Show(Message & vbNewLine & vbNewLine & "Sent successfully.", ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             If ShowMessage Then MessageBox.Show(Message & vbNewLine & vbNewLine & "NOT sent successfully:" & vbNewLine & "From: " & FromEmailAndReplyToEmail & vbNewLine & "To: " & Join(AddressTos.ToArray, vbNewLine) & vbNewLine & ex.ToString, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Mail IsNot Nothing Then Mail.Dispose()
+            If Smtp IsNot Nothing Then Smtp.Dispose()
         End Try
         UpdateCursor(True, Cursors.Default)
     End Function

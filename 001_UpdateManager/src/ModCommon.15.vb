@@ -192,7 +192,7 @@ Partial Module ModCommon
       Dim Interval As Integer = CInt(Seconds * 100.0F)
       For Ix As Integer = 0 To Interval
          System.Threading.Thread.Sleep(IndexColWidthImageMid)
-         Application.DoEvents()
+         If DoDoevents Then Application.DoEvents()
       Next
    End Sub
 
@@ -233,7 +233,7 @@ Partial Module ModCommon
          If Line.Length >= Targ.Length Then
             If Line.Substring(0, Targ.Length) = Targ Then
                Dim Index As Integer = Line.IndexOf("=")
-               QuerystringValue = Line.Substring(Index + 1)
+               If Index >= 0 Then QuerystringValue = Line.Substring(Index + 1)
                Exit For
             End If
          End If
@@ -286,7 +286,7 @@ Partial Module ModCommon
             If TargetStartsWithTag <> "" Then Line = Line.Substring(TargetStartsWithTag.Length)
             ' This runs after the leading tag is cut, so it only removes further copies of the tag
             ' inside the line.
-            If RemoveTag Then Line = Line.Replace(TargetStartsWithTag, "")
+            If RemoveTag And TargetStartsWithTag <> "" Then Line = Line.Replace(TargetStartsWithTag, "")
             ArrayFilter.Add(Line)
             If Ix = -1 Then Ix = LineNumber
          End If
@@ -371,7 +371,9 @@ Partial Module ModCommon
       ComputerNameGet = String.Empty
       Dim WI As Security.Principal.WindowsIdentity = Security.Principal.WindowsIdentity.GetCurrent
       Dim Pivot() As String
-      Dim Name As String = WI.Name
+      ' The identity's first part names the account's domain, which is the computer only for a
+      ' local account, so the name is the computer's own.
+      Dim Name As String = Environment.MachineName
       Name = Name.Replace("\", "~")
       Name = Name.Replace("/", "~")
       Pivot = Name.Split("~")
