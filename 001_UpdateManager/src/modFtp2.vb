@@ -409,11 +409,13 @@ Module ModFtp2
     Function Ftp2ChangeDirectory(ByRef Ftp As Chilkat.Ftp2, ByVal Directory As String, ByVal ShowMessages As Boolean) As Boolean
         Dim Success As Boolean = Ftp.ChangeRemoteDir(Directory)
         If Not Success Then Ftp2Error(ShowMessages, Ftp.LastErrorText)
+        Return Success
     End Function
 
     Function Ftp2CreateDirectory(ByRef Ftp As Chilkat.Ftp2, ByVal Directory As String, ByVal ShowMessages As Boolean) As Boolean
         Dim Success As Boolean = Ftp.CreateRemoteDir(Directory)
         If Not Success Then Ftp2Error(ShowMessages, Ftp.LastErrorText)
+        Return Success
     End Function
 
     Function Ftp2GetDirectoryListing(ByVal FtpConnectTo As EnumConnectToSite, ByVal Directory As String, ByVal StartsWithFilter As String, ByVal Pattern As String, ByVal IncludeSubDirectories As Boolean, ByVal ShowMessages As Boolean) As Ftp2Directory
@@ -463,6 +465,7 @@ Module ModFtp2
                             NameNoExt = Name
                         Else
                             Dim LastDot As Integer = Name.LastIndexOf(".")
+                            If LastDot < 0 Then LastDot = Name.Length
                             NameNoExt = Name.Substring(0, LastDot)
                             NameExt = Name.Substring(LastDot)
                         End If

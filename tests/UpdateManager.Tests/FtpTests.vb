@@ -116,6 +116,29 @@ Public Class FtpTests
         End Try
     End Sub
 
+    <Fact> Public Sub FindListsTheSeasonFolderWithAFileWithoutADot()
+        Dim Ftp As Chilkat.Ftp2 = Connect()
+        Dim Remote As String = Ftp.Account & "/UpdateManager/2025fall/LICENSE"
+        File.WriteAllText(Path.Combine(PathDocs, "LICENSE"), "Licence")
+        Assert.True(Ftp.PutFile(Path.Combine(PathDocs, "LICENSE"), Remote))
+        Try
+            Assert.Equal(5, Find().Count)
+            Assert.Equal(EnumFtpResult.NeedsUpdating, FtpResult)
+        Finally
+            Ftp.DeleteRemoteFile(Remote)
+            Ftp2Disconnect(Ftp)
+        End Try
+    End Sub
+
+    <Fact> Public Sub CreateAndChangeDirectoryReportSuccess()
+        Dim Ftp As Chilkat.Ftp2 = Connect()
+        Dim RemoteDir As String = Ftp.Account & "/UpdateManager/" & Guid.NewGuid.ToString("N")
+        Assert.True(Ftp2CreateDirectory(Ftp, RemoteDir, False))
+        Assert.True(Ftp2ChangeDirectory(Ftp, RemoteDir, False))
+        Assert.False(Ftp2ChangeDirectory(Ftp, RemoteDir & "/Missing", False))
+        Ftp2Disconnect(Ftp)
+    End Sub
+
     <Fact> Public Sub FindFetchesNoManifestForAProgramNotInstalled()
         File.Delete(LocalFiles(0))
         Assert.Empty(Find())
