@@ -645,7 +645,7 @@ Module ModFtp2
                     Success = False
                 Else
                     Ctr += 1
-                    If Files(I).DateTime <> Nothing Then Files(I).LocalFi.LastWriteTime = Date.Now
+                    If Files(I).DateTime <> Nothing Then Files(I).LocalFi.LastWriteTime = Files(I).DateTime
                 End If
                 Application.DoEvents()
                 If ProgressCanceled Then Exit For
