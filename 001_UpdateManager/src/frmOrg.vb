@@ -78,12 +78,11 @@ Friend Class FrmOrg
 		'   Case match 
 		'////////////////////////////////////////////////////////////////////////////////////////////////////////
 		Select Case True
-		' The first true flag wins; if neither is set the path stays empty and the DirectoryInfo
-		' constructor throws.
+		' The first true flag wins; debug mode and a normal run look in the program files folder.
 		Case DevelopmentMode
 			orgdirectory = "C:\Users\DevUser\Documents\Sample Projects\Development"
 			find = "2*"
-		Case DebugMode
+		Case Else
             orgdirectory = SystemProgramFilesDirectory
 			' Folders must start with the major version and the season suffix, e.g. version 21
 			' with suffix "A" gives "21A *".

@@ -79,6 +79,17 @@ Public Class StartTests
         TestEnv.Init()
     End Sub
 
+    <Fact> Public Sub OrgListsSeasonFoldersOutsideDebugMode()
+        TestEnv.Init()
+        SystemProgramFilesDirectory = TestEnv.Root & "/Program Files (x86)"
+        Directory.CreateDirectory(SystemProgramFilesDirectory & "/" & Global.UpdateManager.My.MyProject.Application.Info.Version.Major & "fall BQF Quiz")
+        Using Frm As New FrmOrg
+            Frm.Show()
+            Assert.Equal("BQF", Assert.Single(Frm.LsvExOrg.Items.Cast(Of ListViewItem)).SubItems("Orgcode").Text)
+        End Using
+        TestEnv.Init()
+    End Sub
+
     ''' <summary>
     ''' Clicks the button with that text, or OK, on each message box the code shows until disposed.
     ''' </summary>
