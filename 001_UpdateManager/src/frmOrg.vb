@@ -55,7 +55,7 @@ Friend Class FrmOrg
 
         ' The list is stretched to the new height, leaving 7 pixels below it.
         Me.Height = 600
-        lsvExOrg.Height = Me.Height - LsvExOrg.Top - 7
+        lsvExOrg.Height = Me.ClientSize.Height - LsvExOrg.Top - 7
 
         CenterToScreen()
 
