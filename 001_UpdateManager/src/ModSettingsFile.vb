@@ -109,9 +109,9 @@ Module ModSettingsFile
         End If
 
         '             grab entries which were not found in the current file
-        For Each Setting As StructSettings In Settings
-            ' For Each walks every row of the array, not only FileTypex, so missing entries of all
-            ' rows are appended.
+        For K = 0 To Settings.GetUpperBound(1)
+            ' Only row FileTypex is written, as SettingsFind above reads only that row.
+            Dim Setting As StructSettings = Settings(FileTypex, K)
             If Not Keys.Contains(Setting.Key) Then
                 Contents &= Setting.Key & "="
                 Contents &= SettingsFormat(Setting)

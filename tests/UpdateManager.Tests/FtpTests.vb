@@ -139,6 +139,17 @@ Public Class FtpTests
         Ftp2Disconnect(Ftp)
     End Sub
 
+    ' The versions file as the download saves it, from an array of two rows: only row 0 is written.
+    <Fact> Public Sub VersionsSaveWritesOnlyItsRow()
+        Dim Settings(1, 0) As ModSettingsFile.StructSettings
+        Settings(0, 0).Key = "QuizPro.exe"
+        Settings(0, 0).Int = 5
+        Settings(1, 0).Key = "Read Me.txt"
+        SettingsSave(0, FileVersions, Settings)
+        SettingsSave(0, FileVersions, Settings)
+        Assert.Equal({"Questions BQF.txt=4", "Org Kids.datadb=1", "QuizPro.exe=5"}, File.ReadAllText(FileVersions).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
     <Fact> Public Sub FindFetchesNoManifestForAProgramNotInstalled()
         File.Delete(LocalFiles(0))
         Assert.Empty(Find())
