@@ -160,7 +160,7 @@ Module ModSettingsFile
             Case EnumSettingsType.Int : Contents = Setting.Int.ToString
             Case EnumSettingsType.Bool : Contents = Setting.Bool.ToString
             Case EnumSettingsType.Str : Contents = Setting.Str.ToString
-            Case EnumSettingsType.Font : Contents = Setting.Font.Name & "," & Setting.Font.Size.ToString
+            Case EnumSettingsType.Font : Contents = Setting.Font.Name & "," & Setting.Font.Size.ToString(Globalization.CultureInfo.InvariantCulture)
             Case EnumSettingsType.Color : Contents = Setting.Color.Name & "," & Setting.Color.R.ToString & "," & Setting.Color.G.ToString & "," & Setting.Color.B.ToString
         End Select
 
