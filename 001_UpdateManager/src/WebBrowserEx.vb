@@ -14,6 +14,7 @@ Public Class WebBrowserEx
         LabLoading.Visible = True
       Else
         LabLoading.Visible = False
+        WebBro.Visible = True
       End If
     End Set
   End Property

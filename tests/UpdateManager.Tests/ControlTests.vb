@@ -42,4 +42,14 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact> Public Sub WebBrowserShowsAgainWhenTheLoadingMessageIsTurnedOff()
+        Using Frm As New Form, Web As New WebBrowserEx
+            Frm.Controls.Add(Web) : Frm.Show()
+            Web.ShowLoadingMessage = True
+            Web.ShowLoadingMessage = False
+            Assert.True(Web.WebBro.Visible)
+            Assert.False(Web.LabLoading.Visible)
+        End Using
+    End Sub
+
 End Class
