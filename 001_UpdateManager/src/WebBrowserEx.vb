@@ -26,7 +26,7 @@ Public Class WebBrowserEx
     If HoldMessageFlag Then
       ' Holds the message until about two seconds after navigation began, pumping messages so the
       ' form stays responsive.
-      Do While CInt(Now.Subtract(NavigatingStarted).TotalSeconds) Mod 60 < 2
+      Do While CInt(Now.Subtract(NavigatingStarted).TotalSeconds) < 2
         Application.DoEvents()
       Loop
       LabLoading.Visible = False
