@@ -160,7 +160,7 @@ Module ModPrint
         ' preview shows it, so left 75 with hard margin 25 gives 50.
         Pdoc.DefaultPageSettings.Margins.Left = IntegerCheckMin(PrintMarginLeft - Pdoc.DefaultPageSettings.HardMarginX, 0)
         Pdoc.DefaultPageSettings.Margins.Top = IntegerCheckMin(PrintMarginTop - Pdoc.DefaultPageSettings.HardMarginY, 0)
-        Pdoc.DefaultPageSettings.Margins.Right = IntegerCheckMin(PrintMarginLeft + Pdoc.DefaultPageSettings.HardMarginX, 0)
+        Pdoc.DefaultPageSettings.Margins.Right = IntegerCheckMin(PrintMarginRight + Pdoc.DefaultPageSettings.HardMarginX, 0)
         Pdoc.DefaultPageSettings.Margins.Bottom = IntegerCheckMin(PrintMarginBottom + Pdoc.DefaultPageSettings.HardMarginY, 0)
 
         ' True when the printer name contains "PDF" in any letter case.
@@ -168,7 +168,7 @@ Module ModPrint
       Case Printing.PrintAction.PrintToPreview
         Pdoc.DefaultPageSettings.Margins.Left = PrintMarginLeft
         Pdoc.DefaultPageSettings.Margins.Top = PrintMarginTop
-        Pdoc.DefaultPageSettings.Margins.Right = PrintMarginLeft
+        Pdoc.DefaultPageSettings.Margins.Right = PrintMarginRight
         Pdoc.DefaultPageSettings.Margins.Bottom = PrintMarginBottom
     End Select
   End Sub

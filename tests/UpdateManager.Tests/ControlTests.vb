@@ -52,4 +52,13 @@ Public Class ControlTests
         End Using
     End Sub
 
+    <Fact> Public Sub PrintSetKeepsTheRightMarginItIsGiven()
+        Using Pdoc As New Drawing.Printing.PrintDocument
+            PdocBeginPrintSet(Pdoc, Drawing.Printing.PrintAction.PrintToPreview, EnumPaperSize.Letter, False, 50, 60, 100, 70, False)
+            Assert.Equal(100, Pdoc.DefaultPageSettings.Margins.Right)
+            PdocBeginPrintSet(Pdoc, Drawing.Printing.PrintAction.PrintToPrinter, EnumPaperSize.Letter, False, 50, 60, 100, 70, False)
+            Assert.Equal(100 + CInt(Pdoc.DefaultPageSettings.HardMarginX), Pdoc.DefaultPageSettings.Margins.Right)
+        End Using
+    End Sub
+
 End Class
