@@ -40,9 +40,12 @@ Module ModPrint
         NoPrinters = True
       End If
     Catch ex As Exception
-      ' Any other exception leaves NoPrinters False, so the job still goes ahead.
+      ' Any other exception shows its own message and stops the job too.
       If ex.Message = "The RPC server is unavailable" Then
         MessageBox.Show("Your print spooler is stopped. Try restarting your computer to start the spooler.", ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        NoPrinters = True
+      Else
+        MessageBox.Show(ex.Message, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         NoPrinters = True
       End If
     End Try
