@@ -83,6 +83,7 @@ Module ModPrint
             .ShowDialog(PrintPreviewForm)  'this needs parent or the buttons disappear
           End With
 
+          PdocPrev.Dispose()
           PrintPreviewForm.Dispose()
 
           Cursor.Current = OldCursor
