@@ -213,7 +213,8 @@ Friend Class FrmFtp
                         .Name = PublicTrackerSavePrefix & "~" & Fi.Name
                         .LocalFi = TempFi
                     End With
-                    TrackerFis.Add(FiTracker)
+                    ' Only a file whose download set Success is marked as downloaded.
+                    If Fi.Success Then TrackerFis.Add(FiTracker)
                 Next
                 Dim TrackerFisArray As ModFtp2.Ftp2File() = TrackerFis.ToArray
                 ModFtp2.Ftp2Upload(Ftp, TrackerFisArray, False, False)
