@@ -40,9 +40,12 @@ Module ModPrint
         NoPrinters = True
       End If
     Catch ex As Exception
-      ' Any other exception leaves NoPrinters False, so the job still goes ahead.
+      ' Any other exception shows its own message and stops the job too.
       If ex.Message = "The RPC server is unavailable" Then
         MessageBox.Show("Your print spooler is stopped. Try restarting your computer to start the spooler.", ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        NoPrinters = True
+      Else
+        MessageBox.Show(ex.Message, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Error)
         NoPrinters = True
       End If
     End Try
@@ -80,6 +83,7 @@ Module ModPrint
             .ShowDialog(PrintPreviewForm)  'this needs parent or the buttons disappear
           End With
 
+          PdocPrev.Dispose()
           PrintPreviewForm.Dispose()
 
           Cursor.Current = OldCursor
@@ -160,7 +164,7 @@ Module ModPrint
         ' preview shows it, so left 75 with hard margin 25 gives 50.
         Pdoc.DefaultPageSettings.Margins.Left = IntegerCheckMin(PrintMarginLeft - Pdoc.DefaultPageSettings.HardMarginX, 0)
         Pdoc.DefaultPageSettings.Margins.Top = IntegerCheckMin(PrintMarginTop - Pdoc.DefaultPageSettings.HardMarginY, 0)
-        Pdoc.DefaultPageSettings.Margins.Right = IntegerCheckMin(PrintMarginLeft + Pdoc.DefaultPageSettings.HardMarginX, 0)
+        Pdoc.DefaultPageSettings.Margins.Right = IntegerCheckMin(PrintMarginRight + Pdoc.DefaultPageSettings.HardMarginX, 0)
         Pdoc.DefaultPageSettings.Margins.Bottom = IntegerCheckMin(PrintMarginBottom + Pdoc.DefaultPageSettings.HardMarginY, 0)
 
         ' True when the printer name contains "PDF" in any letter case.
@@ -168,7 +172,7 @@ Module ModPrint
       Case Printing.PrintAction.PrintToPreview
         Pdoc.DefaultPageSettings.Margins.Left = PrintMarginLeft
         Pdoc.DefaultPageSettings.Margins.Top = PrintMarginTop
-        Pdoc.DefaultPageSettings.Margins.Right = PrintMarginLeft
+        Pdoc.DefaultPageSettings.Margins.Right = PrintMarginRight
         Pdoc.DefaultPageSettings.Margins.Bottom = PrintMarginBottom
     End Select
   End Sub

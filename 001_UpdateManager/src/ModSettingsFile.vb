@@ -109,9 +109,9 @@ Module ModSettingsFile
         End If
 
         '             grab entries which were not found in the current file
-        For Each Setting As StructSettings In Settings
-            ' For Each walks every row of the array, not only FileTypex, so missing entries of all
-            ' rows are appended.
+        For K = 0 To Settings.GetUpperBound(1)
+            ' Only row FileTypex is written, as SettingsFind above reads only that row.
+            Dim Setting As StructSettings = Settings(FileTypex, K)
             If Not Keys.Contains(Setting.Key) Then
                 Contents &= Setting.Key & "="
                 Contents &= SettingsFormat(Setting)
@@ -160,7 +160,7 @@ Module ModSettingsFile
             Case EnumSettingsType.Int : Contents = Setting.Int.ToString
             Case EnumSettingsType.Bool : Contents = Setting.Bool.ToString
             Case EnumSettingsType.Str : Contents = Setting.Str.ToString
-            Case EnumSettingsType.Font : Contents = Setting.Font.Name & "," & Setting.Font.Size.ToString
+            Case EnumSettingsType.Font : Contents = Setting.Font.Name & "," & Setting.Font.Size.ToString(Globalization.CultureInfo.InvariantCulture)
             Case EnumSettingsType.Color : Contents = Setting.Color.Name & "," & Setting.Color.R.ToString & "," & Setting.Color.G.ToString & "," & Setting.Color.B.ToString
         End Select
 

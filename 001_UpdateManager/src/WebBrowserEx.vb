@@ -14,6 +14,7 @@ Public Class WebBrowserEx
         LabLoading.Visible = True
       Else
         LabLoading.Visible = False
+        WebBro.Visible = True
       End If
     End Set
   End Property
@@ -25,7 +26,7 @@ Public Class WebBrowserEx
     If HoldMessageFlag Then
       ' Holds the message until about two seconds after navigation began, pumping messages so the
       ' form stays responsive.
-      Do While CInt(Now.Subtract(NavigatingStarted).TotalSeconds) Mod 60 < 2
+      Do While CInt(Now.Subtract(NavigatingStarted).TotalSeconds) < 2
         Application.DoEvents()
       Loop
       LabLoading.Visible = False

@@ -55,7 +55,7 @@ Friend Class FrmOrg
 
         ' The list is stretched to the new height, leaving 7 pixels below it.
         Me.Height = 600
-        lsvExOrg.Height = Me.Height - LsvExOrg.Top - 7
+        lsvExOrg.Height = Me.ClientSize.Height - LsvExOrg.Top - 7
 
         CenterToScreen()
 
@@ -78,12 +78,11 @@ Friend Class FrmOrg
 		'   Case match 
 		'////////////////////////////////////////////////////////////////////////////////////////////////////////
 		Select Case True
-		' The first true flag wins; if neither is set the path stays empty and the DirectoryInfo
-		' constructor throws.
+		' The first true flag wins; debug mode and a normal run look in the program files folder.
 		Case DevelopmentMode
 			orgdirectory = "C:\Users\DevUser\Documents\Sample Projects\Development"
 			find = "2*"
-		Case DebugMode
+		Case Else
             orgdirectory = SystemProgramFilesDirectory
 			' Folders must start with the major version and the season suffix, e.g. version 21
 			' with suffix "A" gives "21A *".
