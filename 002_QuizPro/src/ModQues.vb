@@ -170,7 +170,7 @@ Partial Module ModQues
                         If ShowPointsFlag Then QuesSellistPoints(LsvEx, False, False, True)
                 End Select
                 ' Kind rows are added without an All row and without categories.
-                If ShowKindsFlag Then QuesSellistKind(LsvEx, Tubo, False, False, False, Nothing, Nothing)
+                If ShowKindsFlag Then QuesSellistKind(LsvEx, TuboX, False, False, False, Nothing, Nothing)
             End If
             ' Without check boxes and with all types shown, a blank row separates the type groups.
             If Tubo = -1 And LsvEx.CheckBoxes = False Then LsvItemAdd(LsvEx, False, "")
