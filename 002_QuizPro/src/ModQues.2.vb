@@ -234,7 +234,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 
@@ -302,7 +302,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 
@@ -358,7 +358,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 

@@ -337,6 +337,6 @@ Partial Module ModQues
         End Select
 
         LsvEx.Initialized = True
-        If AllFlag Then LsvEx.Items.Item(0).Checked = True
+        If AllFlag And LsvEx.Items.Count > 0 Then LsvEx.Items.Item(0).Checked = True
     End Sub
 End Module
