@@ -265,7 +265,7 @@ Partial Module ModQues
                         LsvItem = LsvItemAdd(LsvEx, False, "")
                         With LsvItem
                             .Font = New Font(LsvItem.Font.Name, LsvItem.Font.Size, FontStyle.Bold)
-                            .Tag = "QuesRating>0"
+                            .Tag = "QuesRating>=0"
                         End With
                         LsvSubitem(LsvItem, "Index", "0", -1)
                         LsvSubitem(LsvItem, ColNameSellistImage, "ALL", ColNameQuesRating & "All")
