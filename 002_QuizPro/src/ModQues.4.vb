@@ -189,6 +189,8 @@ Partial Module ModQues
                             ' underscore. A name without an underscore makes IndexOf return -1,
                             ' and Substring then throws.
                             vKind = vKindNZ.ToString.Substring(0, vKindNZ.ToString.IndexOf("_"))
+                        Case Else
+                            vKind = QuesKindToCode(k)
                     End Select
                     If vKind = Code Then
                         Kind = k
