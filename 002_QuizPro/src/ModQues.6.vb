@@ -195,6 +195,7 @@ Public Function QuesParse_BBX(Qd As StructQuesQd) As StructQuesQd
             Kx = EnumQuesKindBBX.BoContext
         Case Else
             Qd.Kind = EnumQuesKindBBX.Jeopardy
+            Kx = EnumQuesKindBBX.Jeopardy
     End Select
     If Kx = EnumQuesKindBBX.Jeopardy Then Return Qd
     '
