@@ -82,7 +82,7 @@ Public Function QuesHeaderParse_AG(Qd As StructQuesQd) As StructQuesQd
             ' Takes the word before the keyword; for example, "3 CONSECUTIVE" gives 3. Only the
             ' first keyword found is used, CONSECUTIVE before SEPARATE, even when no number
             ' precedes it.
-            Dim Sd As String = Qd.Header.Substring(0, Nc - 1)
+            Dim Sd As String = Qd.Header.Substring(0, Math.Max(Nc - 1, 0))
             Dim Ly As Integer = Sd.LastIndexOf(" ")
             Dim Sn As String = Sd.Substring(Ly + 1)
             If Val(Sn) > 0 Then Qd.XPartsV = Val(Sn)
