@@ -133,8 +133,8 @@ Partial Module ModQues
               wordsInMids.Add(test)
             End If
           Next
-          wordMids.AddRange(wordsInMids)
         Next
+        wordMids.AddRange(wordsInMids)
       End If
     Next
     QuesWordSujbectBegs = QuesWordSubjectCreateSave(wordBegs, "Begs")
