@@ -485,8 +485,9 @@ Partial Module ModQues
             TagInfos(MaxTagInfo) = TagInfo
             index = MaxTagInfo
             MaxTagInfo += 1
+          Else
+            TagInfos(index).Count += 1
           End If
-          TagInfos(index).Count += 1
         Next
       End If
     Next
