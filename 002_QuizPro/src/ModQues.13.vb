@@ -569,7 +569,7 @@ Partial Module ModQues
       Dim SecondsRelative As Single = CSng(Counted / FasterConstant)
       Select Case SecondsRelative
         Case 0 : Return 0
-        Case 1 : Return 1
+        Case Is <= 1 : Return 1
         Case Else : Return 2
       End Select
     End If
