@@ -93,4 +93,89 @@ Public Class QuesTests
         Array.Sort(Qds, New QuizPro.ModQues.IComparerSortQuesQd(QuizPro.ModCommon.EnumSortOrder.Length))
         Assert.Equal({2, 4, 3, 1}, Keys(Qds))
     End Sub
+
+    ''' <summary>
+    ''' The filter lists, built as FrmStart builds its lists: the rating list's ALL row takes rating
+    ''' 0 too, a list with no rows for the organization gets no row checked, each type of the
+    ''' all-types list carries its own kinds, and a kind's code gives back that kind.
+    ''' </summary>
+    <Fact> Public Sub FilterListsSelectAndGroupTheirRows()
+        Dim Lsv As New QuizPro.ListViewEx With {.CheckBoxes = True}
+        Try
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.FM
+            QuizPro.ModQues.QuesSellistCols(Lsv, True, True, True)
+            QuizPro.ModQues.QuesSellistRating(Lsv, True)
+            Dim Sql As String = QuizPro.ModSql.SqlParen(QuizPro.ModSql.SqlLsv(Lsv))
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
+            Assert.Equal(14, QuizPro.ModQues.QuesRangeToQd({QuesFile}, QuizPro.ModQues.QuesSql(Nothing, Nothing, False, False, Sql, True), False, QuizPro.ModCommon.EnumSortOrder.Key).Length)
+
+            For Each Org As QuizPro.ModCommon.EnumOrgcodex In {QuizPro.ModCommon.EnumOrgcodex.JBQ, QuizPro.ModCommon.EnumOrgcodex.BQF}
+                QuizPro.ModCommon.OrgCodex = Org
+                QuizPro.ModQues.QuesSellistCols(Lsv, True, True, True)
+                QuizPro.ModQues.QuesSellistPoints(Lsv)
+                QuizPro.ModQues.QuesSellistRating(Lsv, True)
+                QuizPro.ModQues.QuesSellistLevel(Lsv, True)
+                QuizPro.ModQues.QuesSellistDifficulty(Lsv, True)
+                Assert.Equal(0, Lsv.Items.Count)
+            Next
+
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BBT
+            QuizPro.ModQues.QuesSellistCols(Lsv, True, True, True, , True)
+            QuizPro.ModQues.QuesSellistTubo(Lsv, -1, False, True, True, False, True)
+            Dim KindTags = Lsv.Items.Cast(Of ListViewItem).Select(Function(Item) CStr(Item.Tag)).Where(Function(Tag) Tag IsNot Nothing AndAlso Tag.StartsWith("QuesKind=")).ToArray
+            Assert.Equal({"QuesKind=0", "QuesKind=1", "QuesKind=2", "QuesKind=3", "QuesKind=4", "QuesKind=5", "QuesKind=6"}, KindTags)
+
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.UPCJR
+            Assert.Equal(3, QuizPro.ModQues.QuesKindFromCode(QuizPro.ModQues.QuesKindToCode(3)))
+        Finally
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A BBT header that is neither toss-up nor bonus makes a Jeopardy question and parsing stops
+    ''' there; an AG header may begin with CONSECUTIVE, with no count before it.
+    ''' </summary>
+    <Fact> Public Sub HeadersParseAsTheirOrganizationReadsThem()
+        Try
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BBT
+            Dim Qd As New QuizPro.ModQues.StructQuesQd With {.Header = "FINISH THE VERSE", .Question = "Who carried a basket of bread and cheese?", .Answer = "Tobin", .Category = 3}
+            Qd = QuizPro.ModQues.QuesParse(QuizPro.ModCommon.EnumOrgcodex.BBT, Qd)
+            Assert.Equal(CInt(QuizPro.ModQues.EnumQuesKindBBX.Jeopardy), Qd.Kind)
+            Assert.Equal(3, Qd.Category)
+
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.AG
+            Qd = New QuizPro.ModQues.StructQuesQd With {.Header = "Consecutive verses", .Question = "Quote Harvest 1:1-2.", .Answer = "Tobin"}
+            Qd = QuizPro.ModQues.QuesParse(QuizPro.ModCommon.EnumOrgcodex.AG, Qd)
+            Assert.Equal(0, Qd.XPartsV)
+        Finally
+            QuizPro.ModCommon.OrgCodex = QuizPro.ModCommon.EnumOrgcodex.BQF
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' What ModQues counts: a tag met once counts 1, a one-word answer is rated no slower than a
+    ''' four-word one, and a middle fragment counts once for each word that holds it.
+    ''' </summary>
+    <Fact> Public Sub TagsAnswersAndWordFragmentsCountOncePerUse()
+        Dim TagInfos() As QuizPro.ModQues.StructQuesTagInfo = Nothing
+        QuizPro.ModQues.QuesTagInfosFromQd(New QuizPro.ModQues.StructQuesQd With {.Tags = "harvest"}, TagInfos)
+        Assert.Equal(1, TagInfos(0).Count)
+
+        Dim Qd As New QuizPro.ModQues.StructQuesQd With {.Question = "Who carried a basket of bread and cheese?" & vbLf & "--Tobin"}
+        Assert.Equal(1, QuizPro.ModQues.QuesSpeedCalc(Qd))
+
+        Dim Wordxs = QuizPro.ModSt.TextData.Wordxs
+        Dim Naughtys = QuizPro.ModQues.QuesNaughtys
+        Try
+            ' Each word holds AR once: two words, fewer than the four a fragment needs.
+            QuizPro.ModSt.TextData.Wordxs = {Nothing, New QuizPro.ModSt.StructTextData.StructWordx With {.Word = "MARSH"}, New QuizPro.ModSt.StructTextData.StructWordx With {.Word = "PARKS"}}
+            QuizPro.ModQues.QuesNaughtys = {}
+            GetType(QuizPro.ModQues).GetMethod("QuesWordSubjectCreate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+            Assert.DoesNotContain("AR", QuizPro.ModQues.QuesWordSujbectMids)
+        Finally
+            QuizPro.ModSt.TextData.Wordxs = Wordxs
+            QuizPro.ModQues.QuesNaughtys = Naughtys
+        End Try
+    End Sub
 End Class
