@@ -4,7 +4,7 @@ Imports QuizPro.ModCommon
 
 Module ModSql
 
-  Public Const SqlDbPassword As String = "adanac"
+  Public ReadOnly SqlDbPassword As String = Configuration.ConfigurationManager.AppSettings("SqlDbPassword")
   ''' <summary>The databases are not encrypted (design), so no password is added.</summary>
   Public SqlAllowPassword As Boolean = False
 
