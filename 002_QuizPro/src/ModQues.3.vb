@@ -599,7 +599,7 @@ Partial Module ModQues
     ''' Returns the number of point levels as an Object. Codes other than those listed give 0.
     ''' </summary>
     Public Function QuesPointsLength(ByVal Orgodex As EnumOrgcodex) As Object
-        Select Case ModCommon.ModInfo.Orgcodex
+        Select Case Orgodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Return [Enum].GetValues(GetType(EnumQuesPointsBBX)).Length
             Case EnumOrgcodex.UPCJR,

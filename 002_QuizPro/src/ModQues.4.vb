@@ -284,7 +284,7 @@ Partial Module ModQues
 
         Dim Length As Integer
 
-        Select Case ModInfo.Orgcodex
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Length = [Enum].GetValues(GetType(EnumQuesKindBBX)).Length
             Case EnumOrgcodex.AG, EnumOrgcodex.PH
