@@ -280,7 +280,7 @@ Partial Module ModQues
       End If
 
     Catch ex As Exception
-
+      ExceptionHandler(ex)
     End Try
 
     Conn.Close()
