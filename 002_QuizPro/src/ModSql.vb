@@ -302,9 +302,12 @@ Module ModSql
     ' one transaction, which is closed afterwards.
     If Sqls.Count > 0 Then
       Dim Conn As SQLiteConnection = SQLiteConn(File)
-      SQLiteCmd(Conn, Sqls, True)
-      Conn.Close()
-      Conn.Dispose()
+      Try
+        SQLiteCmd(Conn, Sqls, True)
+      Finally
+        Conn.Close()
+        Conn.Dispose()
+      End Try
     End If
 
   End Sub
