@@ -537,21 +537,28 @@ Module ModSql
     Dim Control As New StructSqlControl
 
     Dim Conn As SQLiteConnection = SQLiteConn(File)
-    Dim Dr As SQLiteDataReader = SQLiteDr(Conn, "SELECT * FROM Control")
+    Dim Dr As SQLiteDataReader = Nothing
 
-    Dr.Read()
-    ' A NULL season reads as 0. CInt fails for values outside the Integer range.
-    Control.Season = CInt(SqlGetValueInt(Dr, "ControlSeason"))
-    Control.SeasonSub = SqlGetValueStr(Dr, "ControlSeasonSub")
-    Control.Orgcode = SqlGetValueStr(Dr, "ControlOrgcode")
-    Control.Extension = SqlGetValueStr(Dr, "ControlExtension")
-    Control.Password = SqlGetValueStr(Dr, "ControlPassword")
-    Control.Driver = SqlGetValueStr(Dr, "ControlDriver")
+    Try
+      Dr = SQLiteDr(Conn, "SELECT * FROM Control")
 
-    Dr.Close()
-    Dr.Dispose()
-    Conn.Close()
-    Conn.Dispose()
+      Dr.Read()
+      ' A NULL season reads as 0. CInt fails for values outside the Integer range.
+      Control.Season = CInt(SqlGetValueInt(Dr, "ControlSeason"))
+      Control.SeasonSub = SqlGetValueStr(Dr, "ControlSeasonSub")
+      Control.Orgcode = SqlGetValueStr(Dr, "ControlOrgcode")
+      Control.Extension = SqlGetValueStr(Dr, "ControlExtension")
+      Control.Password = SqlGetValueStr(Dr, "ControlPassword")
+      Control.Driver = SqlGetValueStr(Dr, "ControlDriver")
+
+    Finally
+      If Dr IsNot Nothing Then
+        Dr.Close()
+        Dr.Dispose()
+      End If
+      Conn.Close()
+      Conn.Dispose()
+    End Try
 
     Return Control
 
