@@ -133,8 +133,8 @@ Partial Module ModQues
               wordsInMids.Add(test)
             End If
           Next
-          wordMids.AddRange(wordsInMids)
         Next
+        wordMids.AddRange(wordsInMids)
       End If
     Next
     QuesWordSujbectBegs = QuesWordSubjectCreateSave(wordBegs, "Begs")
@@ -485,8 +485,9 @@ Partial Module ModQues
             TagInfos(MaxTagInfo) = TagInfo
             index = MaxTagInfo
             MaxTagInfo += 1
+          Else
+            TagInfos(index).Count += 1
           End If
-          TagInfos(index).Count += 1
         Next
       End If
     Next
@@ -568,7 +569,7 @@ Partial Module ModQues
       Dim SecondsRelative As Single = CSng(Counted / FasterConstant)
       Select Case SecondsRelative
         Case 0 : Return 0
-        Case 1 : Return 1
+        Case Is <= 1 : Return 1
         Case Else : Return 2
       End Select
     End If

@@ -234,7 +234,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 
@@ -265,7 +265,7 @@ Partial Module ModQues
                         LsvItem = LsvItemAdd(LsvEx, False, "")
                         With LsvItem
                             .Font = New Font(LsvItem.Font.Name, LsvItem.Font.Size, FontStyle.Bold)
-                            .Tag = "QuesRating>0"
+                            .Tag = "QuesRating>=0"
                         End With
                         LsvSubitem(LsvItem, "Index", "0", -1)
                         LsvSubitem(LsvItem, ColNameSellistImage, "ALL", ColNameQuesRating & "All")
@@ -302,7 +302,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 
@@ -358,7 +358,7 @@ Partial Module ModQues
 
         LsvEx.Initialized = True
 
-        If AllFlag Then
+        If AllFlag And LsvEx.Items.Count > 0 Then
             LsvEx.Items(0).Checked = True
         End If
 

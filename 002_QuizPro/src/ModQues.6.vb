@@ -82,7 +82,7 @@ Public Function QuesHeaderParse_AG(Qd As StructQuesQd) As StructQuesQd
             ' Takes the word before the keyword; for example, "3 CONSECUTIVE" gives 3. Only the
             ' first keyword found is used, CONSECUTIVE before SEPARATE, even when no number
             ' precedes it.
-            Dim Sd As String = Qd.Header.Substring(0, Nc - 1)
+            Dim Sd As String = Qd.Header.Substring(0, Math.Max(Nc - 1, 0))
             Dim Ly As Integer = Sd.LastIndexOf(" ")
             Dim Sn As String = Sd.Substring(Ly + 1)
             If Val(Sn) > 0 Then Qd.XPartsV = Val(Sn)
@@ -195,6 +195,7 @@ Public Function QuesParse_BBX(Qd As StructQuesQd) As StructQuesQd
             Kx = EnumQuesKindBBX.BoContext
         Case Else
             Qd.Kind = EnumQuesKindBBX.Jeopardy
+            Kx = EnumQuesKindBBX.Jeopardy
     End Select
     If Kx = EnumQuesKindBBX.Jeopardy Then Return Qd
     '

@@ -170,7 +170,7 @@ Partial Module ModQues
                         If ShowPointsFlag Then QuesSellistPoints(LsvEx, False, False, True)
                 End Select
                 ' Kind rows are added without an All row and without categories.
-                If ShowKindsFlag Then QuesSellistKind(LsvEx, Tubo, False, False, False, Nothing, Nothing)
+                If ShowKindsFlag Then QuesSellistKind(LsvEx, TuboX, False, False, False, Nothing, Nothing)
             End If
             ' Without check boxes and with all types shown, a blank row separates the type groups.
             If Tubo = -1 And LsvEx.CheckBoxes = False Then LsvItemAdd(LsvEx, False, "")
@@ -337,6 +337,6 @@ Partial Module ModQues
         End Select
 
         LsvEx.Initialized = True
-        If AllFlag Then LsvEx.Items.Item(0).Checked = True
+        If AllFlag And LsvEx.Items.Count > 0 Then LsvEx.Items.Item(0).Checked = True
     End Sub
 End Module

@@ -4,7 +4,7 @@ Imports QuizPro.ModCommon
 
 Module ModSql
 
-  Public Const SqlDbPassword As String = "adanac"
+  Public ReadOnly SqlDbPassword As String = Configuration.ConfigurationManager.AppSettings("SqlDbPassword")
   ''' <summary>The databases are not encrypted (design), so no password is added.</summary>
   Public SqlAllowPassword As Boolean = False
 
@@ -302,9 +302,12 @@ Module ModSql
     ' one transaction, which is closed afterwards.
     If Sqls.Count > 0 Then
       Dim Conn As SQLiteConnection = SQLiteConn(File)
-      SQLiteCmd(Conn, Sqls, True)
-      Conn.Close()
-      Conn.Dispose()
+      Try
+        SQLiteCmd(Conn, Sqls, True)
+      Finally
+        Conn.Close()
+        Conn.Dispose()
+      End Try
     End If
 
   End Sub
@@ -534,21 +537,28 @@ Module ModSql
     Dim Control As New StructSqlControl
 
     Dim Conn As SQLiteConnection = SQLiteConn(File)
-    Dim Dr As SQLiteDataReader = SQLiteDr(Conn, "SELECT * FROM Control")
+    Dim Dr As SQLiteDataReader = Nothing
 
-    Dr.Read()
-    ' A NULL season reads as 0. CInt fails for values outside the Integer range.
-    Control.Season = CInt(SqlGetValueInt(Dr, "ControlSeason"))
-    Control.SeasonSub = SqlGetValueStr(Dr, "ControlSeasonSub")
-    Control.Orgcode = SqlGetValueStr(Dr, "ControlOrgcode")
-    Control.Extension = SqlGetValueStr(Dr, "ControlExtension")
-    Control.Password = SqlGetValueStr(Dr, "ControlPassword")
-    Control.Driver = SqlGetValueStr(Dr, "ControlDriver")
+    Try
+      Dr = SQLiteDr(Conn, "SELECT * FROM Control")
 
-    Dr.Close()
-    Dr.Dispose()
-    Conn.Close()
-    Conn.Dispose()
+      Dr.Read()
+      ' A NULL season reads as 0. CInt fails for values outside the Integer range.
+      Control.Season = CInt(SqlGetValueInt(Dr, "ControlSeason"))
+      Control.SeasonSub = SqlGetValueStr(Dr, "ControlSeasonSub")
+      Control.Orgcode = SqlGetValueStr(Dr, "ControlOrgcode")
+      Control.Extension = SqlGetValueStr(Dr, "ControlExtension")
+      Control.Password = SqlGetValueStr(Dr, "ControlPassword")
+      Control.Driver = SqlGetValueStr(Dr, "ControlDriver")
+
+    Finally
+      If Dr IsNot Nothing Then
+        Dr.Close()
+        Dr.Dispose()
+      End If
+      Conn.Close()
+      Conn.Dispose()
+    End Try
 
     Return Control
 
