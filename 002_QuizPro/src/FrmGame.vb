@@ -779,7 +779,10 @@ Friend Class FrmGame
                     If PublicStyle = EnumQuizProStyle.Quizmaster Then Wait(1, True)
                     AutoNext = True
                 Case PublicStyle = EnumQuizProStyle.Quizmaster
+                    ' The next item is laid out but not read; Go reads it.
                     Status = EnumQuizProStatus.Waiting
+                    QuizproAdvanceNext(AutoNext)
+                    Exit Sub
             End Select
             QuizproAdvance(AutoNext)
         End If
@@ -1501,6 +1504,7 @@ Friend Class FrmGame
                                            MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
                             PictureBoxHiliteGame.Clear()
                             LstWordBank.Items.Clear()
+                            TimesUp = False
                             ScoreCount = 0
                             RightCount = 0
                             WrongCount = 0
@@ -1720,19 +1724,19 @@ Friend Class FrmGame
 
     ''' <summary>
     ''' Random questions of the same category add their answer words until the bank has at least
-    ''' five entries. Qis keeps any question from being used twice. False words carry key 0, so
-    ''' picking one counts as wrong.
+    ''' five entries, or until every question has been tried. Qis keeps any question from being
+    ''' tried twice. False words carry key 0, so picking one counts as wrong.
     ''' </summary>
     Private Sub WordBankFalseAnswers_JBQ()
         Dim Qis() As Boolean
         ReDim Qis(PublicFalseQds.GetUpperBound(0))
 
         'We should never use a GYM question twice...Label them
-        Do Until LstWordBank.Items.Count >= 5
+        Do Until LstWordBank.Items.Count >= 5 OrElse Array.IndexOf(Qis, False) = -1
             Dim Qi As Integer = RandomGet(0, PublicFalseQds.GetUpperBound(0))
 
             'if the qd has been used already or the qd is not the same category as the one we are searching for, try again...
-            If Qis(Qi) OrElse Not PublicFalseQds(Qi).Category = GameQd.Category Then Continue Do
+            If Qis(Qi) OrElse Not PublicFalseQds(Qi).Category = GameQd.Category Then Qis(Qi) = True : Continue Do
             Dim TmpQd As ModQues.StructQuesQd = PublicFalseQds(Qi)
             With TmpQd
                 .Answer = .Answer.ToUpper
@@ -1865,13 +1869,13 @@ Friend Class FrmGame
                 QuizProDraw(CurrentlyStudying)
                 ScoreRightDo()
                 ' This draws the current word before WordsCount is raised. A result of 3 finishes
-                ' the item; any other result advances.
+                ' the item, 2 offers the answer phase just loaded, and any other result advances.
                 If WordsCount = GameParseMax Then
-                    If QuizproContinue() = 3 Then
-                        WordBankCheckIfFinished()
-                    Else
-                        QuizproAdvance(True)
-                    End If
+                    Select Case QuizproContinue()
+                        Case 3 : WordBankCheckIfFinished()
+                        Case 2 : QuadWordsProcess()
+                        Case Else : QuizproAdvance(True)
+                    End Select
                 Else
                     WordsCount += 1
                     QuadWordsProcess()

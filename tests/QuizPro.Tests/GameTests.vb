@@ -129,6 +129,69 @@ Public Class GameTests
     End Sub
 
     ''' <summary>
+    ''' After the last answer word Study's Quizmaster lays out the next question and waits for Go
+    ''' (here each answer word is given by Hint).
+    ''' </summary>
+    <Fact>
+    Public Sub QuizmasterWaitsForGoAfterEachQuestion()
+        Using Game As FrmGame = Open(Mdi.MnuStudy, EnumQuizProTarget.Questions, EnumQuizProStyle.Quizmaster, Sub(Start) Start.RadAnswerStyleWordBank.Checked = True)
+            Wait(1, True)
+            Game.ButGo.PerformClick()
+            For I As Integer = 1 To 50
+                If Not Game.ButHint.Enabled Then Exit For
+                Game.ButHint.PerformClick()
+            Next
+            Assert.True(Game.ButGo.Enabled)
+            Assert.Equal(1, Game.LsvExIndex.SelectedIndices(0))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Only two questions are of the kind "When", and their answers give four words between them:
+    ''' the word bank shows those four.
+    ''' </summary>
+    <Fact>
+    Public Sub StudyOffersTheWordsThereAreWhenTheKindHasFewerThanFive()
+        Using Game As FrmGame = Open(Mdi.MnuStudy, EnumQuizProTarget.Questions, EnumQuizProStyle.Answer,
+                                     Sub(Start)
+                                         Start.RadAnswerStyleWordBank.Checked = True
+                                         For Each Item As ListViewItem In Start.LsvExQuesFilter0.Items
+                                             Item.Checked = Item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Any(Function(S) S.Text = "When")
+                                         Next
+                                     End Sub)
+            Assert.Equal({"IN", "SPRING", "SUMMER", "THE"}, Game.LstWordBank.Items.Cast(Of Object).Select(Function(Item) Item.ToString.Trim).OrderBy(Function(W) W).ToArray)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Repeat mode: when time is up, OK plays the session again, and its answers score as before.
+    ''' </summary>
+    <Fact>
+    Public Sub PracticeRepeatedAfterTimeIsUpScoresAgain()
+        Try
+            Using Game As FrmGame = Open(Mdi.MnuPractice, EnumQuizProTarget.Memorys, EnumQuizProStyle.Answer,
+                                         Sub(Start)
+                                             Start.ChkRepeatMode.Checked = True
+                                             Start.RadAnswerStyleWordBank.Checked = True
+                                         End Sub)
+                Dim Answer = Sub()
+                                 Game.LstWordBank.SelectedIndex = Game.LstWordBank.FindStringExact(" " & Game.GameParse(1).Word.ToUpper)
+                                 GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Game.LstWordBank, {EventArgs.Empty})
+                             End Sub
+                Answer()
+                Assert.Equal("100", Game.LabScore.Text)
+                GetType(FrmGame).GetField("TimeStart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Game, Date.Now.AddHours(-1))
+                Dim Shown As List(Of String) = Drive(Sub() Pump(Function() Game.LabScore.Text = "0"))
+                Assert.Equal({"Your score was: 100." & vbCrLf & vbCrLf & "Click OK to repeat this practice session.", "Ready? Click OK to start time and begin!"}, Shown)
+                Answer()
+                Assert.Equal("100", Game.LabScore.Text)
+            End Using
+        Finally
+            SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = False
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Clicks Item of FrmMdi's menu, checks Target and Style in FrmStart, lets Choose change more,
     ''' clicks OK (and OK on the profile for Compete) and returns the game that opens.
     ''' </summary>
