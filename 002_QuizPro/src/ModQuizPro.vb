@@ -198,9 +198,9 @@ Module ModQuizPro
         .Who = sWho
         .Score = iScore
         ' The timestamp must have at least 14 characters: year in 0-3, month in 4-5, day in 6-7,
-        ' then hours, minutes and seconds in two-digit pairs. They are rebuilt as a month/day/year
-        ' time literal. A shorter string makes Substring throw and ends the parse here.
-        .QuizDateTime = CDate("#" & sWhen.Substring(4, 2) & "/" & sWhen.Substring(6, 2) & "/" & sWhen.Substring(0, 4) & " " & sWhen.Substring(8, 2) & ":" & sWhen.Substring(10, 2) & ":" & sWhen.Substring(12, 2) & "#")
+        ' then hours, minutes and seconds in two-digit pairs, read in that fixed order whatever the
+        ' culture. A shorter string makes Substring throw and ends the parse here.
+        .QuizDateTime = Date.ParseExact(sWhen.Substring(0, 14), "yyyyMMddHHmmss", System.Globalization.DateTimeFormatInfo.InvariantInfo)
         .PostSource = QuizProCodeToPostSource(sSource)
         .Check = iCheck
 

@@ -188,4 +188,20 @@ Public Class ScoresTests
         Assert.Equal(3, Count)
     End Sub
 
+    ' A score of 14 September is listed the same where the day is written before the month.
+    <Fact> Public Sub MyScoresListsAScoreWhereTheDayComesFirst()
+        Save(Anna, EnumQuizProStyle.Completion, 900)
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Using Mdi As New FrmMdi
+                Mdi.Show()
+                Mdi.MnuMyScores.PerformClick()
+                Assert.Equal({"Verses / Completion 1 900 " & Anna}, Rows(Mdi.MdiChildren.OfType(Of FrmScores).Single))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
 End Class
