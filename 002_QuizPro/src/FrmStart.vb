@@ -489,6 +489,7 @@ Friend Class FrmStart
     Private Sub StartSelectQues()
         UpdateCursor(True, Cursors.WaitCursor)
         UpdateMessage(True, 1)
+        PublicQds = Nothing
         GameQuesFile = ModQues.QuesFileOfficial
         Dim SortOrder As EnumSortOrder = EnumSortOrder.Chrono
         Select Case ModCommon.ModInfo.Orgcodex
