@@ -89,7 +89,7 @@ Public Class FrmProfile
             MessageBox.Show(Message, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             e.CancelEdit = True
             ' Reopen the edit so the player must enter a valid ID before leaving the label.
-            LsvExIds.CheckedItems(0).BeginEdit()
+            LsvExIds.Items(e.Item).BeginEdit()
             Exit Sub
         End If
     End Sub
