@@ -47,8 +47,8 @@ Public Class CustomTip
        Reflection.BindingFlags.Instance Or _
        Reflection.BindingFlags.NonPublic).GetValue(Tip), NativeWindow)
 
-      ' Get the current window style and add the no-prefix style
-      style = Win32.GetWindowLong(win.Handle, Win32.GWL_STYLE)
+      ' Add the current window style and the no-prefix style to the style passed
+      style = style Or Win32.GetWindowLong(win.Handle, Win32.GWL_STYLE)
       style = style Or EnumToolTipStyle.TTS_NOPREFIX
 
       ' Add the new style

@@ -9,8 +9,9 @@ Public Module ModSpeech
   Public SpeechSpeaking As Boolean
 
   ''' <summary>
-  ''' Voicex is a zero-based position in GetInstalledVoices order. A value past the end keeps the
-  ''' current voice. Rate must lie between -10 and 10 for SpeechSynthesizer.
+  ''' Voicex is a zero-based position in GetInstalledVoices order, counting only non-sample voices
+  ''' as SpeechLoad numbers them. A value past the end keeps the current voice. Rate must lie
+  ''' between -10 and 10 for SpeechSynthesizer.
   ''' </summary>
   Sub SpeechInit(ByRef Speech As SpeechSynthesizer, ByVal Voicex As Integer, ByVal Rate As Integer)
     'Purpose: Reset the speech object to a given voice and rate
@@ -23,6 +24,7 @@ Public Module ModSpeech
     'select the voice
     Dim Temp As Integer
     For Each SpeechVoice As InstalledVoice In Speech.GetInstalledVoices
+      If SpeechVoice.VoiceInfo.Name.ToUpper.IndexOf("SAMPLE") >= 0 Then Continue For
       If Temp = Voicex Then
         Speech.SelectVoice(SpeechVoice.VoiceInfo.Name)
         Exit For
@@ -49,6 +51,7 @@ Public Module ModSpeech
     Try
 
       SpeechSpeaking = True
+      RemoveHandler Speech.SpeakCompleted, AddressOf Speech_SpeakCompleted
       AddHandler Speech.SpeakCompleted, AddressOf Speech_SpeakCompleted
       ' Any speech already queued is cancelled, so only this text plays.
       Speech.SpeakAsyncCancelAll()
@@ -81,9 +84,9 @@ Public Module ModSpeech
   End Sub
 
   Private Sub Speech_SpeakCompleted(ByVal sender As Object, ByVal e As SpeakCompletedEventArgs)
-    'ends the wait loop in SpeechSpeak
+    'ends the wait loop in SpeechSpeak; a prompt cancelled by a later one does not end its wait
 
-    SpeechSpeaking = False
+    If Not e.Cancelled Then SpeechSpeaking = False
 
   End Sub
 
