@@ -369,7 +369,6 @@ Partial Module ModCommon
 
    Public Function ComputerNameGet() As String
       ComputerNameGet = String.Empty
-      Dim WI As Security.Principal.WindowsIdentity = Security.Principal.WindowsIdentity.GetCurrent
       Dim Pivot() As String
       ' The identity's first part names the account's domain, which is the computer only for a
       ' local account, so the name is the computer's own.
