@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # tests/servers/smtp.sh start|stop
-# Local SMTP server for trouble reports sent through EmailSend (ModCommon.14.vb): Debian's aiosmtpd on
+# Local SMTP server for trouble reports sent through EmailSend (ModCommon.ProgramDivisionsAndMail.vb): Debian's aiosmtpd on
 # 127.0.0.1:587 with STARTTLS required, a certificate from a CA made here at start and trusted by Mono
 # for this HOME only (cert-sync --user), and a hosts entry that points the host EmailSend names here.
 # Messages land in the maildir $STATE/mail (new/). stop ends the server and undoes the hosts entry and

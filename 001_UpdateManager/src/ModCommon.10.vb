@@ -1,2 +1,0 @@
-Partial Module ModCommon
-End Module

@@ -1,6 +1,0 @@
-Imports System.Reflection
-Imports System.Math
-Imports System.IO.Compression
-
-Partial Module ModCommon
-End Module

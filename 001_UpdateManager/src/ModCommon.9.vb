@@ -1,6 +1,0 @@
-Imports System.Drawing.Drawing2D
-Imports System.Drawing.Imaging
-
-Partial Module ModCommon
-
-End Module
