@@ -4,7 +4,7 @@ Imports System.Drawing.Imaging
 Partial Module ModCommon
     Public Sub StripImage(ByRef Tsm As ToolStripItem, ByRef Tsb As ToolStripItem, ByRef Iml As ImageList, Key As String, Optional Text As String = "")
         Dim Idx As Integer
-        Dim TspName As String
+        Dim TipText As String
         'get tooltip text
         If Iml IsNot Nothing Then
             Idx = ImageListGetIndex(Iml, Key)
@@ -13,17 +13,17 @@ Partial Module ModCommon
                 If Tsb IsNot Nothing Then Tsb.Image = Iml.Images(Idx)
             End If
         End If
-        TspName = String.Empty
+        TipText = String.Empty
         If Tsm IsNot Nothing Then
             ' The tooltip comes from the menu caption without "..." and the "&" mnemonic, taken
             ' before Text replaces the caption. A button without a menu gets an empty tooltip.
-            TspName = Tsm.Text.Replace("...", "")
-            TspName = TspName.Replace("&", "")
+            TipText = Tsm.Text.Replace("...", "")
+            TipText = TipText.Replace("&", "")
             If Text <> "" Then Tsm.Text = Text
         End If
         'Skip menu if not provided
         If Tsb IsNot Nothing Then
-            Tsb.ToolTipText = TspName
+            Tsb.ToolTipText = TipText
             If Text <> "" Then Tsb.Text = Text
         End If
     End Sub
@@ -34,12 +34,12 @@ Partial Module ModCommon
         Dim exts As EnumExt() = {EnumExt.png, EnumExt.bmp, EnumExt.None}
         ' The png key is tried first, then bmp, then the bare key. The first hit wins, and an
         ' empty string means none matched.
-        For Each i As EnumExt In exts
-            Dim S As Object = Key
-            If i <> EnumExt.None Then S &= ExtWithDot(i)
-            idx = Iml.Images.IndexOfKey(S)
+        For Each Ext As EnumExt In exts
+            Dim KeyWithExt As String = Key
+            If Ext <> EnumExt.None Then KeyWithExt &= ExtWithDot(Ext)
+            idx = Iml.Images.IndexOfKey(KeyWithExt)
             If idx >= 0 Then
-                mRet = S
+                mRet = KeyWithExt
                 Exit For
             End If
         Next
@@ -47,16 +47,16 @@ Partial Module ModCommon
     End Function
     Public Function ImageListGetIndex(Iml As ImageList, Key As String) As Integer
         Dim idx As Integer = -1
-        Dim S As String
+        Dim KeyWithExt As String
         Key = Truncate(Key, ".", "")
         Dim exts As EnumExt() = {EnumExt.png, EnumExt.bmp, EnumExt.None}
         ' The lookup order matches ImageListGetKey. -1 means no match.
-        For Each i As EnumExt In exts
-            S = Key
-            If i <> EnumExt.None Then S &= ExtWithDot(i)
-            Dim idx2 As Integer = Iml.Images.IndexOfKey(S)
-            If idx2 >= 0 Then
-                idx = idx2
+        For Each Ext As EnumExt In exts
+            KeyWithExt = Key
+            If Ext <> EnumExt.None Then KeyWithExt &= ExtWithDot(Ext)
+            Dim idxKey As Integer = Iml.Images.IndexOfKey(KeyWithExt)
+            If idxKey >= 0 Then
+                idx = idxKey
                 Exit For
             End If
         Next
