@@ -5,15 +5,13 @@ Imports System.IO.Compression
 
 Partial Module ModCommon
     Public Function FileFilter(ByVal Exts As EnumExt(), TypeDescrip As String) As String
-        Dim Opt As String = String.Empty
-        Dim mRet As String
-        For Each x As EnumExt In Exts
-            StringAddDelim(Opt, ";")
-            Opt &= "*" & ExtWithDot(x)
+        Dim Patterns As String = String.Empty
+        For Each Ext As EnumExt In Exts
+            StringAddDelim(Patterns, ";")
+            Patterns &= "*" & ExtWithDot(Ext)
         Next
         ' The description shows the same semicolon-joined patterns that the filter matches.
-        mRet = TypeDescrip & " (" & Opt & ")|" & Opt
-        Return mRet
+        Return TypeDescrip & " (" & Patterns & ")|" & Patterns
     End Function
     Public Function FileFilter(Ext As EnumExt) As String
         Return ExtDescrip(Ext) & "|*" & ExtWithDot(Ext)

@@ -9,8 +9,8 @@ Partial Module ModCommon
         Dim mRet As String = Arg
         ' Only these nine characters are removed.
         Dim chrInvalid() As String = {"\", "/", ":", "*", "?", "<", ">", "|", Chr(34)}
-        For Each i As String In chrInvalid
-            mRet = mRet.Replace(i, "")
+        For Each Invalid As String In chrInvalid
+            mRet = mRet.Replace(Invalid, "")
         Next
         Return mRet
     End Function
@@ -26,10 +26,8 @@ Partial Module ModCommon
         Return mRet
     End Function
     Public Function FileGetDirectory(Arg As String) As String
-        Dim mRet As String = String.Empty
         Dim fi As FileInfo = New FileInfo(Arg)
-        mRet = fi.DirectoryName
-        Return mRet
+        Return fi.DirectoryName
     End Function
     Public Sub FileWriteAllText(File As String, Data As String, Append As Boolean)
         ' The target is recorded before writing, so a failed write can be traced to this file.
