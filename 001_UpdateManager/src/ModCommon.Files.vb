@@ -44,8 +44,7 @@ Partial Module ModCommon
     Public Function FileGetVersionInfo(Filename As String) As Version
         ' 4 part version in project properties.  works only for dotnet format (as opposed to obsolete win32 format version info)
         Dim an As AssemblyName = AssemblyName.GetAssemblyName(Filename)
-        Dim vn As Version = an.Version
-        Return vn
+        Return an.Version
     End Function
     Public Function FileRead(File As String, TargetStartsWithTag As String, RemoveTag As Boolean) As List(Of String)
         Dim mRet As New List(Of String)
@@ -59,8 +58,7 @@ Partial Module ModCommon
     End Function
     Public Function FileWithOrgcode(ByVal Arg As String) As String
         ' Appends a space and the enum member name of OrgCodex.
-        Dim mRet As String = Arg & " " & OrgCodex.ToString
-        Return mRet
+        Return Arg & " " & OrgCodex.ToString
     End Function
     Public Function FileElipses(ByVal Directory As String, ByVal File As String)
         Dim S As String = String.Empty
@@ -92,7 +90,7 @@ Partial Module ModCommon
         Dim Ans As DialogResult
         Dim fsi As FileInfo
         Dim chk As FileInfo
-        Dim S As String, S2 As String
+        Dim BaseName As String, PathNew As String
         With Cdl
             If .Title = "" Then .Title = "New"
             .InitialDirectory = PathTemp
@@ -109,19 +107,19 @@ Partial Module ModCommon
             Ans = Cdl.ShowDialog()
             If Ans <> DialogResult.OK Then Exit Do
             fsi = New FileInfo(Cdl.FileName)
-            S = FileNameEdit(fsi.Name, True)
+            BaseName = FileNameEdit(fsi.Name, True)
             ' The path is rebuilt with Ext, so the existence check uses Ext whatever extension was
             ' typed.
-            S2 = fsi.Directory.ToString & "\" & S & "." & Ext.ToString
-            S2 = StringReplaceAll(S2, "\\", "\")
-            If IndexOfCount(S, ".") > 0 Then
-                MessageBox.Show("Cannot use . in file name, other than the extension:" & vbCrLf & S, ProgTitle,
+            PathNew = fsi.Directory.ToString & "\" & BaseName & "." & Ext.ToString
+            PathNew = StringReplaceAll(PathNew, "\\", "\")
+            If IndexOfCount(BaseName, ".") > 0 Then
+                MessageBox.Show("Cannot use . in file name, other than the extension:" & vbCrLf & BaseName, ProgTitle,
                                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 ' The dialog reopens with the rejected name for editing.
-                Cdl.FileName = S
+                Cdl.FileName = BaseName
                 Continue Do
             End If
-            chk = New FileInfo(S2)
+            chk = New FileInfo(PathNew)
             If chk.Exists Then
                 Dim dup As Boolean = False
                 If FilesOpened IsNot Nothing Then
@@ -164,9 +162,9 @@ Partial Module ModCommon
             }
         Dim i As Integer
         Dim fsi As FileInfo = New FileInfo(Arg)
-        Dim x As EnumExt = ExtGet(fsi.Name)
+        Dim Ext As EnumExt = ExtGet(fsi.Name)
         ' Only the qdata, ques and qpro extensions count as updateable.
-        i = Array.IndexOf(arr, x)
+        i = Array.IndexOf(arr, Ext)
         If i >= 0 Then mRet = True
         Return mRet
     End Function
@@ -187,7 +185,7 @@ Partial Module ModCommon
             ' FileName is used as the key within the FileVersions settings file.
             .Key = FileName
             .Type = ModSettingsFile.EnumSettingsType.Int
-            ModSettingsFile.SettingsRead(0, FileVersions, Arr)
+            ModSettingsFile.SettingsRead(EnumSettingsId.Main, FileVersions, Arr)
             mRet = Arr(0, 0).Int
         End With
         Return mRet
