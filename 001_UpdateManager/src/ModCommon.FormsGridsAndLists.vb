@@ -92,8 +92,7 @@ Partial Module ModCommon
         Return Retval
     End Function
     Public Function FormFromControl(Cnt As Control) As Control
-        Dim Retval As New Control
-        Retval = Cnt
+        Dim Retval As Control = Cnt
         ' The control itself is returned if its name starts with "FRM" in any case. The caller
         ' must pass a control that has such an ancestor.
         Do Until Retval.Name.ToUpper.StartsWith("FRM")
@@ -291,23 +290,23 @@ Partial Module ModCommon
     End Sub
     Public Sub LsvAutoSizeWidth(Lsv As ListView)
         If Lsv.Columns.Count > 0 Then
-            Dim Retval As Integer = 4
+            Dim Width As Integer = 4
             ' Scroll bar space is kept whenever the list is scrollable, needed or not.
-            If Lsv.Scrollable Then Retval += SystemInformation.VerticalScrollBarWidth
+            If Lsv.Scrollable Then Width += SystemInformation.VerticalScrollBarWidth
             For Index As Integer = 0 To Lsv.Columns.Count - 1
-                Retval += Lsv.Columns(Index).Width
+                Width += Lsv.Columns(Index).Width
             Next
-            Lsv.Width = Retval
+            Lsv.Width = Width
         End If
     End Sub
     Public Sub LsvAutoSizeHeight(Lsv As ListView)
         If Lsv.Items.Count > 0 Then
-            Dim Retval As Integer
+            Dim Height As Integer
             ' The checkbox column width serves as the header height allowance. E.g. 5 items with a
             ' header: 20 + 5 * 18 = 110.
-            If Lsv.HeaderStyle <> ColumnHeaderStyle.None Then Retval = IndexColWidthCheckbox
-            Retval += Lsv.Items.Count * 18
-            Lsv.Height = Retval
+            If Lsv.HeaderStyle <> ColumnHeaderStyle.None Then Height = IndexColWidthCheckbox
+            Height += Lsv.Items.Count * 18
+            Lsv.Height = Height
         End If
     End Sub
     Public Sub LsvSelect(ByRef Lsv As ListView, Index As Integer)
@@ -434,7 +433,6 @@ Partial Module ModCommon
     Public Function RtxXySelstart(Rtx As RichTextBox, x As Single, y As Single) As Integer
         ' The Single coordinates are rounded to whole pixels.
         Dim pt As Point = New Point(x, y)
-        Dim nIndex As Integer = Rtx.GetCharIndexFromPosition(pt)
-        Return nIndex
+        Return Rtx.GetCharIndexFromPosition(pt)
     End Function
 End Module
