@@ -379,8 +379,8 @@ Partial Module ModCommon
       ComputerNameGet = Pivot(0)
       Dim Dest As String = String.Empty
       For Ix As Integer = 0 To ComputerNameGet.Length - 1
-         Dim Asc As String = ComputerNameGet.Substring(Ix, 1)
-         If IsAlpha(Asc, "") Or IsNumeric(Asc) Then Dest &= Asc
+         Dim Character As String = ComputerNameGet.Substring(Ix, 1)
+         If IsAlpha(Character, "") Or IsNumeric(Character) Then Dest &= Character
       Next
       ComputerNameGet = Dest
    End Function
@@ -390,9 +390,9 @@ Partial Module ModCommon
       ' EnumProgId.UpdateManager.ToString gives the member name, so only files named
       ' "UpdateManager *" are looked at. GetFiles throws if PathAppDataLogs does not exist.
       For Each FI As FileInfo In DI.GetFiles(EnumProgId.UpdateManager.ToString & " *")
-         Dim DateDiff As Integer = CInt(DateAndTime.DateDiff(DateInterval.Day, FI.LastWriteTime, DateTime.Now))
-         ' A file goes only when DateDiff is 8 or more days, so a log exactly 7 days old is kept.
-         If DateDiff > 7 Then FI.Delete()
+         Dim DaysOld As Integer = CInt(DateAndTime.DateDiff(DateInterval.Day, FI.LastWriteTime, DateTime.Now))
+         ' A file goes only when DaysOld is 8 or more, so a log exactly 7 days old is kept.
+         If DaysOld > 7 Then FI.Delete()
       Next
    End Sub
 
