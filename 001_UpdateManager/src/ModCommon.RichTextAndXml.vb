@@ -37,7 +37,7 @@ Partial Module ModCommon
         Dim Oldstart As Long
         Dim OldLen As Long
         Dim StStart As Long
-        Dim chr As String
+        Dim Ch As String
         Dim s As Long
         Dim w As Long
         Dim ww As Long
@@ -57,8 +57,8 @@ Partial Module ModCommon
         Do While Not s < 0
             RtxChar(Rtx, s, StStart + 1)
             If Rtx.SelectedText = "" Then Exit Do
-            chr = Rtx.SelectedText.Substring(0, 1)
-            If Not IsNumeric(chr) And (chr = vbTab Or chr = " " Or chr = vbLf Or (Not AllowPunctFlag And Not IsAlpha(chr, "") And "'-+_".IndexOf(chr) = -1)) Then
+            Ch = Rtx.SelectedText.Substring(0, 1)
+            If Not IsNumeric(Ch) And (Ch = vbTab Or Ch = " " Or Ch = vbLf Or (Not AllowPunctFlag And Not IsAlpha(Ch, "") And "'-+_".IndexOf(Ch) = -1)) Then
                 Exit Do
             End If
             'at this point, check for -- (two dash)
@@ -87,8 +87,8 @@ Partial Module ModCommon
             RtxSel(Rtx, w, ww + 1)
             ' Stop when the selection cannot grow, which means the end of the text was reached.
             If Rtx.SelectedText = String.Empty Or ww + 1 <> Rtx.SelectionLength Then Exit Do
-            chr = Rtx.SelectedText.Substring(Rtx.SelectedText.Length - 1)
-            If Not IsNumeric(chr) And (chr = " " Or chr = vbCr Or chr = vbLf Or (Not AllowPunctFlag And Not IsAlpha(chr, "") And "'-+_".IndexOf(chr) = -1)) Then
+            Ch = Rtx.SelectedText.Substring(Rtx.SelectedText.Length - 1)
+            If Not IsNumeric(Ch) And (Ch = " " Or Ch = vbCr Or Ch = vbLf Or (Not AllowPunctFlag And Not IsAlpha(Ch, "") And "'-+_".IndexOf(Ch) = -1)) Then
                 Exit Do
             End If
             'at this point, check for -- (two dash)
@@ -113,21 +113,21 @@ Partial Module ModCommon
         '-1=no length,   >=0 is SelStart of new length
         'at selstart, determine the previous newline+1 for the start of the paragraph
         '   and next newline for end of paragraph.  Any of these two can have no newline
-        Dim pOst As Integer, pOstStart As Integer, pOstLen As Integer
+        Dim ParStart As Integer, ParEnd As Integer, ParLen As Integer
         If Selstart < 0 Then Exit Sub
         ' InStrRev takes a 1-based start and returns a 1-based position, or 0 when there is no
-        ' newline. For example, with "ab" LF "cd" LF "ef" and Selstart 4, it returns 3, pOst
+        ' newline. For example, with "ab" LF "cd" LF "ef" and Selstart 4, it returns 3, ParStart
         ' becomes 4, the next LF is at 5, and RtxSel(3, 2) selects "cd".
-        If Selstart > 0 Then pOst = InStrRev(Rtx.Text, vbLf, Selstart) ' go back to first newline
+        If Selstart > 0 Then ParStart = InStrRev(Rtx.Text, vbLf, Selstart) ' go back to first newline
         'start of paragraph has newline;  increment by 1 to select first character after carriage return;  0 = 1
-        pOst += 1
-        pOstStart = -1
-        If Rtx.Text.Length >= Selstart + 1 Then pOstStart = Rtx.Text.IndexOf(CChar(vbLf), Selstart) ' seek to next newline
-        If pOstStart = -1 Then pOstStart = Rtx.Text.Length + 1
-        pOstLen = pOstStart - pOst
+        ParStart += 1
+        ParEnd = -1
+        If Rtx.Text.Length >= Selstart + 1 Then ParEnd = Rtx.Text.IndexOf(CChar(vbLf), Selstart) ' seek to next newline
+        If ParEnd = -1 Then ParEnd = Rtx.Text.Length + 1
+        ParLen = ParEnd - ParStart
         ' A blank line gives a length of zero or less, so the selection collapses instead.
-        If pOstLen > 0 Then
-            RtxSel(Rtx, pOst - 1, pOstStart - pOst + 1)
+        If ParLen > 0 Then
+            RtxSel(Rtx, ParStart - 1, ParEnd - ParStart + 1)
         Else
             Rtx.SelectionLength = 0
         End If
@@ -235,34 +235,34 @@ Partial Module ModCommon
     End Sub
     Public Function XmlRead(ByVal File As String) As List(Of List(Of StructXmlNode))
         Dim mRet As New List(Of List(Of StructXmlNode))
-        Dim nLevel As List(Of StructXmlNode)
-        Dim nEach As StructXmlNode
-        Dim strMain As String()
-        strMain = My.Computer.FileSystem.ReadAllText(File).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
-        If strMain Is Nothing Then Return mRet
-        nLevel = New List(Of StructXmlNode)
+        Dim Group As List(Of StructXmlNode)
+        Dim Node As StructXmlNode
+        Dim Lines As String()
+        Lines = My.Computer.FileSystem.ReadAllText(File).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        If Lines Is Nothing Then Return mRet
+        Group = New List(Of StructXmlNode)
         ' The parser expects one element per line and one level of grouping. Empty lines were
         ' removed by the split.
-        For Each i As String In strMain
-            i = i.Trim()
+        For Each Line As String In Lines
+            Line = Line.Trim()
             Select Case True
                 ' Any other closing-only line ends the current group and adds it to the result.
-                Case i.StartsWith("<?"), i = "<Root>", i = "</Root>"
+                Case Line.StartsWith("<?"), Line = "<Root>", Line = "</Root>"
                     'expected head lines and the root's close
-                Case i.StartsWith("</")
+                Case Line.StartsWith("</")
                     'Expect only </Node>
-                    mRet.Add(nLevel)
+                    mRet.Add(Group)
                 ' A line with content and a closing tag is a leaf. Its tag is stored without
                 ' brackets.
-                Case i.Contains("</")
-                    i = i.Substring(0, i.IndexOf("</"))
-                    nEach = Nothing
-                    nEach.Value = BracketsDelete("<>", i, nEach.Tag, 0, -1, False)
-                    nEach.Tag = nEach.Tag.Replace("<", "").Replace(">", "")
-                    nLevel.Add(nEach)
+                Case Line.Contains("</")
+                    Line = Line.Substring(0, Line.IndexOf("</"))
+                    Node = Nothing
+                    Node.Value = BracketsDelete("<>", Line, Node.Tag, 0, -1, False)
+                    Node.Tag = Node.Tag.Replace("<", "").Replace(">", "")
+                    Group.Add(Node)
                 ' Any other opening line starts a new group.
                 Case Else
-                    nLevel = New List(Of StructXmlNode)
+                    Group = New List(Of StructXmlNode)
             End Select
         Next
         Return mRet
@@ -270,10 +270,10 @@ Partial Module ModCommon
     Public Function XmlGet(ByVal Nodes As List(Of StructXmlNode), Tag As String) As String
         Dim mRet As String = String.Empty
         If Nodes.Count > 0 Then
-            For Each i As StructXmlNode In Nodes
+            For Each Node As StructXmlNode In Nodes
                 ' The first matching tag wins. Without a match an empty string is returned.
-                If i.Tag = Tag Then
-                    mRet = i.Value
+                If Node.Tag = Tag Then
+                    mRet = Node.Value
                     Exit For
                 End If
             Next
