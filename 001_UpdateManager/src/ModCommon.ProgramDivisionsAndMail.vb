@@ -29,12 +29,12 @@ Partial Module ModCommon
     End Function
 
     Public Function DivisionSub(Division As EnumDivision) As String
-        Dim Lista() As String
+        Dim Parts() As String
 
         DivisionSub = String.Empty
 
-        Lista = Division.ToString.Split("_")
-        If Lista.Length > 1 Then DivisionSub = Lista(1)
+        Parts = Division.ToString.Split("_")
+        If Parts.Length > 1 Then DivisionSub = Parts(1)
     End Function
 
     Public Function DivisionMain() As EnumDivision
@@ -188,7 +188,7 @@ Partial Module ModCommon
 #Region "INI"
     Public Function IniRead(File As String, Tag As String) As String()
         Dim IniFile As FileInfo
-        Dim Lista() As String
+        Dim Lines() As String
         Dim Index As Integer
         Dim Found As Boolean
 
@@ -196,17 +196,17 @@ Partial Module ModCommon
 
         IniFile = New FileInfo(File)
         If IniFile.Exists Then
-            Lista = My.Computer.FileSystem.ReadAllText(File).Split(New String() {vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
+            Lines = My.Computer.FileSystem.ReadAllText(File).Split(New String() {vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
 
-            For Each Argument As String In Lista
+            For Each Line As String In Lines
                 Select Case True
-                    Case Argument.ToUpper = Tag.ToUpper
+                    Case Line.ToUpper = Tag.ToUpper
                         Found = True
-                    Case Argument.Substring(0, 1) = "["
+                    Case Line.Substring(0, 1) = "["
                         If Found Then Exit For
                     Case Found
                         ReDim Preserve Result(Index)
-                        Result(Index) = Argument
+                        Result(Index) = Line
                         Index += 1
                 End Select
             Next
@@ -228,15 +228,15 @@ Partial Module ModCommon
     End Sub
 
     Public Function MessageText(Arg As String) As String
-        Dim Enum1 As EnumMessage
+        Dim MessageId As EnumMessage
         MessageText = String.Empty
 
         If IsNumeric(Arg) AndAlso CDbl(Arg) <= 1000 Then
-            Enum1 = CInt(Val(Arg))
-            Select Case Enum1
+            MessageId = CInt(Val(Arg))
+            Select Case MessageId
                 Case EnumMessage.None
                 Case Else
-                    MessageText = Enum1.ToString & "..."
+                    MessageText = MessageId.ToString & "..."
             End Select
         Else
             MessageText = Arg
@@ -303,8 +303,7 @@ Partial Module ModCommon
                 If Arg.Substring(Arg.Length - 1) = " " Then Arg = " " & Arg.TrimEnd
                 Dim ranges(0) As CharacterRange
                 ranges(0) = New CharacterRange(0, Arg.Length)
-                Dim sf = New StringFormat
-                sf = StringFormat.GenericTypographic
+                Dim sf As StringFormat = StringFormat.GenericTypographic
                 sf.SetMeasurableCharacterRanges(ranges)
                 MeasureTextWidth = g.MeasureString(Arg, FontTemp, 9999999, sf).Width
         End Select
@@ -336,19 +335,19 @@ Partial Module ModCommon
     End Sub
 
     Public Sub DrawStringShrink(g As Graphics, Arg As String, InFont As Font, InBrush As Brush, Rect As Rectangle, Sf As StringFormat, Gap As Single)
-        Dim FontSizeNew As Font
+        Dim FontNew As Font
         Dim FontSize As Single
-        Dim ImgSize As SizeF
+        Dim TextSize As SizeF
 
         FontSize = InFont.Size
         Do
-            FontSizeNew = New Font(InFont.Name, FontSize, InFont.Style)
-            ImgSize = g.MeasureString(Arg, FontSizeNew)
-            If ImgSize.Width <= Rect.Width - Gap And ImgSize.Height <= Rect.Height - Gap Then Exit Do
+            FontNew = New Font(InFont.Name, FontSize, InFont.Style)
+            TextSize = g.MeasureString(Arg, FontNew)
+            If TextSize.Width <= Rect.Width - Gap And TextSize.Height <= Rect.Height - Gap Then Exit Do
             FontSize -= 0.25
         Loop
 
-        g.DrawString(Arg, FontSizeNew, InBrush, Rect, Sf)
+        g.DrawString(Arg, FontNew, InBrush, Rect, Sf)
     End Sub
 
     Public Function ProgTitle() As String
@@ -369,8 +368,8 @@ Partial Module ModCommon
     Public Function ProgIdGet(Arg As String) As EnumProgId
         ProgIdGet = -1
 
-        For Each ArgTemp As EnumProgId In [Enum].GetValues(GetType(EnumProgId))
-            If ArgTemp.ToString = Arg Then Return ArgTemp
+        For Each Id As EnumProgId In [Enum].GetValues(GetType(EnumProgId))
+            If Id.ToString = Arg Then Return Id
         Next
     End Function
 
@@ -564,49 +563,47 @@ Partial Module ModCommon
     End Function
 
     Public Function FontSet(Fontname As String, Fontsize As Single, Bold As Boolean, Italic As Boolean, Underline As Boolean) As Font
-        Dim FontStyle1 As FontStyle
+        Dim Style As FontStyle
 
-        FontStyle1 = FontStyle.Regular
-        If Bold Then FontStyle1 = FontStyle.Bold
-        If Italic Then FontStyle1 = FontStyle1 Or FontStyle.Italic
-        If Underline Then FontStyle1 = FontStyle1 Or FontStyle.Underline
-        Return New Font(Fontname, Fontsize, FontStyle1)
+        Style = FontStyle.Regular
+        If Bold Then Style = FontStyle.Bold
+        If Italic Then Style = Style Or FontStyle.Italic
+        If Underline Then Style = Style Or FontStyle.Underline
+        Return New Font(Fontname, Fontsize, Style)
     End Function
 
     Public Function FontsizeGetAdjusted(g As Graphics, Font As Font, WidthMax As Single, HeightMax As Single, Padding As Single, Arg As String) As Single
         Dim FontNew As Font
         Dim Fontsize As Single
-        Dim SizeF1 As SizeF
+        Dim TextSize As SizeF
 
         Fontsize = Font.Size
         Do
             FontNew = New Font(Font.Name, Fontsize, Font.Style)
-            SizeF1 = g.MeasureString(Arg, FontNew)
-            If SizeF1.Width < WidthMax - Padding And SizeF1.Height < HeightMax - Padding Then Exit Do
+            TextSize = g.MeasureString(Arg, FontNew)
+            If TextSize.Width < WidthMax - Padding And TextSize.Height < HeightMax - Padding Then Exit Do
             Fontsize -= 0.5
         Loop
         Return Fontsize
     End Function
 
     Public Function FontsizeRound(Fontsize As Single) As Single
-        Dim Argument As Single
-        Dim Fixed As Single
+        Dim Fraction As Single
 
         Fontsize = IntegerRoundUD(Fontsize, 1, True)
 
-        Argument = Fontsize - Math.Truncate(Fontsize)
+        Fraction = Fontsize - Math.Truncate(Fontsize)
 
-        Fixed = Argument
         Select Case True
-            Case Fixed <= 0.3F
-                Argument = 0
-            Case Fixed <= 0.6F
-                Argument = 0.5
+            Case Fraction <= 0.3F
+                Fraction = 0
+            Case Fraction <= 0.6F
+                Fraction = 0.5
             Case Else
-                Argument = 1
+                Fraction = 1
         End Select
 
-        Fontsize = Math.Truncate(Fontsize) + Argument
+        Fontsize = Math.Truncate(Fontsize) + Fraction
 
         Return Fontsize
     End Function
