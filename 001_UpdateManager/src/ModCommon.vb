@@ -499,8 +499,7 @@ Partial Module ModCommon
         ' When Versions.txt is missing, the build number is read from and saved to
         ' VersionsAlternate.txt instead.
         If Not FileVersionsCurrent.Exists Then
-            Dim FileVersionsAltername As String = folderAllUsers & "\VersionsAlternate" & ExtWithDot(EnumExt.txt)
-            FileVersions = FileVersionsAltername
+            FileVersions = folderAllUsers & "\VersionsAlternate" & ExtWithDot(EnumExt.txt)
         End If
         Dim appVersionSaved As Integer = FileGetVersionFromSettings(My.Application.Info.AssemblyName & ExtWithDot(EnumExt.exe))
         ' The build number is rewritten only when it differs from the saved one. A failed save is
@@ -529,8 +528,8 @@ Partial Module ModCommon
                 Pattern = "Org *.datadb"
         End Select
         ' Pattern stays empty for orgs other than SM, SY, VB and OVBQ.
-        Dim Diordrivers As New System.IO.DirectoryInfo(PathProgFiles)
-        Dim Filist As System.IO.FileInfo() = Diordrivers.GetFiles(Pattern)
+        Dim DiDrivers As New System.IO.DirectoryInfo(PathProgFiles)
+        Dim Filist As System.IO.FileInfo() = DiDrivers.GetFiles(Pattern)
         For Each Fibracketdriver As System.IO.FileInfo In Filist
             Dim Driver As String = String.Empty
             Truncate(Fibracketdriver.Name, " ", Driver)
@@ -546,7 +545,7 @@ Partial Module ModCommon
     ''' </summary>
     Public Function SeasonSubFromSeason(Arg As String) As String
         Dim SeasonSub As String = String.Empty
-        If Arg.ToString.Length > 4 Then
+        If Arg.Length > 4 Then
             SeasonSub = Arg.Substring(4)
         End If
         Return SeasonSub
