@@ -25,7 +25,7 @@ Partial Module ModCommon
         'Expanded to 7 common word types.
         'IsCommonWordIntro(word)
         'IsCommonWordArticle(word)
-        'IsCommonWordConjuction(word)
+        'IsCommonWordConjunction(word)
         'IsCommonWordPreposition(word)
         'IsCommonWordPronoun(word)
         'IsCommonWordVerb(word)
@@ -39,12 +39,12 @@ Partial Module ModCommon
         ' Arg.
         If y = IsCommonWordIntro(Arg) Then
         ElseIf y = IsCommonWordArticle(Arg) Then
-        ElseIf y = IsCommonWordConjuction(Arg) Then
+        ElseIf y = IsCommonWordConjunction(Arg) Then
         ElseIf y = IsCommonWordPreposition(Arg) Then
         ElseIf y = IsCommonWordPronoun(Arg) Then
         ElseIf y = IsCommonWordVerb(Arg) Then
         ElseIf y = IsCommonWordAdverb(Arg) Then
-        ElseIf y = IsCommonWordDiety(Arg) Then
+        ElseIf y = IsCommonWordDeity(Arg) Then
         Else
             X = False
         End If
@@ -84,8 +84,8 @@ Partial Module ModCommon
         Return X
     End Function
 
-    Public Function IsCommonWordConjuction(Arg As String) As Boolean
-        'IsCommonWordConjuction()
+    Public Function IsCommonWordConjunction(Arg As String) As Boolean
+        'IsCommonWordConjunction()
 
         Dim X As Boolean
         Dim Wordlist() As String = {
@@ -203,8 +203,8 @@ Partial Module ModCommon
         Return X
     End Function
 
-    Public Function IsCommonWordDiety(Arg As String) As Boolean
-        'IsCommonWordDiety()
+    Public Function IsCommonWordDeity(Arg As String) As Boolean
+        'IsCommonWordDeity()
 
         Dim X As Boolean
         Dim Wordlist() As String = {
@@ -240,7 +240,7 @@ Partial Module ModCommon
     End Function
 
     Public Function IsWordContraction(Arg As String) As Boolean
-        'IsWordContrantion()
+        'IsWordContraction()
 
         Dim X As Boolean
 
@@ -468,9 +468,8 @@ Partial Module ModCommon
         If i >= n - 1 Then
             ' Each finished ordering is stored as two-digit fields: {1, 2} yields "01 02" and then
             ' "02 01". Starting with i at 0 and n equal to the length gives n! entries.
-            Dim x As String() = Array.ConvertAll(Integers, Function(e) e.ToString("00"))
-            Dim y As String = Join(x, " ")
-            Permutations.Add(y)
+            Dim Fields As String() = Array.ConvertAll(Integers, Function(e) e.ToString("00"))
+            Permutations.Add(Join(Fields, " "))
         Else
             IntegerArrayPermutations(File, Integers, n, i + 1, Permutations)
             For Z As Integer = i + 1 To n - 1
@@ -845,7 +844,7 @@ Partial Module ModCommon
             ' Lbl1, ...). Cnt must already be sized, and an unmatched name leaves Nothing in that
             ' slot.
             X = Obj.Controls(Arg & i.ToString)
-            Cnt(i) = CType(X, Control)
+            Cnt(i) = X
         Next
     End Sub
 
@@ -873,10 +872,10 @@ Partial Module ModCommon
         Dim SizeLimit As New SizeF(Cbo.Width, 200)
         ' Text wraps at the combo width and is limited to a height of 200, so long items get
         ' taller rows.
-        Dim MyString As SizeF = e.Graphics.MeasureString(Cbo.Items(e.Index).ToString, FontTemp, SizeLimit)
+        Dim TextSize As SizeF = e.Graphics.MeasureString(Cbo.Items(e.Index).ToString, FontTemp, SizeLimit)
 
-        e.ItemHeight = MyString.Height
-        e.ItemWidth = MyString.Width
+        e.ItemHeight = TextSize.Height
+        e.ItemWidth = TextSize.Width
     End Sub
 
     Public Sub CboDrawitem(Cbo As ComboBox, FontTemp As Font, Backcolor As Color, Forecolor As Color, e As DrawItemEventArgs)
