@@ -75,7 +75,7 @@ Module ModFtp2
         Return StartsWith
     End Function
 
-    Function FtpPathForTrackers(ByVal Ftp As Chilkat.Ftp2)
+    Function FtpPathForTrackers(ByVal Ftp As Chilkat.Ftp2) As String
         Return Ftp.Account & "/Trackers/" & Season.ToString & "_" & OrgCodex.ToString & "/"
     End Function
 
@@ -105,22 +105,22 @@ Module ModFtp2
     End Sub
 
     Sub FtpVersionCheckResultDescrip(ByVal GetQuestions As Boolean)
-        Dim Desrip As String = String.Empty
+        Dim Descrip As String = String.Empty
         Dim ShowPopup As Boolean = True
         Select Case FtpResult
-            Case FtpResult.Connecting : Desrip = "Connecting to the internet to see if any files need to be updated."
-            Case FtpResult.NotConnected : Desrip = "This computer is not connected to the internet, or access is being blocked."
-            Case FtpResult.InternetError : Desrip = "Error connecting to the internet to check file status."
-            Case FtpResult.FolderDoesNotExist : Desrip = "Update information not found. This product's support period might have expired."
-            Case FtpResult.NeedsUpdating : Desrip = "One or more of your files need to be updated. Close this program and run Update Manager to fix this problem."
+            Case FtpResult.Connecting : Descrip = "Connecting to the internet to see if any files need to be updated."
+            Case FtpResult.NotConnected : Descrip = "This computer is not connected to the internet, or access is being blocked."
+            Case FtpResult.InternetError : Descrip = "Error connecting to the internet to check file status."
+            Case FtpResult.FolderDoesNotExist : Descrip = "Update information not found. This product's support period might have expired."
+            Case FtpResult.NeedsUpdating : Descrip = "One or more of your files need to be updated. Close this program and run Update Manager to fix this problem."
             Case FtpResult.UpToDate
                 If ShowPopup Or GetQuestions Then
-                    Desrip = "No new files available for download."
+                    Descrip = "No new files available for download."
                 Else
-                    Desrip = "All files are up to date!"
+                    Descrip = "All files are up to date!"
                 End If
         End Select
-        MessageBox.Show(Desrip, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
+        MessageBox.Show(Descrip, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
 
@@ -157,7 +157,6 @@ Module ModFtp2
             DriversInc.AddRange(Drivers) Else DriversInc.Add(OrgCodex.ToString)
 
         '------------------------Look at file(s)-----------------------------------------------
-        Dim MainPath As String = PathAppDataManifests
         Dim ManifestFiles As New List(Of IO.FileInfo)
         Dim FilesRaw As List(Of Ftp2File) = Ftp2UpdatesFindGetFiles(Ftp, UpdateCheckFolder, StartsWithFilter, _
                                                                     Pattern, PathTo, PathToUpdateables, _
@@ -198,8 +197,7 @@ Module ModFtp2
                                 'Don't match the AG games if the main question file is not there
                                 Select Case OrgCodex
                                     Case EnumOrgcodex.AG
-                                        Dim Compare As String = Line
-                                        Dim Ext As EnumExt = ExtFromFile(Compare)
+                                        Dim Ext As EnumExt = ExtFromFile(Line)
                                         Select Case Ext
                                             Case EnumExt.ques, EnumExt.qpro
                                                 Dim QuestionFi As New IO.FileInfo(PathProgFiles & "\Questions AG.txt")
@@ -374,11 +372,11 @@ Module ModFtp2
                     .Password = "YOUR_FTP_PASSWORD"
                     .Account = "/ftp"
             End Select
-            If Not SettingsProxy Is Nothing AndAlso SettingsProxy(0, 0).Int > 0 Then
-                .ProxyPort = SettingsProxy(0, 1).Int
-                .ProxyHostname = SettingsProxy(0, 2).Str
-                .ProxyUsername = SettingsProxy(0, 3).Str
-                .ProxyPassword = SettingsProxy(0, 4).Str
+            If Not SettingsProxy Is Nothing AndAlso SettingsProxy(ModSettingsFile.EnumSettingsArray.Ftp, EnumSettingsProxy.Method).Int > 0 Then
+                .ProxyPort = SettingsProxy(ModSettingsFile.EnumSettingsArray.Ftp, EnumSettingsProxy.Port).Int
+                .ProxyHostname = SettingsProxy(ModSettingsFile.EnumSettingsArray.Ftp, EnumSettingsProxy.Hostname).Str
+                .ProxyUsername = SettingsProxy(ModSettingsFile.EnumSettingsArray.Ftp, EnumSettingsProxy.Username).Str
+                .ProxyPassword = SettingsProxy(ModSettingsFile.EnumSettingsArray.Ftp, EnumSettingsProxy.Password).Str
             End If
             .EnableEvents = UseEvents
 
@@ -498,7 +496,6 @@ Module ModFtp2
                         End If
 
                         If IncludeSubDirectories Or Not IsDirectory Then
-                            Dim ErrorText As String = Ftp.LastErrorText
                             ReDim Preserve Dir.Files(Index)
                             With Dir.Files(Index)
                                 .Path = Directory
@@ -521,21 +518,21 @@ Module ModFtp2
     End Function
 
 
-    Function Ftp2FileExists(ByVal FtpConnectTo As EnumConnectToSite, ByVal Path As String, ByVal Arg As String, _
+    Function Ftp2FileExists(ByVal FtpConnectTo As EnumConnectToSite, ByVal Path As String, ByVal Pattern As String, _
                             ByVal ShowMessages As Boolean) As Boolean
         Dim FileFound As Boolean
         Dim Ftp As Chilkat.Ftp2 = Ftp2Connect(FtpConnectTo, False, ShowMessages, False)
         If Not Ftp Is Nothing Then
-            FileFound = Ftp2FileExists(Ftp, Path, Arg, ShowMessages)
+            FileFound = Ftp2FileExists(Ftp, Path, Pattern, ShowMessages)
             Ftp2Disconnect(Ftp)
         End If
         Return FileFound
     End Function
 
-    Function Ftp2FileExists(ByRef Ftp As Chilkat.Ftp2, ByVal Path As String, ByVal Arg As String, _
+    Function Ftp2FileExists(ByRef Ftp As Chilkat.Ftp2, ByVal Path As String, ByVal Pattern As String, _
                             ByVal ShowMessages As Boolean) As Boolean
         Dim FileFound As Boolean
-        Dim Dir As Ftp2Directory = Ftp2GetDirectoryListing(Ftp, Path, "", Arg, False, ShowMessages)
+        Dim Dir As Ftp2Directory = Ftp2GetDirectoryListing(Ftp, Path, "", Pattern, False, ShowMessages)
         If Dir.Exists Then
             If Not Dir.Files Is Nothing AndAlso Dir.Files.Length = 1 Then FileFound = True
         End If
@@ -575,12 +572,12 @@ Module ModFtp2
 
 
     Function Ftp2DeleteMatching(ByVal FtpConnectTo As EnumConnectToSite, _
-                                ByVal Path As String, ByVal Arg As String, _
+                                ByVal Path As String, ByVal Pattern As String, _
                                 ByVal ShowMessages As Boolean) As Boolean
         Dim Success As Boolean
         Dim Ftp As Chilkat.Ftp2 = Ftp2Connect(FtpConnectTo, False, ShowMessages, False)
         If Not Ftp Is Nothing Then
-            Success = Ftp2DeleteMatching(Ftp, Path, Arg, ShowMessages)
+            Success = Ftp2DeleteMatching(Ftp, Path, Pattern, ShowMessages)
             Ftp2Disconnect(Ftp)
         End If
         Return Success
@@ -589,8 +586,8 @@ Module ModFtp2
     Function Ftp2DeleteMatching(ByRef Ftp As Chilkat.Ftp2, ByVal Path As String, ByVal Pattern As String, _
                                 ByVal ShowMessages As Boolean) As Boolean
         Dim Success As Boolean
-        Dim Deleted As Boolean = Ftp.ChangeRemoteDir(Path)
-        If Not Deleted Then
+        Dim DirChanged As Boolean = Ftp.ChangeRemoteDir(Path)
+        If Not DirChanged Then
             Ftp2Error(ShowMessages, Ftp.LastErrorText)
         Else
             Dim TotalNumDeleted As Long = Ftp.DeleteMatching(Pattern)
@@ -604,8 +601,7 @@ Module ModFtp2
                           ByVal ShowProgress As Boolean, _
                           ByVal ShowMessages As Boolean) As Boolean
         Dim Files As Ftp2File() = {File}
-        Dim Success As Boolean = Ftp2Download(Ftp, Files, ShowProgress, ShowMessages)
-        Return Success
+        Return Ftp2Download(Ftp, Files, ShowProgress, ShowMessages)
     End Function
 
     Function Ftp2Download(ByVal FtpConnectTo As EnumConnectToSite, _
@@ -636,8 +632,7 @@ Module ModFtp2
                     Ftp.ChangeRemoteDir(Files(I).Path)
                     PrevRemoteDir = Files(I).Path
                 End If
-                Dim Name As String = Files(I).LocalFi.Name
-                Ftp2ProgressMessage = Name
+                Ftp2ProgressMessage = Files(I).LocalFi.Name
                 If Files(I).LocalFi.Exists Then Files(I).LocalFi.Delete()
                 Files(I).Success = Ftp.GetFile(Files(I).Path & "/" & Files(I).Name, Files(I).LocalFi.FullName)
                 If Not Files(I).Success Then
