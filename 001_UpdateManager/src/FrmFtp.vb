@@ -127,7 +127,6 @@ Friend Class FrmFtp
         End If
         ' OK stays disabled when the connection failed or nothing was listed.
         ButExOk.Enabled = LsvExFile.Items.Count > 0
-        Dim TxtMsg As String = String.Empty
         Select Case FtpResult
             Case ModFtp2.EnumFtpResult.FolderDoesNotExist, ModFtp2.EnumFtpResult.InternetError, ModFtp2.EnumFtpResult.NotConnected
                 ModFtp2.FtpVersionCheckResultDescrip(PublicGetQuestions)
@@ -164,7 +163,6 @@ Friend Class FrmFtp
         For Each LsvItem As ListViewItem In LsvExFile.Items
             If LsvItem.Checked Then
                 If LsvItem.SubItems("Error").Text = "" Then
-                    Dim FileName As String = LsvItem.SubItems("FileRemoteFilename").Text
                     Select Case True
                         ' This case always matches.
                         Case True '--- ignore FTP directory
@@ -221,7 +219,7 @@ Friend Class FrmFtp
                 TempFilesDelete()
             End If
             If PublicUseVersions Then '--- update History
-                Dim PathName As New IO.FileInfo(FileVersions)
+                Dim VersionsFi As New IO.FileInfo(FileVersions)
                 For Each Fi As ModFtp2.Ftp2File In Fis
                     ' Only files whose download set Success get their version written to history.
                     If Fi.Success Then
@@ -232,7 +230,7 @@ Friend Class FrmFtp
                             .Key = Fi.LocalFi.Name
                             .Int = Fi.Version
                         End With
-                        ModSettingsFile.SettingsSave(0, PathName.FullName, Settings)
+                        ModSettingsFile.SettingsSave(ModSettingsFile.EnumSettingsArray.FileVersions, VersionsFi.FullName, Settings)
                     End If
                 Next
             End If
