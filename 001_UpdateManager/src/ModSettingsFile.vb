@@ -38,11 +38,11 @@ Module ModSettingsFile
                 Dim Resave As Boolean
                 For K = 0 To Settings.GetUpperBound(1)
                     Dim Found As Boolean = False
-                    For Each Fine In Data
+                    For Each Line In Data
                         ' The trailing "=" stops key Font matching a line FontSize=12. The first
                         ' matching line wins.
-                        If Fine.StartsWith(Settings(FileTypex, K).Key & "=") Then
-                            Dim Value As String = Fine.Substring(Fine.IndexOf("=") + 1)
+                        If Line.StartsWith(Settings(FileTypex, K).Key & "=") Then
+                            Dim Value As String = Line.Substring(Line.IndexOf("=") + 1)
                             Select Case Settings(FileTypex, K).Type
                                 ' Val reads the leading number: "12px" gives 12, "abc" gives 0.
                                 ' CInt throws beyond Integer range.
@@ -58,8 +58,7 @@ Module ModSettingsFile
                                     Dim Parts = Value.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
                                     ' Parts(0) is the colour name and is ignored; "Red,255,0,0"
                                     ' becomes opaque 255,0,0. Each part must be 0 to 255.
-                                    Dim Temp = Color.FromArgb(CInt(Val(Parts(1))), CInt(Val(Parts(2))), CInt(Val(Parts(3))))
-                                    Settings(FileTypex, K).Color = Temp
+                                    Settings(FileTypex, K).Color = Color.FromArgb(CInt(Val(Parts(1))), CInt(Val(Parts(2))), CInt(Val(Parts(3))))
                             End Select
                             Found = True
                             Exit For
@@ -168,11 +167,11 @@ Module ModSettingsFile
 
     End Function
 
-    Public Sub SettingsField(FileTypex As Integer, ByRef Settings(,) As StructSettings, EnumTemp As [Enum], Type As EnumSettingsType, Value As Object)
+    Public Sub SettingsField(FileTypex As Integer, ByRef Settings(,) As StructSettings, EnumField As [Enum], Type As EnumSettingsType, Value As Object)
         ' The column is the enum value and the key its name, so the array must cover every member.
         ' Renaming a member adds the new key with its default.
-        With Settings(FileTypex, CInt(Val(EnumTemp)))
-            .Key = EnumTemp.ToString
+        With Settings(FileTypex, CInt(Val(EnumField)))
+            .Key = EnumField.ToString
             .Type = Type
             Select Case Type
                 Case EnumSettingsType.Int : .Int = CInt(Value)
