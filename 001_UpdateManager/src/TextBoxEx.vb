@@ -193,18 +193,17 @@ Public Class TextBoxEx
         Select Case e.KeyChar
             ' Enter is marked handled so the text box does not receive it, and the method returns
             ' before any filter runs.
-            Case ChrW(13)
+            Case ControlChars.Cr
                 e.Handled = True
                 RaiseEvent ReturnPressed(Me)
                 Return
         End Select
         Letr = e.KeyChar
         If HoldNoPunct = True Then
-            Dim case2 As Boolean = True
             ' With Select Case True, the first case that evaluates True wins. An empty case lets
             ' the key through, and only Case Else blocks it. Backspace is listed so that deleting
             ' still works.
-            Select Case case2
+            Select Case True
                 Case Char.IsDigit(Letr)
                 Case Char.IsLetter(Letr)
                 Case Letr = ChrW(Keys.Back)
@@ -214,8 +213,7 @@ Public Class TextBoxEx
                     e.Handled = True
             End Select
         ElseIf HoldTags = True Then
-            Dim case3 As Boolean = True
-            Select Case case3
+            Select Case True
                 Case Letr = "#"
                 Case Char.IsDigit(Letr)
                 Case Char.IsLetter(Letr)
