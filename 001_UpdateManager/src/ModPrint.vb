@@ -51,11 +51,7 @@ Module ModPrint
     End Try
 
     If NoPrinters = False Then
-      Dim SetPageSize As Drawing.Printing.PaperSize
-
-      SetPageSize = PdocPaperSize(PaperSize)
-
-      Pdoc.DefaultPageSettings.PaperSize = SetPageSize
+      Pdoc.DefaultPageSettings.PaperSize = PdocPaperSize(PaperSize)
       ' Resets the page range so a range left over from an earlier job does not carry into this
       ' one.
       Pdoc.PrinterSettings.FromPage = Pdoc.PrinterSettings.MinimumPage
