@@ -79,8 +79,8 @@ Module ModFtp2
         Return Ftp.Account & "/Trackers/" & Season.ToString & "_" & OrgCodex.ToString & "/"
     End Function
 
-    Sub FtpVersionCheckTssbImage(ByRef ToolStripSplitButtonTemp As ToolStripSplitButton, ByVal Result As EnumFtpResult)
-        With ToolStripSplitButtonTemp
+    Sub FtpVersionCheckTssbImage(ByRef Tssb As ToolStripSplitButton, ByVal Result As EnumFtpResult)
+        With Tssb
             Dim Text As String = String.Empty
             Select Case Result
                 Case FtpResult.NoManifest
