@@ -138,7 +138,7 @@ Partial Module ModQues
             If ExpandFlag Then
                 Select Case TuboX
                     Case EnumQuesTubo.Tossup
-                        For PartX As EnumQuesParts = EnumQuesParts.OnePart To 2
+                        For PartX As EnumQuesParts = EnumQuesParts.OnePart To EnumQuesParts.TwoPart
                             LsiX = LsvItemAdd(LsvEx, False, "")
                             With LsiX
                                 For Each ColHeadX As ColumnHeader In LsvEx.Columns
