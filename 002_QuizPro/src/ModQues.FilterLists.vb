@@ -26,7 +26,7 @@ Partial Module ModQues
         If Categorys Is Nothing Then
             CategoryList = New List(Of Integer)
             If IncludeNoneFlag Then
-                CategoryList.Add(CInt(EnumQuesCategoryBBX.None))
+                CategoryList.Add(EnumQuesCategoryBBX.None)
             End If
             CategoryList.AddRange(QuesCategoryList(ModInfo.Orgcodex, Kind, True, Nothing))
             Categorys = CategoryList.ToArray()
@@ -246,13 +246,13 @@ Partial Module ModQues
     Public Sub QuesSellistRating(ByVal LsvEx As ListViewEx, _
                              ByVal AllFlag As Boolean)
 
-        Dim idStr As String = String.Empty
+        Dim BBX_ As String = String.Empty
 
         ' BBC and BBX share one set of image keys. Rating 1 looks up "RatingBBX_1" there and
         ' "Rating1" for the other codes.
         Select Case ModInfo.Orgcodex
             Case EnumOrgcodex.BBC, EnumOrgcodex.BBX
-                idStr = "BBX_"
+                BBX_ = "BBX_"
         End Select
 
         ' Only these codes get rating items, so for any other code the list is left as it was.
@@ -289,7 +289,7 @@ Partial Module ModQues
                                     Case "Index"
                                         LsvSubitem(LsvItem, LsvCol.Name, i.ToString, -1)
                                     Case ColNameSellistImage
-                                        LsvSubitem(LsvItem, LsvCol.Name, "", ColNameQuesRating & idStr & i.ToString())
+                                        LsvSubitem(LsvItem, LsvCol.Name, "", ColNameQuesRating & BBX_ & i.ToString())
                                     Case "Title" 'ColNameSellistTitle
                                         .SubItems(LsvCol.Name).Text = "rating " & i.ToString
                                 End Select
@@ -314,12 +314,12 @@ Partial Module ModQues
     Public Sub QuesSellistDifficulty(ByVal LsvEx As ListViewEx, _
                                      ByVal AllFlag As Boolean)
 
-        Dim idStr As String = String.Empty
+        Dim BBX_ As String = String.Empty
 
         ' Same prefix rule as ratings: difficulty 2 uses "DifficultyBBX_2" for BBC and BBX.
         Select Case ModInfo.Orgcodex
             Case EnumOrgcodex.BBC, EnumOrgcodex.BBX
-                idStr = "BBX_"
+                BBX_ = "BBX_"
         End Select
 
         Select Case ModInfo.Orgcodex
@@ -334,7 +334,7 @@ Partial Module ModQues
                             .Tag = "QuesSpeed>=0"
                         End With
                         LsvSubitem(LsvItem, "Index", "0", -1)
-                        LsvSubitem(LsvItem, ColNameSellistImage, "ALL", ColNameQuesDifficulty & idStr & "All")
+                        LsvSubitem(LsvItem, ColNameSellistImage, "ALL", ColNameQuesDifficulty & BBX_ & "All")
                     End If
 
                     For i As Integer = 0 To 2
@@ -345,7 +345,7 @@ Partial Module ModQues
                                     Case "Index"
                                         LsvSubitem(LsvItem, LsvCol.Index, i.ToString, -1)
                                     Case ColNameSellistImage
-                                        LsvSubitem(LsvItem, LsvCol.Index, "", ColNameQuesDifficulty & idStr & i.ToString())
+                                        LsvSubitem(LsvItem, LsvCol.Index, "", ColNameQuesDifficulty & BBX_ & i.ToString())
                                     Case "Title" 'ColNameSellistTitle
                                         .SubItems(LsvCol.Index).Text = i.ToString
                                 End Select
@@ -382,22 +382,22 @@ Partial Module ModQues
                 LsvItem.Tag = "QuesPoints>=0"
             End If
 
-            For Each TextDatax As StructBlock In TextData.Blocks
+            For Each Block As StructBlock In TextData.Blocks
                 LsvItem = LsvItemAdd(LsvEx, False, "")
                 With LsvItem
                     For Each LsvCol As ColumnHeader In LsvEx.Columns
                         Select Case LsvCol.Name
                             Case "Index"
-                                .SubItems(LsvCol.Index).Text = TextDatax.Blockx
+                                .SubItems(LsvCol.Index).Text = Block.Blockx
                             Case ColNameSellistImage
                                 ' The image key is the enum name followed by the block number. For
                                 ' a code named CMA and block 4 that gives "CMABlock4".
-                                LsvSubitem(LsvItem, LsvCol.Index, "", ModInfo.Orgcodex.ToString() & "Block" & TextDatax.Blockx.ToString())
+                                LsvSubitem(LsvItem, LsvCol.Index, "", ModInfo.Orgcodex.ToString() & "Block" & Block.Blockx.ToString())
                             Case "Title" 'ColNameSellistTitle
-                                .SubItems(LsvCol.Index).Text = "Block" & TextDatax.Blockx.ToString()
+                                .SubItems(LsvCol.Index).Text = "Block" & Block.Blockx.ToString()
                         End Select
                     Next
-                    .Tag = "QuesRating=" + TextDatax.Blockx.ToString()
+                    .Tag = "QuesRating=" + Block.Blockx.ToString()
                 End With
             Next
         End With
