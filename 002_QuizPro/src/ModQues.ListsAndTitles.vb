@@ -163,9 +163,7 @@ Partial Module ModQues
     ''' Counts only in ModInfo.ExeDataBasex. QuesSellistCounts covers several files.
     ''' </summary>
     Private Function QuesSellistCount(ByVal LsvItem As ListViewItem) As Integer
-        Dim Count As Integer
-        Count = ModSql.SQLiteScalar(ModCommon.ModInfo.ExeDataBasex, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(CStr(LsvItem.Tag)))
-        Return Count
+        Return ModSql.SQLiteScalar(ModCommon.ModInfo.ExeDataBasex, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(CStr(LsvItem.Tag)))
     End Function
 
     ' Sellist - Section
@@ -276,19 +274,19 @@ Partial Module ModQues
     ''' <summary>
     ''' Only BBB and BBT produce category titles, so for other codes the result stays empty.
     ''' </summary>
-    Public Function QuesListToDescripCategory(ByVal Category() As Integer,
-                                              ByVal TempOrgcodex As EnumOrgcodex,
+    Public Function QuesListToDescripCategory(ByVal Categorys() As Integer,
+                                              ByVal Orgcodex As EnumOrgcodex,
                                               ByVal Kind As Integer,
                                               ByVal Formal As Boolean) As String
 
         Dim Temp As String = String.Empty
-        For Each Cat As Integer In Category
+        For Each Cat As Integer In Categorys
             If Cat = -1 Then
                 Temp = "All"
                 Exit For
             End If
             If Temp <> "" Then Temp &= ", "
-            Temp &= QuesCategoryTitle(TempOrgcodex, Kind, Cat, Formal, True)
+            Temp &= QuesCategoryTitle(Orgcodex, Kind, Cat, Formal, True)
         Next
         Return Temp
     End Function
@@ -341,13 +339,10 @@ Partial Module ModQues
     Public Function QuesTuboSql(ByVal Tubo As EnumQuesTubo) As String
         Dim Sql As String = String.Empty
         Dim QuesKindArray() As EnumQuesKindBBX
-        Dim TempQuesKind As Integer
 
         QuesKindArray = CType(QuesKinds(ModCommon.ModInfo.Orgcodex, Tubo), EnumQuesKindBBX())
         For Each QuesKind As EnumQuesKindBBX In QuesKindArray
-            TempQuesKind = CInt(QuesKind)
-
-            Sql = SqlOr(Sql, "QuesKind=" & TempQuesKind)
+            Sql = SqlOr(Sql, "QuesKind=" & CInt(QuesKind))
         Next
         Return "(" & Sql & ")"
     End Function
@@ -451,9 +446,9 @@ Partial Module ModQues
         End Select
         Return Result
     End Function
-    Public Function QuesCategoryTitle(ByVal TempOrgcodex As EnumOrgcodex, ByVal Kind As Integer, ByVal Category As Integer, ByVal Formal As Boolean, ByVal Singular As Boolean) As String
+    Public Function QuesCategoryTitle(ByVal Orgcodex As EnumOrgcodex, ByVal Kind As Integer, ByVal Category As Integer, ByVal Formal As Boolean, ByVal Singular As Boolean) As String
         Dim Temp As String = String.Empty
-        Select Case TempOrgcodex
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT,
                  EnumOrgcodex.BBB
 
@@ -596,10 +591,10 @@ Partial Module ModQues
     End Function
 
     ''' <summary>
-    ''' Returns the number of point levels as an Object. Codes other than those listed give 0.
+    ''' Returns the number of point levels. Codes other than those listed give 0.
     ''' </summary>
-    Public Function QuesPointsLength(ByVal Orgodex As EnumOrgcodex) As Object
-        Select Case Orgodex
+    Public Function QuesPointsLength(ByVal Orgcodex As EnumOrgcodex) As Integer
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Return [Enum].GetValues(GetType(EnumQuesPointsBBX)).Length
             Case EnumOrgcodex.UPCJR,
@@ -749,9 +744,7 @@ Partial Module ModQues
         Return Temp
     End Function
     Public Function QuesImageParts(ByVal Parts As EnumQuesParts) As String
-        Dim Temp As String
-        Temp = "PartsBBX_" & Parts.ToString & ModCommon.ExtWithDot(ModCommon.EnumExt.png)
-        Return Temp
+        Return "PartsBBX_" & Parts.ToString & ModCommon.ExtWithDot(ModCommon.EnumExt.png)
     End Function
 #End Region
 
