@@ -101,11 +101,7 @@ Partial Module ModQues
 
     Public Function QuesImageModd(Modd As EnumQuesModd) As String
 
-        Dim ImgModd As String = String.Empty
-
-        ImgModd = "Modd" & Modd.ToString
-
-        Return ImgModd
+        Return "Modd" & Modd.ToString
 
     End Function
 
@@ -117,8 +113,7 @@ Partial Module ModQues
         End Select
         ' The kind name always comes from EnumQuesKindBBX, even when the prefix is another
         ' format's code.
-        Dim Blank As String = "Kind" & CapOrgcodex & "_" & Kind.ToString & "Blank" & ExtWithDot(EnumExt.png)
-        Return Blank
+        Return "Kind" & CapOrgcodex & "_" & Kind.ToString & "Blank" & ExtWithDot(EnumExt.png)
     End Function
 
     '* KIND
@@ -132,16 +127,16 @@ Partial Module ModQues
         Return Tubo
     End Function
     Public Function QuesQdsToSet(Qds() As StructQuesQd, Setx As Integer) As List(Of StructQuesQd)
-        Dim lqd As New List(Of StructQuesQd)
+        Dim SetQds As New List(Of StructQuesQd)
         ' A Nothing array gives an empty list, and matching items keep their order.
         If Qds Is Nothing = False Then
             For Each Qd As StructQuesQd In Qds
                 If Qd.Setx = Setx Then
-                    lqd.Add(Qd)
+                    SetQds.Add(Qd)
                 End If
             Next
         End If
-        Return lqd
+        Return SetQds
     End Function
 
     Public Function QuesKindFromCode(Code As String) As Integer
@@ -159,17 +154,17 @@ Partial Module ModQues
                 ' code gives -1.
                 Select Case Code
                     Case "INT"
-                        Kind = 0
+                        Kind = EnumQuesKindCMA.I_Interrogative
                     Case EnumQuesCategoryCMA.MA.ToString
-                        Kind = 1
+                        Kind = EnumQuesKindCMA.M_Multiple_Answer
                     Case EnumQuesCategoryCMA.FTV.ToString, EnumQuesCategoryCMA.F2V.ToString, EnumQuesCategoryCMA.FT.ToString, EnumQuesCategoryCMA.FTN.ToString
-                        Kind = 4
+                        Kind = EnumQuesKindCMA.F_Finish
                     Case EnumQuesCategoryCMA.Q.ToString, EnumQuesCategoryCMA.Q2V.ToString
-                        Kind = 3
+                        Kind = EnumQuesKindCMA.Q_Quote
                     Case EnumQuesCategoryCMA.CR.ToString, EnumQuesCategoryCMA.CRMA.ToString, EnumQuesCategoryCMA.CVR.ToString, EnumQuesCategoryCMA.CVRMA.ToString
-                        Kind = 2
+                        Kind = EnumQuesKindCMA.R_Reference
                     Case EnumQuesCategoryCMA.SIT.ToString
-                        Kind = 5
+                        Kind = EnumQuesKindCMA.S_Situation
                 End Select
 
             Case Else
@@ -277,8 +272,7 @@ Partial Module ModQues
     End Function
 
     ''' <summary>
-    ''' The Orgcodex argument is ignored and the count follows ModInfo.Orgcodex. Unlisted formats
-    ''' such as JBQ give 0.
+    ''' Unlisted formats such as JBQ give 0.
     ''' </summary>
     Public Function QuesKindLength(Orgcodex As EnumOrgcodex) As Integer
 
@@ -309,14 +303,13 @@ Partial Module ModQues
 
     '* TUBO
     Public Function QuesTubos(TossupsOnly As Boolean) As EnumQuesTubo()
-        Dim l As New List(Of EnumQuesTubo)
+        Dim Tubos As New List(Of EnumQuesTubo)
         ' Tossup always comes first and Bonus second.
-        l.Add(EnumQuesTubo.Tossup)
+        Tubos.Add(EnumQuesTubo.Tossup)
         If TossupsOnly = False Then
-            l.Add(EnumQuesTubo.Bonus)
+            Tubos.Add(EnumQuesTubo.Bonus)
         End If
-        Dim q() As EnumQuesTubo = l.ToArray
-        Return q
+        Return Tubos.ToArray
     End Function
     Public Function QuesKindTubo(Kind As EnumQuesKindBBX) As EnumQuesTubo
         Dim Tubo As EnumQuesTubo
@@ -412,11 +405,11 @@ Partial Module ModQues
                 End Select
             Case EnumOrgcodex.PH
             Case Else
-                Dim vKindsLength As Integer = QuesCategoryLength(ModInfo.Orgcodex)
+                Dim vCategoryLength As Integer = QuesCategoryLength(ModInfo.Orgcodex)
                 ' QuesCategoryLength returns 0 for every format other than BBT and BBB, so here
                 ' the length is 0 and the upper bound is -1.
-                ReDim Pats(vKindsLength - 1)   'THIS WILL INIT TO 0
-                Pats = CType(IntegerInit(vKindsLength - 1, -99), EnumQuesCategoryBBX())  'REINIT TO -99
+                ReDim Pats(vCategoryLength - 1)   'THIS WILL INIT TO 0
+                Pats = CType(IntegerInit(vCategoryLength - 1, -99), EnumQuesCategoryBBX())  'REINIT TO -99
         End Select
         ' The result keeps Pats first, then Bklt, then Script, and QuesCategoryFromArg depends on
         ' that order. The array casts rely on EnumQuesCategoryBBX being backed by Integer.
@@ -432,24 +425,21 @@ Partial Module ModQues
             ' A Nothing ExcludeCats excludes nothing.
             If ExcludeCats Is Nothing OrElse Array.IndexOf(ExcludeCats, category) = -1 Then OutCats.Add(category)
         Next
-        Dim Categories() As EnumQuesCategoryBBX = CType(OutCats.ToArray, EnumQuesCategoryBBX())
-        Return Categories
+        Return CType(OutCats.ToArray, EnumQuesCategoryBBX())
     End Function
     Public Function QuesCategoryIsOfficialList(Category As EnumQuesCategoryBBX) As Boolean
-        Dim IsOfficial As Boolean
         Dim OfficialCats() As EnumQuesCategoryBBX = {EnumQuesCategoryBBX.OnceUsed, EnumQuesCategoryBBX.TwiceUsed, EnumQuesCategoryBBX.BackToBack, EnumQuesCategoryBBX.Alliteration, EnumQuesCategoryBBX.Numbers, EnumQuesCategoryBBX.Possessives, _
                                                  EnumQuesCategoryBBX.People, EnumQuesCategoryBBX.Places, EnumQuesCategoryBBX.Nationalities, EnumQuesCategoryBBX.BodyParts, EnumQuesCategoryBBX.Animals, EnumQuesCategoryBBX.Foods, _
                                                  EnumQuesCategoryBBX.AndOrPairs}
-        IsOfficial = Array.IndexOf(OfficialCats, Category) >= 0
-        Return IsOfficial
+        Return Array.IndexOf(OfficialCats, Category) >= 0
     End Function
     Public Function QuesGetNumberOfAnswersSpecified(Arg As String) As Integer
         Dim Answers As Integer = 1
         ' Only the text before the first period is uppercased and searched. With no period, or one
         ' at index 0, Arg is searched as given, so case matters.
-        Dim xSepToStart As Integer = Arg.IndexOf(".")
+        Dim PeriodIndex As Integer = Arg.IndexOf(".")
         Dim AnswersPhrase As String = Arg
-        If xSepToStart > 0 Then AnswersPhrase = Arg.Substring(0, xSepToStart).ToUpper
+        If PeriodIndex > 0 Then AnswersPhrase = Arg.Substring(0, PeriodIndex).ToUpper
         ' Once the period is cut and Trim runs, a number at the end of the phrase has no trailing
         ' space. So " FOR 2 " cannot match "... FOR 2.".
         AnswersPhrase = AnswersPhrase.Replace("HARVESTED", "").Trim
