@@ -185,11 +185,11 @@ Partial Module ModQues
         Return Result
     End Function
 
-    Function QuesCategoryKeyword(Arg As EnumQuesCategoryBBX) As Integer
+    Function QuesCategoryKeyword(Category As EnumQuesCategoryBBX) As Integer
         Dim Result As Integer
 
         ' Only keyword categories have a usage count; every other category returns 0.
-        Select Case Arg
+        Select Case Category
             Case EnumQuesCategoryBBX.OnceUsed
                 Result = 1
             Case EnumQuesCategoryBBX.TwiceUsed
@@ -360,11 +360,11 @@ Partial Module ModQues
         Return Result
     End Function
 
-    Public Function QuesHeader(TempOrgcodex As EnumOrgcodex, Qd As StructQuesQd) As String
+    Public Function QuesHeader(Orgcodex As EnumOrgcodex, Qd As StructQuesQd) As String
         Dim Result As String = String.Empty
 
         ' BBT, BBB and unlisted organisations print the stored header as is.
-        Select Case TempOrgcodex
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Result = Qd.Header
             Case EnumOrgcodex.AG, EnumOrgcodex.PH
@@ -396,7 +396,7 @@ Partial Module ModQues
 
         Select Case Qd.Kind
             ' Kind 0 contributes no kind title.
-            Case 0
+            Case EnumQuesKindAG.Basic
             Case Else
                 Result &= QuesKindTitle(Qd.Kind) & " "
         End Select
@@ -450,7 +450,7 @@ Partial Module ModQues
         If Qd.RefxLow <> Qd.RefxHigh Then
             Dim Refxs As List(Of Integer) = QuesRefxsGet(Qd.Answer)
             If Refxs.Count > 1 Then
-                Dim Numbers As Integer
+                Dim VerseCount As Integer
                 Dim ConsecutiveVersesX As String = String.Empty
                 Dim ConsecutiveCount As Integer = QuesConsecutiveCount(Qd.Answer)
                 ' A run of two or more consecutive verses is reported with the run length.
@@ -458,13 +458,13 @@ Partial Module ModQues
                 ' consecutive verses of " or "2 separate verses of ".
                 If ConsecutiveCount > 1 Then
                     ConsecutiveVersesX = "consecutive"
-                    Numbers = ConsecutiveCount
+                    VerseCount = ConsecutiveCount
                 Else
                     ConsecutiveVersesX = "separate"
-                    Numbers = Refxs.Count
+                    VerseCount = Refxs.Count
                 End If
                 If Qd.ShowVersesFrom Then
-                    If Qd.ShowVersesCount Then RefxAll = Numbers.ToString & " "
+                    If Qd.ShowVersesCount Then RefxAll = VerseCount.ToString & " "
                     RefxAll &= ConsecutiveVersesX & " verses"
                     ' " of " is added only when a source follows it, so a header without a source
                     ' ends cleanly at "verses".
@@ -495,18 +495,18 @@ Partial Module ModQues
     Public Function QuesHeader_UPCI(Qd As StructQuesQd) As String
         Dim Result As String = String.Empty
 
-        Dim kind As String = String.Empty
+        Dim KindTitle As String = String.Empty
 
         Select Case Qd.Kind
-            Case 1, 2
-                kind = QuesKindTitle(Qd.Kind) & " "
-            Case 3, 4
+            Case EnumQuesKindUPCI.Quotation, EnumQuesKindUPCI.Completion
+                KindTitle = QuesKindTitle(Qd.Kind) & " "
+            Case EnumQuesKindUPCI.Twopart, EnumQuesKindUPCI.Multiple
                 Select Case Qd.Kind
-                    Case 3
+                    Case EnumQuesKindUPCI.Twopart
                         ' Kind 3 always uses two parts and kind 4 at least three, whatever part
                         ' count was stored. This only changes the text built here.
                         Qd.XPartsQ = 2
-                    Case 4
+                    Case EnumQuesKindUPCI.Multiple
                         If Qd.XPartsQ < 3 Then Qd.XPartsQ = 3
                 End Select
 
@@ -518,7 +518,7 @@ Partial Module ModQues
 
         Dim CrossReference As String = String.Empty
         If Qd.ModdUPCI_CrossReference Then CrossReference = "cross reference "
-        Dim Template As String = Result & CrossReference & kind
+        Dim Template As String = Result & CrossReference & KindTitle
         ' Parentheses and "question" are added only when something was built, so an empty result
         ' stays empty rather than becoming "()".
         If Template <> "" Then Template = "(" & Template & "question)"
@@ -563,14 +563,14 @@ Partial Module ModQues
         Return Result
     End Function
 
-    Public Function QuesHeaderParse(TempOrgcodex As EnumOrgcodex, Qd As StructQuesQd) As StructQuesQd
+    Public Function QuesHeaderParse(Orgcodex As EnumOrgcodex, Qd As StructQuesQd) As StructQuesQd
         Dim Result As StructQuesQd = Qd
 
         ' An empty header is returned unchanged without calling any parser.
         If Qd.Header = "" Then Return Result
 
         '#BB
-        Select Case TempOrgcodex
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Result = QuesHeaderParse_BBX(Qd)
             Case EnumOrgcodex.AG, EnumOrgcodex.PH
