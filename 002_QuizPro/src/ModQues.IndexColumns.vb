@@ -200,16 +200,16 @@ Partial Module ModQues
             Case Is = ColNameQuesPoints
                ' Under BBX and GRHB, points show only on bonus questions. Every other organisation
                ' shows them on all rows.
-               Dim OK As Boolean = False
+               Dim ShowPoints As Boolean = False
                Select Case ModInfo.Orgcodex
                   Case EnumOrgcodex.BBX, EnumOrgcodex.GRHB
                      If Tubo = EnumQuesTubo.Bonus Then
-                        OK = True
+                        ShowPoints = True
                      End If
                   Case Else
-                     OK = True
+                     ShowPoints = True
                End Select
-               If OK Then
+               If ShowPoints Then
                   ImageKey = QuesImagePoints(Qd.Points)
                   DataText = CStr(Qd.Points)
                End If
