@@ -32,7 +32,7 @@ Partial Module ModQues
     ' From season 2028 the Info table has its own InfoValcode column. Before that, the column list
     ' must leave it out.
     If ModInfo.Season >= 2028 Then
-      Dim Dr As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "Info",
+      Dim Cmd As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "Info",
                                        {"InfoGuid", "InfoDateTimeCreated", "InfoDescrip", "InfoAuthor",
                                        "InfoCopyright", "InfoValcode",
                                        "InfoTheme", "InfoPackage", "InfoCodeValidThru",
@@ -43,7 +43,7 @@ Partial Module ModQues
                                        "InfoRangeCustomRefxLow",
                                        "InfoRangeCustomRefxHigh"}, "", Init)
 
-      With Dr
+      With Cmd
         .Parameters("@InfoGuid").Value = Qi.Guid.ToString
         ' ToBinary keeps the DateTimeKind along with the ticks. It must be read back with
         ' Date.FromBinary.
@@ -69,9 +69,9 @@ Partial Module ModQues
 
       SQLiteCmdCommit(Conn)
 
-      Dr.Dispose()
+      Cmd.Dispose()
     Else
-      Dim Dr As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "Info",
+      Dim Cmd As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "Info",
                                        {"InfoGuid", "InfoDateTimeCreated", "InfoDescrip", "InfoAuthor",
                                        "InfoCopyright",
                                        "InfoTheme", "InfoPackage", "InfoCodeValidThru",
@@ -81,7 +81,7 @@ Partial Module ModQues
                                        "InfoRangeBreakdownx", "InfoRangeChapters",
                                        "InfoRangeCustomRefxLow",
                                        "InfoRangeCustomRefxHigh"}, "", Init)
-      With Dr
+      With Cmd
         .Parameters("@InfoGuid").Value = Qi.Guid.ToString
         .Parameters("@InfoDateTimeCreated").Value = Qi.DateTimeCreated.ToBinary
         .Parameters("@InfoDescrip").Value = If(Qi.Descrip Is Nothing, "", Qi.Descrip)
@@ -110,7 +110,7 @@ Partial Module ModQues
 
       SQLiteCmdCommit(Conn)
 
-      Dr.Dispose()
+      Cmd.Dispose()
     End If
 
     Conn.Close()
@@ -130,10 +130,10 @@ Partial Module ModQues
     Dim Flds As String() = {"SetInfoKey", "SetInfoCode", "SetInfoAuthor", "SetInfoHeading", "SetInfoSubheading"}
     ' One command is reused for every set, and its parameters are overwritten on each pass. Each
     ' row is matched on SetInfoKey.
-    Dim Dr As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "SetInfo", Flds, "SetInfoKey=@SetInfoKey", Init)
+    Dim Cmd As SQLite.SQLiteCommand = ModSql.SQLiteParm(Conn, "SetInfo", Flds, "SetInfoKey=@SetInfoKey", Init)
 
     For Each SetInfo As StructQuesSetInfo In Qi.SetInfos
-      With Dr
+      With Cmd
         .Parameters("@SetInfoKey").Value = SetInfo.Key
         .Parameters("@SetInfoCode").Value = If(SetInfo.Code Is Nothing, "", SetInfo.Code)
         .Parameters("@SetInfoAuthor").Value = If(SetInfo.Author Is Nothing, "", SetInfo.Author)
@@ -146,7 +146,7 @@ Partial Module ModQues
 
     SQLiteCmdCommit(Conn)
 
-    Dr.Dispose()
+    Cmd.Dispose()
     Conn.Close()
     Conn.Dispose()
   End Sub
@@ -267,15 +267,15 @@ Partial Module ModQues
         QuesConnToSetInfos(Conn, Qi.SetInfos, -1)
         ' Set 0 adds to QuesMax, but it never counts as a set with questions and gets no error
         ' distribution.
-        For Idx As Integer = 0 To Qi.SetInfos.GetUpperBound(0)
-          If Idx > 0 Then
-            If Qi.SetInfos(Idx).Count > 0 Then
-              Qi.SetInfos(Idx).ErrorLevelDistribution = QuesErrorDistribution(Conn, Idx, Qi)
+        For Setx As Integer = 0 To Qi.SetInfos.GetUpperBound(0)
+          If Setx > 0 Then
+            If Qi.SetInfos(Setx).Count > 0 Then
+              Qi.SetInfos(Setx).ErrorLevelDistribution = QuesErrorDistribution(Conn, Setx, Qi)
             End If
           End If
 
-          Qi.QuesMax += Qi.SetInfos(Idx).Count
-          If Idx > 0 Then If Qi.SetInfos(Idx).Count > 0 Then Qi.SetsWithQues += 1
+          Qi.QuesMax += Qi.SetInfos(Setx).Count
+          If Setx > 0 Then If Qi.SetInfos(Setx).Count > 0 Then Qi.SetsWithQues += 1
         Next
       End If
 
@@ -316,9 +316,9 @@ Partial Module ModQues
       End If
     Else
       Do While Dr.Read
-        Dim Idx As Integer = SqlGetValueInt(Dr, "QuesSet")
-        If Idx <= SetInfos.GetUpperBound(0) Then
-          With SetInfos(Idx)
+        Dim Setx As Integer = SqlGetValueInt(Dr, "QuesSet")
+        If Setx <= SetInfos.GetUpperBound(0) Then
+          With SetInfos(Setx)
             .Count = SqlGetValueInt(Dr, "Total")
             .ErrorLevel = SqlGetValueInt(Dr, ColNameQuesError)
             ' Author is cleared here. A set with no SetInfo row therefore ends up with an empty
@@ -337,10 +337,10 @@ Partial Module ModQues
     Dr = SQLiteDr(Conn, "SELECT * FROM SetInfo ORDER BY SetInfoKey", 0)
 
     Do While Dr.Read
-      Dim Idx As Integer = SqlGetValueInt(Dr, "SetInfoKey")
-      If Idx <= SetInfos.GetUpperBound(0) Then
-        With SetInfos(Idx)
-          .Key = Idx
+      Dim Setx As Integer = SqlGetValueInt(Dr, "SetInfoKey")
+      If Setx <= SetInfos.GetUpperBound(0) Then
+        With SetInfos(Setx)
+          .Key = Setx
           .Code = SqlGetValueStr(Dr, "SetInfoCode")
           .Author = SqlGetValueStr(Dr, "SetInfoAuthor")
           .Heading = SqlGetValueStr(Dr, "SetInfoHeading")
