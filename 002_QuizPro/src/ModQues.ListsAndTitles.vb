@@ -624,32 +624,32 @@ Partial Module ModQues
     End Sub
     Public Function QuesPointsCalcAG_ByPercentage(ByVal Qds() As StructQuesQd) As StructQuesQd()
         Dim TempQds() As StructQuesQd = Nothing
-        Dim QdsLen(Qds.GetUpperBound(0)) As StructQuesQd
+        Dim QdsByLength(Qds.GetUpperBound(0)) As StructQuesQd
         ' Sorting works on a copy, so the caller's array keeps its order.
-        Qds.CopyTo(QdsLen, 0)
+        Qds.CopyTo(QdsByLength, 0)
 
-        Array.Sort(QdsLen, New IComparerSortQuesQd(EnumSortOrder.Length))
+        Array.Sort(QdsByLength, New IComparerSortQuesQd(EnumSortOrder.Length))
 
-        ReDim TempQds(QdsLen.GetUpperBound(0))
+        ReDim TempQds(QdsByLength.GetUpperBound(0))
 
         ' The first 40% of the length-sorted questions get level 0, the next 45% get level 1, and
         ' the rest get level 2. Each cap counts one level only, not a running total. For 100
         ' questions that gives 40, 45 and 15. CInt rounds halves to even, so 5 questions give caps
         ' of 2 and 2.
-        Dim VeryEasyMax As Integer = CInt(0.4 * QdsLen.Length)
-        Dim EasyMax As Integer = CInt(0.45 * QdsLen.Length)
+        Dim VeryEasyMax As Integer = CInt(0.4 * QdsByLength.Length)
+        Dim EasyMax As Integer = CInt(0.45 * QdsByLength.Length)
         Dim MediumMax As Integer = 9999
         Dim PointsMax() As Integer = {VeryEasyMax, EasyMax, MediumMax}
         Dim Counts(PointsMax.GetUpperBound(0)) As Integer
         Dim Points As Integer
 
-        For Index As Integer = 0 To QdsLen.Length - 1
+        For Index As Integer = 0 To QdsByLength.Length - 1
             ' The header's points text is rewritten from the old level's amount to the new one.
             ' For example, moving from level 2 to level 0 turns "30 points" into "10 points".
             ' Headers without that exact text are left as they were.
-            Dim OldPointsAmount As String = ((QdsLen(Index).Points + 1) * QuesJeopardyBonusMax).ToString & " points"
+            Dim OldPointsAmount As String = ((QdsByLength(Index).Points + 1) * QuesJeopardyBonusMax).ToString & " points"
             Dim NewPointsAmount As String = ((Points + 1) * QuesJeopardyBonusMax).ToString & " points"
-            TempQds(Index) = QdsLen(Index)
+            TempQds(Index) = QdsByLength(Index)
             TempQds(Index).Points = Points
             TempQds(Index).Header = TempQds(Index).Header.Replace(OldPointsAmount, NewPointsAmount)
             ' Every question is flagged for saving, even when its level did not change.
