@@ -163,9 +163,7 @@ Partial Module ModQues
     ''' Counts only in ModInfo.ExeDataBasex. QuesSellistCounts covers several files.
     ''' </summary>
     Private Function QuesSellistCount(ByVal LsvItem As ListViewItem) As Integer
-        Dim Count As Integer
-        Count = ModSql.SQLiteScalar(ModCommon.ModInfo.ExeDataBasex, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(CStr(LsvItem.Tag)))
-        Return Count
+        Return ModSql.SQLiteScalar(ModCommon.ModInfo.ExeDataBasex, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(CStr(LsvItem.Tag)))
     End Function
 
     ' Sellist - Section
@@ -276,19 +274,19 @@ Partial Module ModQues
     ''' <summary>
     ''' Only BBB and BBT produce category titles, so for other codes the result stays empty.
     ''' </summary>
-    Public Function QuesListToDescripCategory(ByVal Category() As Integer,
-                                              ByVal TempOrgcodex As EnumOrgcodex,
+    Public Function QuesListToDescripCategory(ByVal Categorys() As Integer,
+                                              ByVal Orgcodex As EnumOrgcodex,
                                               ByVal Kind As Integer,
                                               ByVal Formal As Boolean) As String
 
         Dim Temp As String = String.Empty
-        For Each Cat As Integer In Category
+        For Each Cat As Integer In Categorys
             If Cat = -1 Then
                 Temp = "All"
                 Exit For
             End If
             If Temp <> "" Then Temp &= ", "
-            Temp &= QuesCategoryTitle(TempOrgcodex, Kind, Cat, Formal, True)
+            Temp &= QuesCategoryTitle(Orgcodex, Kind, Cat, Formal, True)
         Next
         Return Temp
     End Function
@@ -341,13 +339,10 @@ Partial Module ModQues
     Public Function QuesTuboSql(ByVal Tubo As EnumQuesTubo) As String
         Dim Sql As String = String.Empty
         Dim QuesKindArray() As EnumQuesKindBBX
-        Dim TempQuesKind As Integer
 
         QuesKindArray = CType(QuesKinds(ModCommon.ModInfo.Orgcodex, Tubo), EnumQuesKindBBX())
         For Each QuesKind As EnumQuesKindBBX In QuesKindArray
-            TempQuesKind = CInt(QuesKind)
-
-            Sql = SqlOr(Sql, "QuesKind=" & TempQuesKind)
+            Sql = SqlOr(Sql, "QuesKind=" & CInt(QuesKind))
         Next
         Return "(" & Sql & ")"
     End Function
@@ -451,9 +446,9 @@ Partial Module ModQues
         End Select
         Return Result
     End Function
-    Public Function QuesCategoryTitle(ByVal TempOrgcodex As EnumOrgcodex, ByVal Kind As Integer, ByVal Category As Integer, ByVal Formal As Boolean, ByVal Singular As Boolean) As String
+    Public Function QuesCategoryTitle(ByVal Orgcodex As EnumOrgcodex, ByVal Kind As Integer, ByVal Category As Integer, ByVal Formal As Boolean, ByVal Singular As Boolean) As String
         Dim Temp As String = String.Empty
-        Select Case TempOrgcodex
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT,
                  EnumOrgcodex.BBB
 
@@ -596,10 +591,10 @@ Partial Module ModQues
     End Function
 
     ''' <summary>
-    ''' Returns the number of point levels as an Object. Codes other than those listed give 0.
+    ''' Returns the number of point levels. Codes other than those listed give 0.
     ''' </summary>
-    Public Function QuesPointsLength(ByVal Orgodex As EnumOrgcodex) As Object
-        Select Case Orgodex
+    Public Function QuesPointsLength(ByVal Orgcodex As EnumOrgcodex) As Integer
+        Select Case Orgcodex
             Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
                 Return [Enum].GetValues(GetType(EnumQuesPointsBBX)).Length
             Case EnumOrgcodex.UPCJR,
@@ -629,32 +624,32 @@ Partial Module ModQues
     End Sub
     Public Function QuesPointsCalcAG_ByPercentage(ByVal Qds() As StructQuesQd) As StructQuesQd()
         Dim TempQds() As StructQuesQd = Nothing
-        Dim QdsLen(Qds.GetUpperBound(0)) As StructQuesQd
+        Dim QdsByLength(Qds.GetUpperBound(0)) As StructQuesQd
         ' Sorting works on a copy, so the caller's array keeps its order.
-        Qds.CopyTo(QdsLen, 0)
+        Qds.CopyTo(QdsByLength, 0)
 
-        Array.Sort(QdsLen, New IComparerSortQuesQd(EnumSortOrder.Length))
+        Array.Sort(QdsByLength, New IComparerSortQuesQd(EnumSortOrder.Length))
 
-        ReDim TempQds(QdsLen.GetUpperBound(0))
+        ReDim TempQds(QdsByLength.GetUpperBound(0))
 
         ' The first 40% of the length-sorted questions get level 0, the next 45% get level 1, and
         ' the rest get level 2. Each cap counts one level only, not a running total. For 100
         ' questions that gives 40, 45 and 15. CInt rounds halves to even, so 5 questions give caps
         ' of 2 and 2.
-        Dim VeryEasyMax As Integer = CInt(0.4 * QdsLen.Length)
-        Dim EasyMax As Integer = CInt(0.45 * QdsLen.Length)
+        Dim VeryEasyMax As Integer = CInt(0.4 * QdsByLength.Length)
+        Dim EasyMax As Integer = CInt(0.45 * QdsByLength.Length)
         Dim MediumMax As Integer = 9999
         Dim PointsMax() As Integer = {VeryEasyMax, EasyMax, MediumMax}
         Dim Counts(PointsMax.GetUpperBound(0)) As Integer
         Dim Points As Integer
 
-        For Index As Integer = 0 To QdsLen.Length - 1
+        For Index As Integer = 0 To QdsByLength.Length - 1
             ' The header's points text is rewritten from the old level's amount to the new one.
             ' For example, moving from level 2 to level 0 turns "30 points" into "10 points".
             ' Headers without that exact text are left as they were.
-            Dim OldPointsAmount As String = ((QdsLen(Index).Points + 1) * QuesJeopardyBonusMax).ToString & " points"
+            Dim OldPointsAmount As String = ((QdsByLength(Index).Points + 1) * QuesJeopardyBonusMax).ToString & " points"
             Dim NewPointsAmount As String = ((Points + 1) * QuesJeopardyBonusMax).ToString & " points"
-            TempQds(Index) = QdsLen(Index)
+            TempQds(Index) = QdsByLength(Index)
             TempQds(Index).Points = Points
             TempQds(Index).Header = TempQds(Index).Header.Replace(OldPointsAmount, NewPointsAmount)
             ' Every question is flagged for saving, even when its level did not change.
@@ -749,9 +744,7 @@ Partial Module ModQues
         Return Temp
     End Function
     Public Function QuesImageParts(ByVal Parts As EnumQuesParts) As String
-        Dim Temp As String
-        Temp = "PartsBBX_" & Parts.ToString & ModCommon.ExtWithDot(ModCommon.EnumExt.png)
-        Return Temp
+        Return "PartsBBX_" & Parts.ToString & ModCommon.ExtWithDot(ModCommon.EnumExt.png)
     End Function
 #End Region
 
