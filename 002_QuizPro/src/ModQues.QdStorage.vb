@@ -338,8 +338,8 @@ Partial Module ModQues
                 If Indx >= 0 Then
                     Qd.ShowVersesFrom = True
                     If Indx > 1 Then
-                        Dim S As String = Qd.Header.Substring(Indx - 2, 1)
-                        If IsNumeric(S) Then Qd.ShowVersesCount = True
+                        Dim CountChar As String = Qd.Header.Substring(Indx - 2, 1)
+                        If IsNumeric(CountChar) Then Qd.ShowVersesCount = True
                     End If
                 End If
         End Select
@@ -400,13 +400,11 @@ Partial Module ModQues
 
     Public Function QuesFileToCount(ByVal File As String, ByVal Sql As String) As Integer
         ' Sql is the filter condition; SqlWhere turns it into the WHERE part of the query.
-        Dim Count As Integer = SQLiteScalar(File, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(Sql))
-        Return Count
+        Return SQLiteScalar(File, "SELECT COUNT(*) AS Total FROM Ques " & SqlWhere(Sql))
     End Function
 
     Public Function QuesFileToMax(ByVal File As String, ByVal Sql As String) As Integer
-        Dim Max As Integer = SQLiteScalar(File, "SELECT MAX(QuesKey) AS Total FROM Ques " & SqlWhere(Sql))
-        Return Max
+        Return SQLiteScalar(File, "SELECT MAX(QuesKey) AS Total FROM Ques " & SqlWhere(Sql))
     End Function
 
     Public Function QuesFileToQdFromChapter(ByVal File As String, ByVal Arg As String) As StructQuesQd()
@@ -425,20 +423,20 @@ Partial Module ModQues
         Dim Conn As SQLiteConnection = SQLiteConn(File)
         ' The connection is closed as soon as the rows are read; all the filtering below runs on
         ' the in-memory list.
-        Dim Qdsw() As StructQuesQd = QuesConnToQd(Conn, Sql, EnumSortOrder.Chrono, False)
+        Dim QdsAll() As StructQuesQd = QuesConnToQd(Conn, Sql, EnumSortOrder.Chrono, False)
         Conn.Close()
         Conn.Dispose()
 
-        Dim QdswX As List(Of StructQuesQd), Quizlikes As List(Of StructQuizlike)
+        Dim QdsKept As List(Of StructQuesQd)
         Select Case Filters.WorkXanswerzx
             Case EnumWorkXanswerz.AnswerOnly
                 Select Case ModInfo.Orgcodex
                     Case EnumOrgcodex.UPCJR, EnumOrgcodex.UPCSR 'case where AnswerOnly was saved by the user for Setx=3 OR if this was imported from a file
                         ' For UPCJR and UPCSR, sets 1 and 2 are always kept. Sets above 2 are kept
                         ' only when they have an answer.
-                        QdswX = (From X As StructQuesQd In Qdsw Select X Where X.Setx <= 2 OrElse X.Answer <> "").ToList 'exclude where Setx>2 AND answer is blank
+                        QdsKept = (From X As StructQuesQd In QdsAll Select X Where X.Setx <= 2 OrElse X.Answer <> "").ToList 'exclude where Setx>2 AND answer is blank
                     Case Else
-                        QdswX = (From X As StructQuesQd In Qdsw Select X Where X.Answer <> "").ToList
+                        QdsKept = (From X As StructQuesQd In QdsAll Select X Where X.Answer <> "").ToList
                         '                                            exclude where answer is blank
                 End Select
             Case EnumWorkXanswerz.WorkOnly
@@ -446,18 +444,17 @@ Partial Module ModQues
                     Case EnumOrgcodex.UPCJR, EnumOrgcodex.UPCSR 'case where AnswerOnly was saved by the user for Setx=3 OR if this was imported from a file
                         ' For UPCJR and UPCSR, only set 3 is kept, whether or not it has an
                         ' answer. Other sets are dropped even when their answer is blank.
-                        QdswX = (From X As StructQuesQd In Qdsw Select X Where X.Setx = 3).ToList 'exclude where Setx <= 2
+                        QdsKept = (From X As StructQuesQd In QdsAll Select X Where X.Setx = 3).ToList 'exclude where Setx <= 2
                     Case Else
                         ' For the other organizations, a blank answer marks a work-only question.
-                        QdswX = (From X As StructQuesQd In Qdsw Select X Where X.Answer = "").ToList
+                        QdsKept = (From X As StructQuesQd In QdsAll Select X Where X.Answer = "").ToList
                         '                                            exclude where answer is not blank
                 End Select
             Case Else
-                QdswX = Qdsw.ToList
+                QdsKept = QdsAll.ToList
         End Select
 
-        Quizlikes = QuizlikeFromQds(QdswX, Filters)
-        Return Quizlikes
+        Return QuizlikeFromQds(QdsKept, Filters)
 
     End Function
 
