@@ -83,8 +83,8 @@ Partial Module ModQues
 
         If Qd.Answer <> "" Then
 
-            Dim AnswerRaw As StructQuesMapAnswerJBQ = QuesMapAnswerJb(Qd, FormatSettings.ShowAlternate, FormatSettings.ShowId)
-            Dim Answer As String = AnswerRaw.AnswerEdited
+            Dim AnswerMap As StructQuesMapAnswerJBQ = QuesMapAnswerJb(Qd, FormatSettings.ShowAlternate, FormatSettings.ShowId)
+            Dim Answer As String = AnswerMap.AnswerEdited
 
             Select Case MarkupScheme
 
@@ -117,10 +117,10 @@ Partial Module ModQues
 
                     ' Two-column flow is tried only when columns are enabled, the answer has more
                     ' than one line, and ids are hidden.
-                    Dim UweFlow As Boolean = (FormatSettings.UseColumns AndAlso (Answer.Contains(ModCommon.QuesLineFeedDelimiter) And FormatSettings.ShowId = False)) And MarkupScheme <> ModRtz.EnumMarkupScheme.Rtf
+                    Dim TwoColumnFlow As Boolean = (FormatSettings.UseColumns AndAlso (Answer.Contains(ModCommon.QuesLineFeedDelimiter) And FormatSettings.ShowId = False)) And MarkupScheme <> ModRtz.EnumMarkupScheme.Rtf
 
-                    If UweFlow Then
-                        Dim UweFlowPossible As Boolean = True
+                    If TwoColumnFlow Then
+                        Dim TwoColumnFlowPossible As Boolean = True
                         ' The column width is the gap between the two answer tab stops. The second
                         ' column starts at Tabs(4).
                         Dim LineWidthMax As Integer = FormatSettings.Tabs(4) - FormatSettings.Tabs(3)
@@ -131,10 +131,10 @@ Partial Module ModQues
                             ' column 200 wide, lines up to 220 still allow two columns. One wider
                             ' line keeps the answer in a single column.
                             If Width > LineWidthMax * 1.1 Then
-                                UweFlowPossible = False
+                                TwoColumnFlowPossible = False
                             End If
                         Next
-                        If UweFlowPossible Then
+                        If TwoColumnFlowPossible Then
                             ' This is the row count of the left column, which is half the line
                             ' count rounded up: 5 lines give Int(3.4) = 3 rows, paired as (0,3),
                             ' (1,4), (2); 4 lines give Int(2.9) = 2 rows.
@@ -203,9 +203,9 @@ Partial Module ModQues
         Qd.Header = If(Qd.Header, "").Replace("~", "")
 
         ' Trim removes the leading or trailing spaces left when the number or category is empty.
-        Dim Parenthetical As String = QuesNbr & CategoryTitle & Forx & Qd.Header
+        Dim HeaderLine As String = QuesNbr & CategoryTitle & Forx & Qd.Header
 
-        Dim Buffer As String = ModRtz.RtzColorx(ModSettings.EnumSettingsColors.QuesHeader, FormatSettings.ColorFlag) & "├\b1┤" & Parenthetical.Trim & "├\b0┤" & vbLf
+        Dim Buffer As String = ModRtz.RtzColorx(ModSettings.EnumSettingsColors.QuesHeader, FormatSettings.ColorFlag) & "├\b1┤" & HeaderLine.Trim & "├\b0┤" & vbLf
         Select Case MarkupScheme
             Case ModRtz.EnumMarkupScheme.Rtf
                 Dim FirstIndent As Integer = (FormatSettings.Tabs(1) * -15)
@@ -420,7 +420,7 @@ Partial Module ModQues
                 ' TAGS
                 '-----
 
-                Buffer &= "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
+                Buffer &= "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr
                 Buffer &= "├Li" & FormatSettings.Tabs(2).ToString & "┤" & ModRtz.RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) & Qd.Question & vbLf
 
         End Select
@@ -692,7 +692,7 @@ Partial Module ModQues
                 Dim bm As Bitmap = Nothing
                 Dim g As Graphics
                 g = ModCommon.GraphicsInit(PictureWidth, PictureWidth, Color.White, bm)
-                Buffer &= ModRtz.RtzJustify(g, HorizontalAlignment.Right, QuesNbr.ToString, FormatSettings.Tabs(1), PictureWidth, "")
+                Buffer &= ModRtz.RtzJustify(g, HorizontalAlignment.Right, QuesNbr, FormatSettings.Tabs(1), PictureWidth, "")
                 g.Dispose()
                 bm.Dispose()
                 Buffer &= "├Li" & FormatSettings.Tabs(2).ToString & "┤" & ModRtz.RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) & Qdx.Question & vbLf
@@ -736,18 +736,18 @@ Partial Module ModQues
 
         If ModSt.TextData.Verses(Qd.RefxLow)._Memory > 0 Then
 
-            Dim Bookx As String = String.Empty
+            Dim ClubName As String = String.Empty
 
             Select Case ModSt.TextData.Verses(Qd.RefxLow)._Memory
 
                 Case ModSt.EnumRangeFilter.Memory
-                    Bookx = "Club 150"
+                    ClubName = "Club 150"
 
                 Case ModSt.EnumRangeFilter.Club300
-                    Bookx = "Club 300"
+                    ClubName = "Club 300"
             End Select
 
-            ReplaceText &= " (" & Bookx & ")"
+            ReplaceText &= " (" & ClubName & ")"
         End If
 
         Return ReplaceText
