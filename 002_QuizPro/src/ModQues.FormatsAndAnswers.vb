@@ -1,5 +1,3 @@
-Imports size_int = System.Int32
-
 Partial Module ModQues
 
     ''' <summary>
@@ -29,15 +27,15 @@ Partial Module ModQues
         '       - Counter increasing sequentially (case probably obsolete)
         '─────────────────────────────────────────────────────────────────────────────────────────────────
 
-        Dim hQuesMap As New ModQues.StructQuesMap
+        Dim QuesMapd As New ModQues.StructQuesMap
         ' Tabs is an array, so a copy of the settings still points at the caller's tab stops.
         ' Without the clone below, the shift in the Rtz branch would write into the caller's
         ' array. The original reference is kept here so it can be put back at the end.
-        Dim OtherTabs() As Integer = FormatSettings.Tabs
+        Dim TabsSave() As Integer = FormatSettings.Tabs
         Dim LineIndent As String
 
         'Tab stops are shifted below on a private copy
-        If OtherTabs IsNot Nothing Then FormatSettings.Tabs = CType(OtherTabs.Clone, Integer())
+        If TabsSave IsNot Nothing Then FormatSettings.Tabs = CType(TabsSave.Clone, Integer())
 
         'Question line 1: Write line header entirely in this standard format:
         '^---------------------------------------------------------------------------
@@ -67,7 +65,7 @@ Partial Module ModQues
                     FormatSettings.Tabs(1) = 0
                 End If
 
-                QuesFormat_NZ = QuesFormat_NZ & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
+                QuesFormat_NZ = QuesFormat_NZ & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr
                 QuesFormat_NZ = QuesFormat_NZ & "├Li" & FormatSettings.Tabs(2).ToString & "┤" &
                     RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) &
                     Qd.Question & vbLf
@@ -81,20 +79,20 @@ Partial Module ModQues
         '- Zone properties are 0-based.
         '- Zone reference 0 does not exists. Lowlight, highlight and note zones are ignored
         '  at this point.
-        hQuesMap = ModQues.QuesMap(Qd)
+        QuesMapd = ModQues.QuesMap(Qd)
 
         'Answers
         QuesFormat_NZ = QuesFormat_NZ & QuesAnsverses(Nothing,
                                                        MarkupScheme,
                                                        FormatSettings,
                                                        Qd,
-                                                       hQuesMap,
+                                                       QuesMapd,
                                                        True,
                                                        False, False,
                                                        "", "")
 
         'Restore original formatting profile
-        FormatSettings.Tabs = [OtherTabs]
+        FormatSettings.Tabs = TabsSave
 
     End Function
 
@@ -119,7 +117,7 @@ Partial Module ModQues
         ' Stays 0 when a number is printed. With no number it takes the value of Tabs(1), so the
         ' answer line below moves left by one level. Example: Tabs(1) = 20 and Tabs(2) = 40 give
         ' ├ZTab0┤A.├Li20┤.
-        Dim OtherNumbers As Integer
+        Dim QuesPixels As Integer
 
         'Question line 1: Write line header entirely in this standard format:
         '^---------------------------------------------------------------------------
@@ -133,7 +131,7 @@ Partial Module ModQues
 
         If QuesNbr = String.Empty Then
             'Avoid numbers for stuff located at question level 0, or sublevel of tubo
-            OtherNumbers = FormatSettings.Tabs(1)
+            QuesPixels = FormatSettings.Tabs(1)
         End If
         QuesFormat_EFC = RtzColorx(ModSettings.EnumSettingsColors.QuesHeader, FormatSettings.ColorFlag) &
             "├\b1┤" & ModQues.QuesKindToCode(Qd.Kind) & "├\b0┤"
@@ -145,7 +143,7 @@ Partial Module ModQues
                 QuesFormat_EFC = QuesFormat_EFC & "\tab " & RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) &
                     Qd.Question & vbLf
             Case ModRtz.EnumMarkupScheme.Rtz
-                QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr.ToString
+                QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤" & QuesNbr
                 QuesFormat_EFC = QuesFormat_EFC & "├Li" & FormatSettings.Tabs(2).ToString & "┤" &
                     RtzColorx(ModSettings.EnumSettingsColors.Used0, FormatSettings.ColorFlag) &
                     Qd.Question & vbLf
@@ -161,8 +159,8 @@ Partial Module ModQues
             QuesFormat_EFC = QuesFormat_EFC & vbLf
             If FormatSettings.SkipLineBetweenQuesAns Then QuesFormat_EFC = QuesFormat_EFC & "├Halfline┤"
             ' Line feeds are removed, so the answer always stays on a single "A." line.
-            QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & (FormatSettings.Tabs(1) - OtherNumbers).ToString & "┤A." &
-                "├Li" & (FormatSettings.Tabs(2) - OtherNumbers).ToString & "┤" &
+            QuesFormat_EFC = QuesFormat_EFC & "├ZTab" & (FormatSettings.Tabs(1) - QuesPixels).ToString & "┤A." &
+                "├Li" & (FormatSettings.Tabs(2) - QuesPixels).ToString & "┤" &
                 Qd.Answer.Replace(vbLf, "") & " " &
                 ModSt.RefxFormat(Qd.RefxLow, Qd.RefxHigh, ModSt.EnumRefStyle.Mini)
         End If
@@ -194,12 +192,12 @@ Partial Module ModQues
 
         Dim Card As Boolean
         Dim EmptyLineFlag As Boolean
-        Dim Answers_, Subs As String
+        Dim AnswersText, Subs As String
         Dim TempStr As String
-        Dim VerseArr() As ModSt.StructRef
+        Dim VerseRefs() As ModSt.StructRef
 
         'Answers
-        Answers_ = String.Empty
+        AnswersText = String.Empty
         Subs = String.Empty
 
         'Mark
@@ -214,7 +212,7 @@ Partial Module ModQues
                 Case Else
                     EmptyLineFlag = FormatSettings.SkipLineBetweenQuesAns
             End Select
-            If EmptyLineFlag Then Answers_ = "├Halfline┤"
+            If EmptyLineFlag Then AnswersText = "├Halfline┤"
 
             'Keep ansverses and associated zones but delete question and note zones
             QuesMapAnsverses(Map, RemoveNumbersFlag)
@@ -249,7 +247,7 @@ Partial Module ModQues
 
             'Format in default method.
             If TempStr = String.Empty Then TempStr = QuesAnsversesAnswers(MarkupScheme, Qd, Map, RemoveRefsFlag, FormatSettings)
-            Answers_ = Answers_ & TempStr
+            AnswersText = AnswersText & TempStr
 
             'Verses
             If FormatSettings.ShowVerse Then
@@ -259,9 +257,9 @@ Partial Module ModQues
                 End Select
 
                 'Verse exists?
-                VerseArr = ModSt.RefGet(Map.Answer, True, False, False)
+                VerseRefs = ModSt.RefGet(Map.Answer, True, False, False)
                 ' When no verse is found, nothing is added to Subs beyond the CMA/NAZ line feed.
-                If VerseArr IsNot Nothing Then
+                If VerseRefs IsNot Nothing Then
                     'Get format context
                     Select Case ModCommon.ModInfo.Orgcodex
                         ' Card stays False for every organisation except BBT.
@@ -272,7 +270,7 @@ Partial Module ModQues
                     End Select
 
                     'Format verses with lines
-                    For Each RefItem As ModSt.StructRef In VerseArr
+                    For Each RefItem As ModSt.StructRef In VerseRefs
                         TempStr = QuesAnsversesFormatVerse(MarkupScheme, FormatSettings, Qd, Map, RefItem.RefxLow, Qd.Keywordx, Card)
                         StringAddDelim(Subs, vbLf)
                         Subs = Subs & TempStr
@@ -282,11 +280,11 @@ Partial Module ModQues
         End If
 
         'Output
-        OutAnswers = Answers_
+        OutAnswers = AnswersText
         OutSubs = Subs
         ' The ByRef outputs give answers and verses separately. The return value joins them,
         ' answers first.
-        Return Answers_ & Subs
+        Return AnswersText & Subs
 
     End Function
 
@@ -381,7 +379,7 @@ Partial Module ModQues
             If Map.Questions(I).AnswerX >= 0 Then
 
                 'Ansverses ,------------------------------------------------------------------
-                Dim ForceTwoColums As Boolean = False
+                Dim ForceOnePerLine As Boolean = False
                 Dim ColumnContent As New List(Of String) 'Each three or four ansverses of THIS ansverses set
                 For J As Integer = 0 To Map.Questions(I).Nans - 1
 
@@ -398,13 +396,13 @@ Partial Module ModQues
                     ' Each ansverse is test-wrapped at 40 % of the width. If even one needs more
                     ' than a single line, the two-column layout is dropped and every ansverse goes
                     ' on its own line.
-                    Dim Info() As String = ModRtz.RtzParse(g, True, Ansverse, FormatSettings.Width * 0.4, 0, 0, False, False)
-                    If Info.Length > 1 Then ForceTwoColums = True
+                    Dim WrappedLines() As String = ModRtz.RtzParse(g, True, Ansverse, FormatSettings.Width * 0.4, 0, 0, False, False)
+                    If WrappedLines.Length > 1 Then ForceOnePerLine = True
                 Next
 
                 'Force one answer on one line - Or there were too many ansverses
                 'to be displayed on two lines
-                If ForceTwoColums Then
+                If ForceOnePerLine Then
 
                     'Adding every ansverses one after another
                     For Each Item As String In ColumnContent
@@ -414,17 +412,17 @@ Partial Module ModQues
 
                     'Try adding ansverses when resulting in groups of 2 (instead
                     'of initial groups of 3 or 4)
-                    Dim T As Integer = CInt(Int(Map.Questions(I).Nans / 2 + 0.9))
-                    For J As Integer = 0 To T - 1
+                    Dim RowCount As Integer = CInt(Int(Map.Questions(I).Nans / 2 + 0.9))
+                    For J As Integer = 0 To RowCount - 1
                         Dim LineParts As String = String.Empty
                         For K As Integer = 0 To 1
 
                             'Absolute (question ansverses) X index of this ansverse
-                            Dim Ansverse As Integer = K * T + J
-                            Dim AnsverseIndex As Integer = Map.Questions(I).AnswerX + Ansverse
+                            Dim AnsverseX As Integer = K * RowCount + J
+                            Dim AnsverseIndex As Integer = Map.Questions(I).AnswerX + AnsverseX
 
                             'Add to line
-                            If Ansverse < Map.Questions(I).Nans Then
+                            If AnsverseX < Map.Questions(I).Nans Then
 
                                 'If the ansverse cannot be displayed on two lines, then this
                                 'will cause the new created two columns (answerses K=0/1) to share
@@ -436,7 +434,7 @@ Partial Module ModQues
                                         Offset = FormatSettings.Width / 2
                                 End Select
                                 LineParts = LineParts & "├X" & (Offset + FormatSettings.Tabs(1)).ToString &
-                                    "┤--├X" & (Offset + FormatSettings.Tabs(2)).ToString & ColumnContent.Item(Ansverse)
+                                    "┤--├X" & (Offset + FormatSettings.Tabs(2)).ToString & ColumnContent.Item(AnsverseX)
 
                             End If
                         Next
@@ -477,10 +475,10 @@ Partial Module ModQues
             If Map.Questions(I).AnswerX >= 0 Then   'Was added a question map item for each card
 
                 'Ansverses
-                For J As size_int = 0 To Map.Questions(I).Nans - 1
+                For J As Integer = 0 To Map.Questions(I).Nans - 1
 
                     'Ansverse text with brackets.
-                    Dim AnsverseIndex As size_int = Map.Questions(I).AnswerX + J
+                    Dim AnsverseIndex As Integer = Map.Questions(I).AnswerX + J
                     Dim Ansverse As String = ModRtz.RtzFontx(FormatSettings.Fontx, FormatSettings.FontSize, -1, 0, 0) _
                         & "├\b1┤" & Map.Answers(AnsverseIndex).Edit & "├\b0┤ " _
                         & ModCommon.Brackets(ModSt.TextData.Verses(Map.Answers(AnsverseIndex).Location.Refx).Ref)
@@ -522,10 +520,10 @@ Partial Module ModQues
 
         ' Purpose: This formats all the ansverses (not zone A/B/C, but all the list).
         Dim LastQuestionLine As Integer = -1
-        ' Answer counts the Answer paragraphs seen so far and indexes Map.Answers with that count.
+        ' AnswerX counts the Answer paragraphs seen so far and indexes Map.Answers with that count.
         ' Map.Answers must therefore hold one entry per Answer paragraph, in the same order as
         ' Map.Pars.
-        Dim NumberOfParagraph, Answer As Integer
+        Dim CommentTabX, AnswerX As Integer
         Dim OutStr As String = String.Empty
         Dim LineIndent As String
 
@@ -551,7 +549,7 @@ Partial Module ModQues
                     Select Case Par.Zone
                         Case ModQues.EnumQuesZone.Answer
                             'Format answers
-                            Dim Ans As ModQues.StructQuesMap.StructMapAnswer = Map.Answers(Answer)
+                            Dim Ans As ModQues.StructQuesMap.StructMapAnswer = Map.Answers(AnswerX)
                             Dim AnsText As String = Ans.Edit
 
                             Select Case ModCommon.ModInfo.Orgcodex
@@ -638,8 +636,8 @@ Partial Module ModQues
                                             ' The span is closed after the last answer of the
                                             ' whole list, or when the next answer belongs to
                                             ' another question.
-                                            Dim LastOfQuestion As Boolean = (Answer = Map.Answers.GetUpperBound(0))
-                                            If Answer < Map.Answers.GetUpperBound(0) AndAlso Ans.QuestionX <> Map.Answers(Answer + 1).QuestionX Then LastOfQuestion = True
+                                            Dim LastOfQuestion As Boolean = (AnswerX = Map.Answers.GetUpperBound(0))
+                                            If AnswerX < Map.Answers.GetUpperBound(0) AndAlso Ans.QuestionX <> Map.Answers(AnswerX + 1).QuestionX Then LastOfQuestion = True
                                             If LastOfQuestion Then OutStr = OutStr & "</span>"
                                     End Select
 
@@ -657,7 +655,7 @@ Partial Module ModQues
                                 Case ModCommon.EnumOrgcodex.PH
                                     ' The "Answer:" label appears only once, before the first
                                     ' answer.
-                                    If Answer = 0 Then OutStr = OutStr & "├\b1┤Answer:├\b0┤"
+                                    If AnswerX = 0 Then OutStr = OutStr & "├\b1┤Answer:├\b0┤"
                                     Select Case MarkupScheme
                                         Case ModRtz.EnumMarkupScheme.Rtf
                                             LineIndent = CStr(FormatSettings.Tabs(2) * -15) & "\li" & CStr(FormatSettings.Tabs(2) * 15)
@@ -690,10 +688,10 @@ Partial Module ModQues
                                             OutStr = OutStr & "\fi" & LineIndent & "\tab \tab "
                                             ' The "A:" label appears only before the first answer.
                                             ' Later answers continue in the same column.
-                                            If Answer = 0 Then OutStr = OutStr & "A:"
+                                            If AnswerX = 0 Then OutStr = OutStr & "A:"
                                             OutStr = OutStr & "\tab " & ModCommon.Brackets(ModSt.TextData.Verses(Ans.Location.Refx).Ref) & " " & AnsText
                                         Case ModRtz.EnumMarkupScheme.Rtz
-                                            If Answer = 0 Then OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(2).ToString & "┤A:"
+                                            If AnswerX = 0 Then OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(2).ToString & "┤A:"
                                             OutStr = OutStr & "├Li" & FormatSettings.Tabs(3).ToString & "┤" & ModCommon.Brackets(ModSt.TextData.Verses(Ans.Location.Refx).Ref) & " " & AnsText
                                     End Select
 
@@ -701,13 +699,13 @@ Partial Module ModQues
                                     ' The opening parenthesis is written only once, before the
                                     ' first answer. The closing one comes after the last entry of
                                     ' Map.Answers.
-                                    If Answer = 0 Then
+                                    If AnswerX = 0 Then
                                         OutStr = OutStr & vbLf
                                         OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(1).ToString & "┤("
                                     End If
                                     ' When answers share a line, only the first one sets the left
                                     ' indent. Later answers are joined with a space.
-                                    If Answer = 0 Or Not FormatSettings.SameLineAns Then
+                                    If AnswerX = 0 Or Not FormatSettings.SameLineAns Then
                                         OutStr = OutStr & "├Li" & FormatSettings.Tabs(2).ToString & "┤"
                                     Else
                                         OutStr = OutStr & " "
@@ -718,25 +716,25 @@ Partial Module ModQues
                                     OutStr = OutStr & "├\b1┤" & RefText & "├\b0┤  " & AnsText
                                     ' ChrW(160) is a non-breaking space, so the closing
                                     ' parenthesis cannot wrap onto a line of its own.
-                                    If Answer = Map.Answers.GetUpperBound(0) Then OutStr = OutStr & ChrW(160) & ")"
+                                    If AnswerX = Map.Answers.GetUpperBound(0) Then OutStr = OutStr & ChrW(160) & ")"
 
                                 Case ModCommon.EnumOrgcodex.CMA, ModCommon.EnumOrgcodex.NAZ
                                     Select Case MarkupScheme
                                         Case ModRtz.EnumMarkupScheme.Rtf
                                             LineIndent = CStr(FormatSettings.Tabs(3) * -15) & "\li" & CStr(FormatSettings.Tabs(3) * 15)
                                             OutStr = OutStr & "\fi" & LineIndent & "\tab \tab "
-                                            If Answer = 0 Then OutStr = OutStr & "A:"
+                                            If AnswerX = 0 Then OutStr = OutStr & "A:"
                                             OutStr = OutStr & "\tab " & AnsText
                                             If Not RemoveRefs Then OutStr = OutStr & " " & ModCommon.Brackets(ModSt.TextData.Verses(Ans.Location.Refx).Ref)
                                         Case ModRtz.EnumMarkupScheme.Rtz
-                                            If Answer = 0 Then OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(2).ToString & "┤A:"
+                                            If AnswerX = 0 Then OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(2).ToString & "┤A:"
                                             OutStr = OutStr & "├Li" & FormatSettings.Tabs(3).ToString & "┤" & AnsText
                                             If Not RemoveRefs Then OutStr = OutStr & " " & ModCommon.Brackets(ModSt.TextData.Verses(Ans.Location.Refx).Ref)
                                     End Select
                             End Select
 
                             LastQuestionLine = Ans.QuestionX
-                            Answer = Answer + 1
+                            AnswerX = AnswerX + 1
 
                         Case ModQues.EnumQuesZone.CommentLeft, ModQues.EnumQuesZone.CommentAnswer
                             'Format comments
@@ -747,16 +745,16 @@ Partial Module ModQues
                             ' CommentLeft is indented at Tabs(0) and CommentAnswer at Tabs(2).
                             Select Case Par.Zone
                                 Case ModQues.EnumQuesZone.CommentLeft
-                                    NumberOfParagraph = 0
+                                    CommentTabX = 0
                                 Case ModQues.EnumQuesZone.CommentAnswer
-                                    NumberOfParagraph = 2
+                                    CommentTabX = 2
                             End Select
                             Select Case MarkupScheme
                                 Case ModRtz.EnumMarkupScheme.Rtf
-                                    LineIndent = CStr(FormatSettings.Tabs(NumberOfParagraph) * -15) & "\li" & CStr(FormatSettings.Tabs(NumberOfParagraph) * 15)
+                                    LineIndent = CStr(FormatSettings.Tabs(CommentTabX) * -15) & "\li" & CStr(FormatSettings.Tabs(CommentTabX) * 15)
                                     OutStr = OutStr & "\fi" & LineIndent & "\tab \tab \i1 " & Par.Text & "\i0 "
                                 Case ModRtz.EnumMarkupScheme.Rtz
-                                    OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(NumberOfParagraph).ToString & "┤" & "├\i1┤" & Par.Text & "├\i0┤"
+                                    OutStr = OutStr & "├ZTab" & FormatSettings.Tabs(CommentTabX).ToString & "┤" & "├\i1┤" & Par.Text & "├\i0┤"
                                 Case ModRtz.EnumMarkupScheme.Html
                                     OutStr = OutStr & "<br><span style='padding-left:20px; display:block; font-style:italic'>" & Par.Text & "</span>"
                             End Select
