@@ -258,7 +258,7 @@ Partial Module ModQues
             Dim words As List(Of String) = OldVersionGetRestrictedWordsForRefx(RestrictedWordsLists, Qd.RefxLow)
             If words.Count > 0 Then
                 Dim found As List(Of StructPhrase) = OldVersionRestrictedWordsCheck(words, Qd.Question.ToUpper())
-                If found.Count > 0 Then result = 3
+                If found.Count > 0 Then result = EnumQuesErrorLevel.High
             End If
         End If
         Return result
@@ -344,7 +344,7 @@ Partial Module ModQues
 
     Public Sub QuesOutputToText(Action As EnumQuesOutput, Qi As StructQuesQi, Qds As StructQuesQd(), SetFlag As Boolean, ShowNbr As Boolean, FormatSettings As StructQuesFormatSettings, FullFilename As String, ShowFile As Boolean)
         Dim indentFirst, indentLeft, setPrev, nbrCount, streamType As Integer
-        Dim printFont As New Font(SettingsFonts(0, 5).Font.Name, SettingsFonts(0, 5).Font.Size)
+        Dim printFont As New Font(SettingsFonts(0, EnumSettingsFonts.Printed).Font.Name, SettingsFonts(0, EnumSettingsFonts.Printed).Font.Size)
         Dim rtb As New RichTextBox
         Dim gr As Graphics = Graphics.FromHwnd(rtb.Handle)
         FormatSettings.Width = 800
@@ -446,10 +446,10 @@ Partial Module ModQues
                 Dim ext As String = String.Empty
                 Select Case Action
                     Case EnumQuesOutput.Rtf
-                        streamType = 0
+                        streamType = RichTextBoxStreamType.RichText
                         ext = ExtWithDot(EnumExt.rtf)
                     Case EnumQuesOutput.Txt
-                        streamType = 1
+                        streamType = RichTextBoxStreamType.PlainText
                         ext = ExtWithDot(EnumExt.txt)
                 End Select
                 ' The timestamped default name uses hyphens because colons and slashes cannot
@@ -499,7 +499,7 @@ Partial Module ModQues
         Select Case True
             ' On mismatched underline codes the input is returned unchanged after the message.
             Case Not openCount = closeCount
-                MessageBox.Show("Underline code mismatch." & Arg.ToString(), ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("Underline code mismatch." & Arg, ProgTitle(), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Case openCount > 0
                 Dim lines As New List(Of String)
                 ' Each underlined span becomes its own line: any leading [..] prefix, a space,
@@ -556,7 +556,6 @@ Partial Module ModQues
 
     Public Function QuesProofWordCountInvalid(Map As StructQuesMap) As Boolean
         Dim otherCount, commonCount As Integer
-        Dim invalid As Boolean
         For i As Integer = 0 To Map.Answers.Length - 1
             Dim parses As StructParse()
             parses = ParseGeneric(Map.Answers(i).Edit, 0, False, "")
@@ -570,8 +569,7 @@ Partial Module ModQues
         Next
         ' Totals cover all answers together. 4 other words plus 1 common word is valid; 4 plus 2
         ' (6 words) or 5 other words is invalid.
-        invalid = otherCount > 4 Or otherCount + commonCount > 5
-        Return invalid
+        Return otherCount > 4 Or otherCount + commonCount > 5
     End Function
 
     Public Function IsInterrogative(Arg As String) As Boolean
@@ -606,13 +604,13 @@ Partial Module ModQues
                             phrases.Add("")
                             inCaps = False
                         End If
-                        phrases(phrases.Count - 1) = phrases(phrases.Count - 1).ToString() & ParsesJoin(parses, s, s, False, False)
+                        phrases(phrases.Count - 1) = phrases(phrases.Count - 1) & ParsesJoin(parses, s, s, False, False)
                     End If
                 End If
             Next
             If RemoveLeadingAndTrailingPunctuation Then
                 For p As Integer = 0 To phrases.Count - 1
-                    phrases(p) = StringStripLeadingAndTrailingPunctuation(phrases(p).ToString())
+                    phrases(p) = StringStripLeadingAndTrailingPunctuation(phrases(p))
                 Next
             End If
         End If
