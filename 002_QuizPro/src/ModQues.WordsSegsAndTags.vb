@@ -4,9 +4,9 @@ Imports System.Data.SQLite
 Partial Module ModQues
 
   Public QuesFileSegs As String
-  Public QuesWordSujbectBegs As List(Of String)
-  Public QuesWordSujbectEnds As List(Of String)
-  Public QuesWordSujbectMids As List(Of String)
+  Public QuesWordSubjectBegs As List(Of String)
+  Public QuesWordSubjectEnds As List(Of String)
+  Public QuesWordSubjectMids As List(Of String)
   Public QuesVersionCheckLab As Label
   Public QuesHomographs As List(Of ModSt.StructEntry)
   Public QuesHomophones As List(Of ModSt.StructEntry)
@@ -16,27 +16,27 @@ Partial Module ModQues
   Public Function QuesFilePost(Frm As Form, Control As StructSqlControl, Qi As StructQuesQi, LocalFile As String, RemoteFile As String, RemoteRoute As String, VersionFlag As Boolean, Author As String, ShowMessages As Boolean) As Boolean
     Dim bResult As Boolean
 
-    Dim fiFile As New System.IO.FileInfo(PathAppDataTemp & "\Temp" & ExtWithDot(EnumExt.qwriter))
+    Dim fiTempFile As New System.IO.FileInfo(PathAppDataTemp & "\Temp" & ExtWithDot(EnumExt.qwriter))
 
     Dim fiLocalFile As New FileInfo(LocalFile)
     ' The Qi and control data are written into a temp copy, so the local file itself is never
     ' changed by posting. The copy overwrites any earlier temp file.
-    fiLocalFile.CopyTo(fiFile.FullName, True)
+    fiLocalFile.CopyTo(fiTempFile.FullName, True)
 
-    QuesQiSave(fiFile.FullName, Qi, False)
+    QuesQiSave(fiTempFile.FullName, Qi, False)
 
-    SQLiteDbControlSave(fiFile.FullName, Control, False)
+    SQLiteDbControlSave(fiTempFile.FullName, Control, False)
 
     Dim sRemoteRoute As String = RemoteRoute & "/" & ModInfo.SeasonAndSub
-    bResult = FtpSend(Frm, EnumConnectToSite.BrideRexComFtp, fiFile.FullName, sRemoteRoute, RemoteFile, False, ShowMessages)
+    bResult = FtpSend(Frm, EnumConnectToSite.BrideRexComFtp, fiTempFile.FullName, sRemoteRoute, RemoteFile, False, ShowMessages)
 
     If bResult Then
-      Dim sbBody As New System.Collections.Generic.List(Of String)
-      sbBody.Add("File posted:")
-      sbBody.Add("   From: " & Author)
-      sbBody.Add("   Season: " & CStr(ModInfo.Season))
-      sbBody.Add("   Org: " & ModInfo.Orgcodex.ToString)
-      sbBody.Add("   File: " & RemoteFile)
+      Dim BodyLines As New System.Collections.Generic.List(Of String)
+      BodyLines.Add("File posted:")
+      BodyLines.Add("   From: " & Author)
+      BodyLines.Add("   Season: " & CStr(ModInfo.Season))
+      BodyLines.Add("   Org: " & ModInfo.Orgcodex.ToString)
+      BodyLines.Add("   File: " & RemoteFile)
 
       Dim sEmailTo As String = String.Empty
       Dim sEmailFrom As String = String.Empty
@@ -49,7 +49,7 @@ Partial Module ModQues
       End If
       ' The notice goes out only after a successful upload. The function's result reflects only
       ' the upload, because the EmailSend result is not checked.
-      EmailSend(ProgInfo.Id.ToString, sEmailFrom, sEmailTo, "File Posted", Join(sbBody.ToArray, "<br>"), False, True, False)
+      EmailSend(ProgInfo.Id.ToString, sEmailFrom, sEmailTo, "File Posted", Join(BodyLines.ToArray, "<br>"), False, True, False)
 
       Return True
 
@@ -137,14 +137,14 @@ Partial Module ModQues
         wordMids.AddRange(wordsInMids)
       End If
     Next
-    QuesWordSujbectBegs = QuesWordSubjectCreateSave(wordBegs, "Begs")
-    QuesWordSujbectEnds = QuesWordSubjectCreateSave(wordEnds, "Ends")
-    QuesWordSujbectMids = QuesWordSubjectCreateSave(wordMids, "Mids")
+    QuesWordSubjectBegs = QuesWordSubjectCreateSave(wordBegs, "Begs")
+    QuesWordSubjectEnds = QuesWordSubjectCreateSave(wordEnds, "Ends")
+    QuesWordSubjectMids = QuesWordSubjectCreateSave(wordMids, "Mids")
 
     ' Chr(65) to Chr(90) are "A" to "Z". They are added after filtering, so they skip the four-use
     ' threshold and the naughty check.
     For i As Integer = 65 To 90
-      QuesWordSujbectMids.Add(Chr(i))
+      QuesWordSubjectMids.Add(Chr(i))
     Next
 
 
@@ -155,7 +155,7 @@ Partial Module ModQues
     ' This sorts the caller's list in place.
     Tests.Sort()
 
-    Dim IsBegEndList As New List(Of String)
+    Dim KeptFragments As New List(Of String)
     Dim LastCount As Integer
     ' The loop runs one past the last index on purpose: the extra pass has an empty Line, which
     ' flushes the count of the final run of equal fragments. An empty list makes one pass and
@@ -176,7 +176,7 @@ Partial Module ModQues
         ' throws on Nothing.
         If LastCount >= 4 Then ' if Tests were used in enough words
           If LastLine.IndexOf("'") = -1 And Array.IndexOf(QuesNaughtys, LastLine) = -1 Then ' naughty like SHAM
-            IsBegEndList.Add(LastLine)
+            KeptFragments.Add(LastLine)
           End If
         End If
         LastCount = 0
@@ -184,19 +184,15 @@ Partial Module ModQues
       LastCount += 1
     Next
 
-    Return IsBegEndList
+    Return KeptFragments
 
   End Function
 
   Public Function QuesWordSubjectGet(Args As List(Of String), Lengths As Integer()) As String
 
-    Dim Test As String = String.Empty
-
     Dim Size As Integer = Lengths(RandomGet(0, Lengths.Length - 1))
     Dim Lines As List(Of String) = QuesWordSubjectFilter(Args, Size)
-    Test = Lines(RandomGet(0, Lines.Count - 1))
-
-    Return Test
+    Return Lines(RandomGet(0, Lines.Count - 1))
 
   End Function
 
@@ -230,10 +226,10 @@ Partial Module ModQues
     Dim WhereSql As String = SqlWhere(AndList)
 
     Dim Results As New List(Of StructQuesSeg)
-    Dim ConnInfo As SQLiteConnection = SQLiteConn(QuesFileSegs)
+    Dim Conn As SQLiteConnection = SQLiteConn(QuesFileSegs)
     Dim RowCount As Integer
-    Dim SqlCols As String = "SELECT * FROM Segs" & WhereSql & " ORDER BY SegsRefx, SegsWpos, SegsWlen"
-    Dim Dr As SQLiteDataReader = SQLiteDr(ConnInfo, SqlCols, RowCount)
+    Dim Sql As String = "SELECT * FROM Segs" & WhereSql & " ORDER BY SegsRefx, SegsWpos, SegsWlen"
+    Dim Dr As SQLiteDataReader = SQLiteDr(Conn, Sql, RowCount)
     If Dr.HasRows Then
       Dim RowNum As Integer
       Do While Dr.Read
@@ -281,8 +277,8 @@ Partial Module ModQues
     End If
     Dr.Close()
     Dr.Dispose()
-    ConnInfo.Close()
-    ConnInfo.Dispose()
+    Conn.Close()
+    Conn.Dispose()
 
     Return Result
 
@@ -402,16 +398,16 @@ Partial Module ModQues
     Next
 
     Dim RefxString As String = String.Empty
-    Dim RefxansInt As Integer
+    Dim VerseCount As Integer
     If ForceBreakdownMode Then
       RefxString = RefxFormat(LastRefx, 0, ModSt.EnumRefStyle.Maxi)
-      RefxansInt = TextData.Verses(LastRefx)._Locator
+      VerseCount = TextData.Verses(LastRefx)._Locator
     Else
       RefxString = RefxFormat(LastRefx, 0, ModSt.EnumRefStyle.Full)
       ' Outside breakdown mode the Refx number itself is shown as the verse count.
-      RefxansInt = LastRefx
+      VerseCount = LastRefx
     End If
-    Result.CoverageHeadingTotal = FormatSettings.Qi.Package & " (Thru " & RefxString & " – " & RefxansInt.ToString & " verses)"
+    Result.CoverageHeadingTotal = FormatSettings.Qi.Package & " (Thru " & RefxString & " – " & VerseCount.ToString & " verses)"
 
     Return Result
 
@@ -444,8 +440,7 @@ Partial Module ModQues
       For Each Qd As ModQues.StructQuesQd In Qds
         ' Each Qd adds only the tags not already in TagInfos, so the list returned holds each new
         ' tag once.
-        Dim Results As List(Of StructQuesTagInfo) = QuesTagInfosFromQd(Qd, TagInfos)
-        Result.AddRange(Results)
+        Result.AddRange(QuesTagInfosFromQd(Qd, TagInfos))
       Next
     End If
 

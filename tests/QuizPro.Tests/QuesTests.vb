@@ -186,7 +186,7 @@ Public Class QuesTests
             QuizPro.ModSt.TextData.Wordxs = {Nothing, New QuizPro.ModSt.StructTextData.StructWordx With {.Word = "MARSH"}, New QuizPro.ModSt.StructTextData.StructWordx With {.Word = "PARKS"}}
             QuizPro.ModQues.QuesNaughtys = {}
             GetType(QuizPro.ModQues).GetMethod("QuesWordSubjectCreate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
-            Assert.DoesNotContain("AR", QuizPro.ModQues.QuesWordSujbectMids)
+            Assert.DoesNotContain("AR", QuizPro.ModQues.QuesWordSubjectMids)
         Finally
             QuizPro.ModSt.TextData.Wordxs = Wordxs
             QuizPro.ModQues.QuesNaughtys = Naughtys
