@@ -95,8 +95,8 @@ Partial Module ModQues
       ' A word ending in S counts as plural only when the same word followed by an apostrophe is
       ' found by WordWordx.
       If Arg.EndsWith("S") Then
-        Dim Test As Integer = WordWordx(Arg & "'")
-        If Test > 0 Then
+        Dim Wordx As Integer = WordWordx(Arg & "'")
+        If Wordx > 0 Then
           Return True
         End If
       End If
