@@ -85,15 +85,15 @@ Friend Class FrmGame
 
     Private Sub FrmGame_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
         Dim I As Integer
-        Dim Ii As Integer
-        Dim Ss As Char
+        Dim MatchIndex As Integer
+        Dim TypedChar As Char
 
         ' This needs KeyPreview, which the designer sets, so the form sees keys before its
         ' controls. Space switches between study and quiz views only in the Study tool.
         If TypeWriterFlag And LstWordBank.Items.Count > 0 Then
             I = Asc(e.KeyChar.ToString.ToUpper)
-            Ss = Chr(I)
-            Select Case Ss
+            TypedChar = Chr(I)
+            Select Case TypedChar
                 Case " "
                     Select Case PublicTool
                         Case EnumQuizProTool.Study
@@ -102,16 +102,16 @@ Friend Class FrmGame
                 Case "A" To "Z", "0" To "9"
                     Select Case PublicAnswerStyle
                         Case EnumQuizProAnswerStyle.QuadWords
-                            Ii = -1
+                            MatchIndex = -1
                             For X = 0 To 3
                                 If Val(ButQuads(X).Tag) > 0 Then
                                     If ButQuads(X).Text.StartsWith(Chr(I)) Then
-                                        Ii = X
+                                        MatchIndex = X
                                         Exit For
                                     End If
                                 End If
                             Next
-                            If Ii >= 0 Then
+                            If MatchIndex >= 0 Then
                                 QuadWordsCheck(Nothing, EnumQuizProAction.Right)
                             Else
                                 QuadWordsCheck(Nothing, EnumQuizProAction.Wrong)
@@ -144,14 +144,14 @@ Friend Class FrmGame
 
     Private Sub FrmGame_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Image As Drawing.Image
-        Dim TimeDescrip As String
+        Dim RangeText As String
         Dim X As Integer
         Dim ShowStudyAnswers As Boolean
         Dim ShowQuiz As Boolean
 
         Image = ImageListGetImage(FrmBitmaps.Iml16x16, "QuizPro" & PublicTool.ToString)
-        TimeDescrip = RangeDescrip(PublicRange, EnumRefStyle.Mini, False, False)
-        FrmInit(Me, Image, PublicTitle & " - " & TimeDescrip, Nothing, Nothing)
+        RangeText = RangeDescrip(PublicRange, EnumRefStyle.Mini, False, False)
+        FrmInit(Me, Image, PublicTitle & " - " & RangeText, Nothing, Nothing)
 
         'Initiate Speech
         Try
@@ -179,7 +179,7 @@ Friend Class FrmGame
 
         'Initiate font drop down and set defaults
         TrkFontsize.Value = SettingsLocal(0, EnumSettingsLocal.ScrambleFontsize).Int
-        LabRangeDescrip.Text = TimeDescrip
+        LabRangeDescrip.Text = RangeText
         LabRangeDescrip.Visible = True
 
         'Initiate index listview
@@ -456,7 +456,7 @@ Friend Class FrmGame
     End Sub
 
     Private Sub TrkFontsize_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrkFontsize.ValueChanged
-        Dim S As Integer
+        Dim FontSize As Integer
 
         'Save settings
         SettingsLocal(0, EnumSettingsLocal.ScrambleFontsize).Int = TrkFontsize.Value
@@ -464,12 +464,12 @@ Friend Class FrmGame
 
         'Control fonts
         Select Case TrkFontsize.Value
-            Case 0 : S = 8
-            Case 1 : S = 10
-            Case 2 : S = 12
+            Case 0 : FontSize = 8
+            Case 1 : FontSize = 10
+            Case 2 : FontSize = 12
         End Select
-        LstWordBank.Font = FontSet(LstWordBank.Font.Name, S, True, False, False)
-        LstWordBank.ColumnWidth = S * 20
+        LstWordBank.Font = FontSet(LstWordBank.Font.Name, FontSize, True, False, False)
+        LstWordBank.ColumnWidth = FontSize * 20
     End Sub
 
     Private Sub LstWordBank_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LstWordBank.Click
@@ -556,12 +556,12 @@ Friend Class FrmGame
     End Sub
     Private Sub ButCompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButCompress.Click
         Dim I As Integer
-        Dim G As Integer
+        Dim ItemCount As Integer
 
-        G = LstWordBank.Items.Count
+        ItemCount = LstWordBank.Items.Count
 
         'remove blank entries
-        For I = (G - 1) To 0 Step -1
+        For I = (ItemCount - 1) To 0 Step -1
             If LstWordBank.Items(I).ToString.Trim = String.Empty Then
                 LstWordBank.Items.Remove(LstWordBank.Items(I))
             End If
@@ -584,11 +584,11 @@ Friend Class FrmGame
     End Sub
 
     Private Sub ButPass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButPass.Click
-        Dim FirstLimit As Integer
+        Dim WordsLeft As Integer
         ' The penalty is 10 points for each word not yet answered. With 20 words and the 13th
         ' due, 80 points are taken off.
-        FirstLimit = WordsMax - WordsCount + 1
-        ScoreCount -= (10 * FirstLimit)
+        WordsLeft = WordsMax - WordsCount + 1
+        ScoreCount -= (10 * WordsLeft)
         CorrectWordCount = 0
         VerseWordsTarget = -1
         QuizproAdvance(True)
@@ -726,10 +726,10 @@ Friend Class FrmGame
                 If PublicStyle = EnumQuizProStyle.Quizmaster And WordsCount = WordsMax Then IndexBypass = True
                 LstWordBank.Enabled = Not (WordsCount = WordsMax)
                 If Not Status = EnumQuizProStatus.Reading And SettingsGlobal(0, Settings1k.AutoVoice).Bool Then
-                    Dim Parse As MyListBoxItem = DirectCast(LstWordBank.Items(Ix), MyListBoxItem)
+                    Dim WordItem As MyListBoxItem = DirectCast(LstWordBank.Items(Ix), MyListBoxItem)
                     ' This passes the array index from Tag and the word position counted from the
                     ' start of the text.
-                    SpeechSayWord(Speech, CInt(Val(LsvExIndex.Items(SelIndex).Tag)), WordsOffset + WordsCount, Parse.ItemData, LstWordBank.Text.Trim, (PublicStyle = EnumQuizProStyle.Quizmaster) And (WordsCount = WordsMax))
+                    SpeechSayWord(Speech, CInt(Val(LsvExIndex.Items(SelIndex).Tag)), WordsOffset + WordsCount, WordItem.ItemData, LstWordBank.Text.Trim, (PublicStyle = EnumQuizProStyle.Quizmaster) And (WordsCount = WordsMax))
                 End If
 
                 If Ix >= 0 Then
@@ -974,7 +974,7 @@ Friend Class FrmGame
     Friend Sub QuizproInitText(ByVal Pbh As PictureBoxHilite, ByVal Studying As Boolean, ByVal Style As EnumQuizProStyle, ByVal Passage As ModSt.StructPassage)
         Dim PasseOutput As Drawing.Bitmap
         Dim PasseGraphic As Graphics
-        Dim RefWordCount As Integer
+        Dim RefCount As Integer
         Dim PrintRatio As Single
         Dim PrintUnderlineHeight As Long
 
@@ -982,9 +982,8 @@ Friend Class FrmGame
         Dim Patterns() As Drawing.Color                                                'Patterns stores the coding for keyword placement
         Dim PatternsTargets() As Drawing.Color                                         'Pattern targets stores the actual coding validation for keyword/color placement
         Dim PatternsNames() As Drawing.Color
-        Dim PatternsNamesMax As Integer
+        Dim CommonCount As Integer
         Dim X As Integer
-        Dim XMax As Integer
         Dim AllCommonFlag As Boolean                                                        'all words in a verse should not be hidden for vocab game
         Dim NewCount As Integer
         Dim TagHeading As String
@@ -992,7 +991,7 @@ Friend Class FrmGame
         Dim LenBef As Long
         Dim LenWord As Long
         Dim LenAft As Long
-        Dim VersCount As Integer
+        Dim KeptCount As Integer
 
         ' Repaints of the panel are held back until the unlock with IntPtr.Zero at the end, so
         ' both calls must stay paired.
@@ -1003,11 +1002,11 @@ Friend Class FrmGame
         Erase VerseStartY
 
         'Test ratio of font to size for fit feature
-        RefWordCount = (Passage.RefxHigh - Passage.RefxLow) + 1
+        RefCount = (Passage.RefxHigh - Passage.RefxLow) + 1
         ' This is a generous starting height for the bitmap: font size / 10 × (RefxHigh - RefxLow
         ' + 2) panel heights. Size 12 with a span of 29 gives 36 panel heights. The picture is cut
         ' down to the height actually used at the end.
-        PrintRatio = SettingsFonts(0, EnumSettingsFonts.VerseView).Font.Size / 10 * (RefWordCount + 1)
+        PrintRatio = SettingsFonts(0, EnumSettingsFonts.VerseView).Font.Size / 10 * (RefCount + 1)
 
         ControlHeight(Pbh.PicText, CLng(Pbh.PanText.ClientSize.Height * PrintRatio))
         ControlWidth(Pbh.PicText, Pbh.PanText.ClientSize.Width - 5)
@@ -1102,17 +1101,16 @@ Friend Class FrmGame
         Next
 
         'Establish showheading shortcut to save time between keywordoccurs scan
-        XMax = GameParseMax
-        For X = 1 To XMax
+        For X = 1 To GameParseMax
             'CommonWordFlag
             GameParse(X).Common = IsCommonWord(GameParse(X).Word)
-            If GameParse(X).Common Then PatternsNamesMax += 1
+            If GameParse(X).Common Then CommonCount += 1
         Next
 
         AllCommonFlag = True
         For I = 1 To GameParseMax
             'If there are too many, might as well reveal in the first place...disable common word flag for the entirety
-            If PatternsNamesMax = GameParseMax Then GameParse(I).Common = False
+            If CommonCount = GameParseMax Then GameParse(I).Common = False
 
             'Get heading
             TagHeading = String.Empty
@@ -1149,15 +1147,15 @@ Friend Class FrmGame
                Style = EnumQuizProStyle.Completion And I > WordsOffset Or
                Style = EnumQuizProStyle.FullCompletion Or
                Style = EnumQuizProStyle.Fitb And Not GameParse(I).Common Then
-                ' GameParse is compacted in place. VersCount never runs ahead of I, so an entry is
+                ' GameParse is compacted in place. KeptCount never runs ahead of I, so an entry is
                 ' only overwritten after it has been read. The drawing below still reads
                 ' GameParse(I) safely.
-                VersCount += 1
-                ReDim Preserve VerseStartX(VersCount)
-                ReDim Preserve VerseStartY(VersCount)
-                VerseStartX(VersCount) = CLng(PrintX + QuadWordsAllowance)
-                VerseStartY(VersCount) = CLng(PrintY)
-                GameParse(VersCount) = GameParse(I)
+                KeptCount += 1
+                ReDim Preserve VerseStartX(KeptCount)
+                ReDim Preserve VerseStartY(KeptCount)
+                VerseStartX(KeptCount) = CLng(PrintX + QuadWordsAllowance)
+                VerseStartY(KeptCount) = CLng(PrintY)
+                GameParse(KeptCount) = GameParse(I)
             End If
 
             ' From the word after WordsOffset, slots 0 to 4 turn white, so later words are drawn
@@ -1196,7 +1194,7 @@ Friend Class FrmGame
         Next
 
         'Eliminate intitial hidden content and create wordbank for wordbank mode
-        GameParseMax = VersCount
+        GameParseMax = KeptCount
         WordBankCreate()
 
         ' The target counts the given words too, because VerseWordsRight starts at the offset.
@@ -1225,7 +1223,7 @@ Friend Class FrmGame
     End Sub
 
     Private Sub QuizproInitQues(ByVal Pbh As PictureBoxHilite, ByVal Studying As Boolean, ByVal Style As EnumQuizProStyle, ByVal Ix As Integer, ByVal Ques As String)
-        Dim VersCount As Integer
+        Dim KeptCount As Integer
 
         'Initialize
         Pbh.PicText.Top = 0
@@ -1292,23 +1290,23 @@ Friend Class FrmGame
         If Not Studying Then
             Select Case Style
                 Case EnumQuizProStyle.Answer 'Create the words and multiple choices
-                    Dim GQuestion As String = GameQd.Answer
+                    Dim AnswerText As String = GameQd.Answer
 
                     'Parse the question into a wordbank answer
                     Select Case PublicTarget
                         Case EnumQuizProTarget.StudyQuestions
-                            GQuestion = String.Empty
+                            AnswerText = String.Empty
                             ' For StudyQuestions, the answer is built from the question lines that
                             ' start with "--".
                             Dim Parts() As String = GameQd.Question.Split(New String() {vbLf}, StringSplitOptions.RemoveEmptyEntries)
                             For Each Part In Parts
                                 If Part.StartsWith("--") Then
-                                    GQuestion &= Part.Replace("--", "") & " "
+                                    AnswerText &= Part.Replace("--", "") & " "
                                 End If
                             Next
                     End Select
 
-                    GameParse = ModSt.ParseText(GQuestion, True, 0, False, "")
+                    GameParse = ModSt.ParseText(AnswerText, True, 0, False, "")
                     GameParseMax = GameParse.GetUpperBound(0)
 
                     'Compress the wordbank answer by removing all texts between hidden words.
@@ -1338,12 +1336,12 @@ Friend Class FrmGame
                         If Not I > WordsOffset Then
                             QuesText &= GameParse(I).Bef & GameParse(I).Word & GameParse(I).Aft
                         Else
-                            VersCount += 1
-                            GameParse(VersCount) = GameParse(I)
+                            KeptCount += 1
+                            GameParse(KeptCount) = GameParse(I)
                         End If
                     Next
                     GameQd.Question = QuesText
-                    GameParseMax = VersCount
+                    GameParseMax = KeptCount
 
                     'Verifies words within brackets []
                     QuizproVerify(GameParse, GameParseMax)
@@ -1420,22 +1418,22 @@ Friend Class FrmGame
     End Sub
 
     Private Sub QuizproTimer(ByVal QuotingDone As Boolean)
-        Static TimeDo As Date
+        Static TimePrev As Date
         Dim TimeNow As Date
         Dim TimeTotalI As Long
         Dim TimeLeftI As Integer
         Dim ScoreI As Integer
 
         TimeNow = Date.Now
-        ' TimeDo is Static and holds the time of the previous tick. If the clock reads earlier
+        ' TimePrev is Static and holds the time of the previous tick. If the clock reads earlier
         ' than that, the session is stopped and the form closed.
-        If TimeNow.Ticks < TimeDo.Ticks Then
+        If TimeNow.Ticks < TimePrev.Ticks Then
             MessageBox.Show("Timer Error...Clock has been tampered with.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             TimerGame.Enabled = False
             Me.Close()
             Exit Sub
         Else
-            TimeDo = TimeNow
+            TimePrev = TimeNow
         End If
         TimeTotalI = DateDiff(DateInterval.Second, TimeStart, TimeNow)
 
@@ -1629,19 +1627,19 @@ Friend Class FrmGame
     Private Sub QuizproVerify(ByVal Parse() As ModCommon.StructParse, ByVal Parsemax As Integer)
         Dim WordKey() As Integer
         Dim Word() As String
-        Dim WordsMax As Integer
-        Dim MCChecker As Boolean
+        Dim KnownCount As Integer
+        Dim ParenNumber As Boolean
 
         ReDim WordKey(Parsemax)
         ReDim Word(Parsemax)
         For I = 1 To Parsemax
 
             'for lost books and vineyards
-            MCChecker = ((Parse(I).Bef.Trim = "(") And (Parse(I).Aft.Trim = ")") And (Val(Parse(I).Word) > 0))
+            ParenNumber = ((Parse(I).Bef.Trim = "(") And (Parse(I).Aft.Trim = ")") And (Val(Parse(I).Word) > 0))
 
-            If Parse(I).WordxKey = 0 And Not MCChecker Then
+            If Parse(I).WordxKey = 0 And Not ParenNumber Then
                 Dim Found As Boolean = False
-                For W = 1 To WordsMax
+                For W = 1 To KnownCount
                     If Word(W) = Parse(I).Word.ToUpper Then
                         Found = True
                         Parse(I).WordxKey = WordKey(W)
@@ -1649,10 +1647,10 @@ Friend Class FrmGame
                     End If
                 Next
                 If Not Found Then
-                    WordsMax += 1
-                    WordKey(WordsMax) = WordsMax + 10000
-                    Word(WordsMax) = Parse(I).Word.ToUpper
-                    Parse(I).WordxKey = WordKey(WordsMax)
+                    KnownCount += 1
+                    WordKey(KnownCount) = KnownCount + 10000
+                    Word(KnownCount) = Parse(I).Word.ToUpper
+                    Parse(I).WordxKey = WordKey(KnownCount)
                 End If
             End If
         Next
@@ -1682,16 +1680,16 @@ Friend Class FrmGame
     Private Function WordBankConsolidate(ByVal Oldparse() As ModCommon.StructParse, ByVal Max As Integer, ByRef Newparse() As ModCommon.StructParse) As Integer
         'Nbr compressed, Newparse
         Dim Nbr As Integer
-        Dim Tmp As String = String.Empty
+        Dim Carried As String = String.Empty
 
         For I = 1 To Max
             If Oldparse(I).WordxKey > 0 Then
                 Nbr += 1
                 Newparse(Nbr) = Oldparse(I)
-                Newparse(Nbr).Bef = Tmp & Newparse(Nbr).Bef
-                Tmp = String.Empty
+                Newparse(Nbr).Bef = Carried & Newparse(Nbr).Bef
+                Carried = String.Empty
             Else
-                Tmp &= Oldparse(I).Bef & Oldparse(I).Word & Oldparse(I).Aft
+                Carried &= Oldparse(I).Bef & Oldparse(I).Word & Oldparse(I).Aft
             End If
         Next
 
@@ -1724,21 +1722,21 @@ Friend Class FrmGame
 
     ''' <summary>
     ''' Random questions of the same category add their answer words until the bank has at least
-    ''' five entries, or until every question has been tried. Qis keeps any question from being
+    ''' five entries, or until every question has been tried. Tried keeps any question from being
     ''' tried twice. False words carry key 0, so picking one counts as wrong.
     ''' </summary>
     Private Sub WordBankFalseAnswers_JBQ()
-        Dim Qis() As Boolean
-        ReDim Qis(PublicFalseQds.GetUpperBound(0))
+        Dim Tried() As Boolean
+        ReDim Tried(PublicFalseQds.GetUpperBound(0))
 
         'We should never use a GYM question twice...Label them
-        Do Until LstWordBank.Items.Count >= 5 OrElse Array.IndexOf(Qis, False) = -1
-            Dim Qi As Integer = RandomGet(0, PublicFalseQds.GetUpperBound(0))
+        Do Until LstWordBank.Items.Count >= 5 OrElse Array.IndexOf(Tried, False) = -1
+            Dim FalseIx As Integer = RandomGet(0, PublicFalseQds.GetUpperBound(0))
 
             'if the qd has been used already or the qd is not the same category as the one we are searching for, try again...
-            If Qis(Qi) OrElse Not PublicFalseQds(Qi).Category = GameQd.Category Then Qis(Qi) = True : Continue Do
-            Dim TmpQd As ModQues.StructQuesQd = PublicFalseQds(Qi)
-            With TmpQd
+            If Tried(FalseIx) OrElse Not PublicFalseQds(FalseIx).Category = GameQd.Category Then Tried(FalseIx) = True : Continue Do
+            Dim FalseQd As ModQues.StructQuesQd = PublicFalseQds(FalseIx)
+            With FalseQd
                 .Answer = .Answer.ToUpper
                 .Answer = BracketsDelete("[]", .Answer, "", 0, -1, False)
                 ' "+" becomes a non-breaking space, ChrW(160).
@@ -1757,7 +1755,7 @@ Friend Class FrmGame
                 End If
             End With
 
-            Qis(Qi) = True
+            Tried(FalseIx) = True
         Loop
     End Sub
 
