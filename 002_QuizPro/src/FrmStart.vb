@@ -63,17 +63,17 @@ Friend Class FrmStart
                     .ShowBreakdown = True
                     .ShowChapters = False
                     .ShowCustom = False
-                    .ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
                 Case Else
                     .ShowBreakdown = True
                     .ShowBreakdownFromTo = ForceBreakdownMode Or OrgcodexIn(EnumOrgcodex.BBB)
                     .ShowBreakdownChapters = True
                     .ShowBreakdownUnits = True
-                    .ShowChapters = CBool(Not ForceBreakdownMode)
-                    .ShowChaptersMulti = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                    .ShowCustom = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                    .ShowCustomVerses = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete) And CBool(Not ForceBreakdownMode)
-                    .ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowChapters = (Not ForceBreakdownMode)
+                    .ShowChaptersMulti = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowCustom = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowCustomVerses = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete) And (Not ForceBreakdownMode)
+                    .ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
                     .EnableRangeFilter = .ShowRangeFilter
                     .RestrictFlag = (PublicTool = ModQuizPro.EnumQuizProTool.Compete And OrgcodexIn(ModCommon.EnumOrgcodex.UPCSR, ModCommon.EnumOrgcodex.UPCJR) And ForceBreakdownMode)
             End Select
@@ -87,8 +87,8 @@ Friend Class FrmStart
         End With
         ChkPredictedScore.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
         ChkMinuteWarning.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
-        ChkRepeatMode.Visible = CBool(PublicTool = ModQuizPro.EnumQuizProTool.Practice)
-        ChkQuoteBeeMode.Visible = CBool(PublicTool = ModQuizPro.EnumQuizProTool.Study) And OrgcodexIn(EnumOrgcodex.PH)
+        ChkRepeatMode.Visible = (PublicTool = ModQuizPro.EnumQuizProTool.Practice)
+        ChkQuoteBeeMode.Visible = (PublicTool = ModQuizPro.EnumQuizProTool.Study) And OrgcodexIn(EnumOrgcodex.PH)
         ChkSuppressPopups.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
         ChkMemoryPrompt.Visible = OrgcodexIn({EnumOrgcodex.BBT, EnumOrgcodex.BBB})
         ChkTypewriter.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal.TypewriterFlag).Bool
@@ -223,8 +223,8 @@ Friend Class FrmStart
                 LsvExStyle.Items(0).Checked = True
                 Select Case ModCommon.ModInfo.Orgcodex
                     Case ModCommon.EnumOrgcodex.PH, ModCommon.EnumOrgcodex.BQF
-                        Range1.ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                        GbxQuesFilter.Visible = CBool(PublicTarget = ModQuizPro.EnumQuizProTarget.Questions)
+                        Range1.ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                        GbxQuesFilter.Visible = (PublicTarget = ModQuizPro.EnumQuizProTarget.Questions)
                 End Select
                 UpdateCursor(True, Cursors.Default)
             End If
@@ -309,13 +309,13 @@ Friend Class FrmStart
         ' The stored answer-style setting decides the final value. The radio handler keeps it in
         ' step with the radios.
         PublicAnswerStyle = ModMain.SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int
-        SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool = CBool(ChkAnswerStyleWordBankHide.Checked)
-        SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool = CBool(ChkTypewriter.Checked)
-        SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool = CBool(ChkMinuteWarning.Checked)
-        SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = CBool(ChkRepeatMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal.QuoteBeeModeFlag).Bool = CBool(ChkQuoteBeeMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool = CBool(ChkSuppressPopups.Checked)
-        SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool = CBool(ChkMemoryPrompt.Checked)
+        SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool = ChkAnswerStyleWordBankHide.Checked
+        SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool = ChkTypewriter.Checked
+        SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool = ChkMinuteWarning.Checked
+        SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = ChkRepeatMode.Checked
+        SettingsLocal(0, EnumSettingsLocal.QuoteBeeModeFlag).Bool = ChkQuoteBeeMode.Checked
+        SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool = ChkSuppressPopups.Checked
+        SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool = ChkMemoryPrompt.Checked
         SettingsLocal(0, EnumSettingsLocal.TimerMinutes).Int = UpdOptionsTimerMinutes.Value
         ' Settings are saved before gathering, so the choices are kept even if nothing is found
         ' and the dialog stays open.
@@ -560,6 +560,6 @@ Friend Class FrmStart
         Else
             ChkTypewriter.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
         End If
-        ChkMemoryPrompt.Enabled = CBool(PublicTarget = ModQuizPro.EnumQuizProTarget.Memorys)
+        ChkMemoryPrompt.Enabled = (PublicTarget = ModQuizPro.EnumQuizProTarget.Memorys)
     End Sub
 End Class
