@@ -33,17 +33,17 @@ Friend Class FrmScores
             CurrentRangeCode = oScore.RangeCode
             CurrentWho = oScore.Who
         Else
-            ' Slot 19 holds the last range code, slot 20 the last who and slot 21 the synch flag;
-            ' each handler below writes its slot back.
-            CurrentRangeCode = SettingsLocal(0, 19).Str
-            CurrentWho = SettingsLocal(0, 20).Str
+            ' ScoresRangeCode holds the last range code, ScoresWho the last who and ScoresSynch the
+            ' synch flag; each handler below writes its slot back.
+            CurrentRangeCode = SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str
+            CurrentWho = SettingsLocal(0, EnumSettingsLocal.ScoresWho).Str
         End If
 
         'listview columns
         QuizProScoresLsvCols(LsvExScores)
 
         'options
-        ChkSynch.Checked = SettingsLocal(0, 21).Bool
+        ChkSynch.Checked = SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool
 
         ScoresGet()
         ScoresList()
@@ -63,7 +63,7 @@ Friend Class FrmScores
         If AllScores.Count > 0 Then
             Dim MyLbi = CType(CboExRanges.Cbo.SelectedItem, MyListBoxItem)
             CurrentRangeCode = MyLbi.Tag
-            SettingsLocal(0, 19).Str = CurrentRangeCode
+            SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str = CurrentRangeCode
             SettingsSave(0, SettingsLocalFile, SettingsLocal)
         End If
         If Loaded Then ScoresList()
@@ -73,7 +73,7 @@ Friend Class FrmScores
             If CboExWhos.Cbo.Items.Count > 0 Then
                 Dim MyLbi = CType(CboExWhos.Cbo.SelectedItem, MyListBoxItem)
                 CurrentWho = MyLbi.Tag
-                SettingsLocal(0, 20).Str = CurrentWho
+                SettingsLocal(0, EnumSettingsLocal.ScoresWho).Str = CurrentWho
                 SettingsSave(0, SettingsLocalFile, SettingsLocal)
             End If
             If ChkSynch.Checked Then
@@ -85,7 +85,7 @@ Friend Class FrmScores
         End If
         ' The title follows the saved synch flag: "Leaderboard" while synching, otherwise the
         ' current who.
-        If SettingsLocal(0, 21).Bool Then
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then
             Me.Text = "Leaderboard"
         Else
             Me.Text = "Scores for " & CurrentWho
@@ -106,7 +106,7 @@ Friend Class FrmScores
                 If MyResult = DialogResult.No Then ChkSynch.Checked = False
             End If
 
-            SettingsLocal(0, 21).Bool = ChkSynch.Checked
+            SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = ChkSynch.Checked
             SettingsSave(0, SettingsLocalFile, SettingsLocal)
             ScoresGet()
             ScoresList()
@@ -148,14 +148,14 @@ Friend Class FrmScores
         ScoresGetLocal()
 
         'remote scores (exists on the web)
-        If SettingsLocal(0, 21).Bool Then 'synching with internet
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then 'synching with internet
             ScoresGetRemote()
         End If
 
         'all scores
         AllScores.Clear()
         AllScores.AddRange(LocalScores)
-        If SettingsLocal(0, 21).Bool Then AllScores.AddRange(RemoteScores)
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then AllScores.AddRange(RemoteScores)
 
 
         'populate range / who combos from AllScores
@@ -412,8 +412,8 @@ Friend Class FrmScores
         For Each score In AllScores
             ' With synch off the Ignore flag has no effect. With synch on, local files that have
             ' an online copy are hidden and the copy is listed instead.
-            If score.RangeCode = CurrentRangeCode And (Not SettingsLocal(0, 21).Bool Or Not score.Ignore) Then
-                If score.Who = CurrentWho Or (score.Synched And SettingsLocal(0, 21).Bool) Then
+            If score.RangeCode = CurrentRangeCode And (Not SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Or Not score.Ignore) Then
+                If score.Who = CurrentWho Or (score.Synched And SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool) Then
                     Dim StylesX = QuizProStylesGet(score.Target, EnumQuizProTool.Compete)
                     If StylesX.Contains(score.Style) Then
                         If score.Style <> CurrentStyle Then

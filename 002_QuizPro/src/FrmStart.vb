@@ -51,7 +51,7 @@ Friend Class FrmStart
         'Initialize the Range control
         Select Case PublicTool
             Case ModQuizPro.EnumQuizProTool.Compete
-                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, 19).Str, False)
+                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str, False)
                 CboExRanges.Visible = True
             Case Else
                 Range1.Visible = True
@@ -278,7 +278,7 @@ Friend Class FrmStart
                 ' range type keeps its default.
                 Dim Item As MyListBoxItem = CType(CboExRanges.Cbo.SelectedItem, MyListBoxItem)
                 Dim Code As String = Item.Tag
-                SettingsLocal(0, 19).Str = Code
+                SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str = Code
                 SettingsSave(0, SettingsLocalFile, SettingsLocal)
                 Dim Range As New ModSt.StructRange
                 For I As Integer = 0 To TextData.Breakdowns.GetUpperBound(0)
@@ -328,9 +328,9 @@ Friend Class FrmStart
             Case ModQuizPro.EnumQuizProTarget.StudyQuestions : StartSelectSq()
             Case ModQuizPro.EnumQuizProTarget.Questions, ModQuizPro.EnumQuizProTarget.Test : StartSelectQues()
         End Select
-        ' Quizmaster needs global setting 22 switched on. This branch skips the none-found check.
+        ' Quizmaster needs AutoVoice switched on. This branch skips the none-found check.
         If PublicTarget = ModQuizPro.EnumQuizProTarget.Questions And PublicStyle = ModQuizPro.EnumQuizProStyle.Quizmaster Then
-            If SettingsGlobal(0, 22).Bool = False Then
+            If SettingsGlobal(0, Settings1k.AutoVoice).Bool = False Then
                 MessageBox.Show("SPEECH must be turned ON before you can use the QUIZMASTER style.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 DialogResult = DialogResult.Abort
             End If
