@@ -392,14 +392,13 @@ Friend Class FrmStart
             Case ModCommon.EnumOrgcodex.JBQ
             Case Else : Range = "Range=1 chapter" & vbLf
         End Select
-        Dim format As String = String.Empty
+        Dim WorkWith As String = String.Empty
         Dim RepeatMode As String = "Repeat mode=Unchecked"
 
         Select Case ModCommon.ModInfo.Orgcodex
-            Case ModCommon.EnumOrgcodex.PH : format = "Work With=TEXT" & vbCrLf
+            Case ModCommon.EnumOrgcodex.PH : WorkWith = "Work With=TEXT" & vbCrLf
         End Select
-        Dim Notes As String = "Results of these Quizzes may be posted to the " & "internet for national ranking. To compete, you must choose:" & vbLf & vbCrLf & Range & Style & format & "Timer=" & "5 minutes" & IfNotNull(RepeatMode, vbLf & "Repeat mode=Unchecked")
-        Return Notes
+        Return "Results of these Quizzes may be posted to the " & "internet for national ranking. To compete, you must choose:" & vbLf & vbCrLf & Range & Style & WorkWith & "Timer=" & "5 minutes" & IfNotNull(RepeatMode, vbLf & "Repeat mode=Unchecked")
     End Function
     ''' <summary>
     ''' Makes one single-verse passage per verse in the range, so RefxLow always equals RefxHigh.
@@ -409,7 +408,7 @@ Friend Class FrmStart
         UpdateCursor(True, Cursors.WaitCursor)
         UpdateMessage(True, 13)
         PublicPassages = Nothing
-        Dim Prefs As New Collections.Generic.List(Of ModSt.StructPassage)
+        Dim Passages As New Collections.Generic.List(Of ModSt.StructPassage)
         Dim Refxs() As Integer = ModSt.RangeRefxs(Range1.ed, False)
         If Refxs IsNot Nothing Then
             For Each Refx As Integer In Refxs
@@ -427,10 +426,10 @@ Friend Class FrmStart
                 ' In Quote Bee mode each passage gets a key from RandomGet. The array is then
                 ' sorted on those keys, which shuffles the order.
                 If ChkQuoteBeeMode.Checked Then Passage.Sort = RandomGet(0, -1)
-                Prefs.Add(Passage)
+                Passages.Add(Passage)
             Next
-            PublicPassages = Prefs.ToArray
-            If ChkQuoteBeeMode.Checked And Prefs.Count > 0 Then Array.Sort(PublicPassages, New ModSt.IComparerSortPassage)
+            PublicPassages = Passages.ToArray
+            If ChkQuoteBeeMode.Checked And Passages.Count > 0 Then Array.Sort(PublicPassages, New ModSt.IComparerSortPassage)
         End If
         UpdateProgress(True, 0, 0)
         UpdateMessage(True, 0)
