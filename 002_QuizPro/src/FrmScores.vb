@@ -175,12 +175,11 @@ Friend Class FrmScores
                     ' Ranges are flagged as having data only for the current who's scores or for
                     ' synched ones. The who list takes only unsynched scores.
                     If score.Who = CurrentWho Or score.Synched Then
-                        Dim score_index = RangesList.IndexOf(score.RangeCode)
-                        If score_index >= 0 Then
-                            Dim oRangeX = New StructQuizProRange
-                            oRangeX = QuizProRanges(score_index)
+                        Dim RangeIndex = RangesList.IndexOf(score.RangeCode)
+                        If RangeIndex >= 0 Then
+                            Dim oRangeX = QuizProRanges(RangeIndex)
                             oRangeX.HasData = True
-                            QuizProRanges(score_index) = oRangeX
+                            QuizProRanges(RangeIndex) = oRangeX
                         End If
                     End If
                     If score.Synched = False Then
@@ -261,7 +260,7 @@ Friend Class FrmScores
         Dim TargetList = QuizProTargetsGet(EnumQuizProTool.Compete)
         Dim LocalOutdatedFilenamesList As New List(Of String) 'local score files to upload
         Dim LocalIgnoreFilenamesList As New List(Of String) 'local score files ignored because they duplicate something on the web
-        Dim LocalDeleteFilenamesList As New List(Of String) 'competition ids already handled
+        Dim CompetitionIdsHandled As New List(Of String) 'competition ids already handled
         Dim ReplacementFilenamesList As New List(Of String) 'remote score files to delete from the web
         Dim OnlineScores = QuizProScoresGetRemoteFiles(ModInfo.SeasonAndSub, OrgcodeList, TargetList, RangeCodes)
         If OnlineScores.Count > 0 Then
@@ -285,8 +284,8 @@ Friend Class FrmScores
                                 ' This marks the competition as already present online, so the
                                 ' upload pass below skips every local score with this competition
                                 ' id.
-                                If LocalDeleteFilenamesList.Contains(OnlineScore.CompetitionId) = False Then
-                                    LocalDeleteFilenamesList.Add(OnlineScore.CompetitionId)
+                                If CompetitionIdsHandled.Contains(OnlineScore.CompetitionId) = False Then
+                                    CompetitionIdsHandled.Add(OnlineScore.CompetitionId)
                                 End If
                                 ' When the score is the same on both sides, the online copy stays
                                 ' in RemoteScores. The local file is hidden in synch mode so the
@@ -336,10 +335,10 @@ Friend Class FrmScores
                 ' Local scores whose competition has nothing online are uploaded and hidden
                 ' locally. Adding the id here means only the first such score per competition id,
                 ' in LocalScores order, is uploaded.
-                If Not LocalDeleteFilenamesList.Contains(LocalScore.CompetitionId) Then
+                If Not CompetitionIdsHandled.Contains(LocalScore.CompetitionId) Then
                     If LocalOutdatedFilenamesList.Contains(LocalScore.Filename) = False Then LocalOutdatedFilenamesList.Add(LocalScore.Filename)
                     If LocalIgnoreFilenamesList.Contains(LocalScore.Filename) = False Then LocalIgnoreFilenamesList.Add(LocalScore.Filename)
-                    LocalDeleteFilenamesList.Add(LocalScore.CompetitionId)
+                    CompetitionIdsHandled.Add(LocalScore.CompetitionId)
                 End If
             Next
         End If
@@ -496,8 +495,8 @@ Friend Class FrmScores
             If SortOrder = EnumSortOrder.QuizProScoreByHigh Then
                 Dim CurrentRange = String.Empty
                 Dim CurrentStyle As Integer
-                Dim CurrentScore As Integer
-                Dim Recent As Integer
+                Dim Position As Integer
+                Dim RecentRank As Integer
                 Dim RecentScore As Integer
                 For Each Score In ScoresArray
                     ' Ranking restarts at each new range or style. This relies on the comparer
@@ -505,20 +504,20 @@ Friend Class FrmScores
                     If Score.RangeCode <> CurrentRange Or CInt(Score.Style) <> CurrentStyle Then
                         CurrentRange = Score.RangeCode
                         CurrentStyle = CInt(Score.Style)
-                        CurrentScore = 0
+                        Position = 0
                         ' Setting this to -1 makes the first score of a group always start a new
                         ' rank.
                         RecentScore = -1
-                        Recent = -1
+                        RecentRank = -1
                     End If
-                    CurrentScore += 1
+                    Position += 1
                     ' Equal scores share the rank of the first in the run, and the next different
                     ' score skips ahead: scores 90, 80, 80, 70 get ranks 1, 2, 2, 4.
                     If Score.Score <> RecentScore Then
-                        Score.Rank = CurrentScore
-                        Recent = CurrentScore
+                        Score.Rank = Position
+                        RecentRank = Position
                     Else
-                        Score.Rank = Recent
+                        Score.Rank = RecentRank
                     End If
                     RecentScore = CInt(Score.Score)
                     Scores.Add(Score)
