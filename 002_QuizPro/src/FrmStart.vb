@@ -243,7 +243,7 @@ Friend Class FrmStart
     ''' Builds the rules text from the current target. The point values are written into the text.
     ''' Example: passing with 4 words left costs 4 × -10 = -40 points.
     ''' </summary>
-    Private Sub ButtonExRules_Click(sender As Object, e As EventArgs) Handles ButExRules.Click
+    Private Sub ButExRules_Click(sender As Object, e As EventArgs) Handles ButExRules.Click
         Dim Target As String = ModQuizPro.QuizProTargetDescrip(PublicTarget, False, False).ToLower
         Dim Targetx As String = ModQuizPro.QuizProTargetDescrip(PublicTarget, False, True).ToLower
         Dim Msg As String = "Welcome to Quiz-Pro! Quiz-Pro is a fun and exiciting memory game over your assigned " & ModQuizPro.QuizProTargetDescrip(PublicTarget, True, False).ToLower & ". After choosing your range, you take a 5 minute quiz and complete verses from a list of words on the screen. After the quiz is over, you can synch your score to the leaderboard and see how your friends are doing!" & vbCrLf
