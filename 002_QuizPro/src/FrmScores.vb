@@ -33,17 +33,17 @@ Friend Class FrmScores
             CurrentRangeCode = oScore.RangeCode
             CurrentWho = oScore.Who
         Else
-            ' Slot 19 holds the last range code, slot 20 the last who and slot 21 the synch flag;
-            ' each handler below writes its slot back.
-            CurrentRangeCode = SettingsLocal(0, 19).Str
-            CurrentWho = SettingsLocal(0, 20).Str
+            ' ScoresRangeCode holds the last range code, ScoresWho the last who and ScoresSynch the
+            ' synch flag; each handler below writes its slot back.
+            CurrentRangeCode = SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str
+            CurrentWho = SettingsLocal(0, EnumSettingsLocal.ScoresWho).Str
         End If
 
         'listview columns
         QuizProScoresLsvCols(LsvExScores)
 
         'options
-        ChkSynch.Checked = SettingsLocal(0, 21).Bool
+        ChkSynch.Checked = SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool
 
         ScoresGet()
         ScoresList()
@@ -63,7 +63,7 @@ Friend Class FrmScores
         If AllScores.Count > 0 Then
             Dim MyLbi = CType(CboExRanges.Cbo.SelectedItem, MyListBoxItem)
             CurrentRangeCode = MyLbi.Tag
-            SettingsLocal(0, 19).Str = CurrentRangeCode
+            SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str = CurrentRangeCode
             SettingsSave(0, SettingsLocalFile, SettingsLocal)
         End If
         If Loaded Then ScoresList()
@@ -73,7 +73,7 @@ Friend Class FrmScores
             If CboExWhos.Cbo.Items.Count > 0 Then
                 Dim MyLbi = CType(CboExWhos.Cbo.SelectedItem, MyListBoxItem)
                 CurrentWho = MyLbi.Tag
-                SettingsLocal(0, 20).Str = CurrentWho
+                SettingsLocal(0, EnumSettingsLocal.ScoresWho).Str = CurrentWho
                 SettingsSave(0, SettingsLocalFile, SettingsLocal)
             End If
             If ChkSynch.Checked Then
@@ -85,7 +85,7 @@ Friend Class FrmScores
         End If
         ' The title follows the saved synch flag: "Leaderboard" while synching, otherwise the
         ' current who.
-        If SettingsLocal(0, 21).Bool Then
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then
             Me.Text = "Leaderboard"
         Else
             Me.Text = "Scores for " & CurrentWho
@@ -106,7 +106,7 @@ Friend Class FrmScores
                 If MyResult = DialogResult.No Then ChkSynch.Checked = False
             End If
 
-            SettingsLocal(0, 21).Bool = ChkSynch.Checked
+            SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = ChkSynch.Checked
             SettingsSave(0, SettingsLocalFile, SettingsLocal)
             ScoresGet()
             ScoresList()
@@ -148,14 +148,14 @@ Friend Class FrmScores
         ScoresGetLocal()
 
         'remote scores (exists on the web)
-        If SettingsLocal(0, 21).Bool Then 'synching with internet
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then 'synching with internet
             ScoresGetRemote()
         End If
 
         'all scores
         AllScores.Clear()
         AllScores.AddRange(LocalScores)
-        If SettingsLocal(0, 21).Bool Then AllScores.AddRange(RemoteScores)
+        If SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Then AllScores.AddRange(RemoteScores)
 
 
         'populate range / who combos from AllScores
@@ -175,12 +175,11 @@ Friend Class FrmScores
                     ' Ranges are flagged as having data only for the current who's scores or for
                     ' synched ones. The who list takes only unsynched scores.
                     If score.Who = CurrentWho Or score.Synched Then
-                        Dim score_index = RangesList.IndexOf(score.RangeCode)
-                        If score_index >= 0 Then
-                            Dim oRangeX = New StructQuizProRange
-                            oRangeX = QuizProRanges(score_index)
+                        Dim RangeIndex = RangesList.IndexOf(score.RangeCode)
+                        If RangeIndex >= 0 Then
+                            Dim oRangeX = QuizProRanges(RangeIndex)
                             oRangeX.HasData = True
-                            QuizProRanges(score_index) = oRangeX
+                            QuizProRanges(RangeIndex) = oRangeX
                         End If
                     End If
                     If score.Synched = False Then
@@ -261,7 +260,7 @@ Friend Class FrmScores
         Dim TargetList = QuizProTargetsGet(EnumQuizProTool.Compete)
         Dim LocalOutdatedFilenamesList As New List(Of String) 'local score files to upload
         Dim LocalIgnoreFilenamesList As New List(Of String) 'local score files ignored because they duplicate something on the web
-        Dim LocalDeleteFilenamesList As New List(Of String) 'competition ids already handled
+        Dim CompetitionIdsHandled As New List(Of String) 'competition ids already handled
         Dim ReplacementFilenamesList As New List(Of String) 'remote score files to delete from the web
         Dim OnlineScores = QuizProScoresGetRemoteFiles(ModInfo.SeasonAndSub, OrgcodeList, TargetList, RangeCodes)
         If OnlineScores.Count > 0 Then
@@ -285,8 +284,8 @@ Friend Class FrmScores
                                 ' This marks the competition as already present online, so the
                                 ' upload pass below skips every local score with this competition
                                 ' id.
-                                If LocalDeleteFilenamesList.Contains(OnlineScore.CompetitionId) = False Then
-                                    LocalDeleteFilenamesList.Add(OnlineScore.CompetitionId)
+                                If CompetitionIdsHandled.Contains(OnlineScore.CompetitionId) = False Then
+                                    CompetitionIdsHandled.Add(OnlineScore.CompetitionId)
                                 End If
                                 ' When the score is the same on both sides, the online copy stays
                                 ' in RemoteScores. The local file is hidden in synch mode so the
@@ -336,10 +335,10 @@ Friend Class FrmScores
                 ' Local scores whose competition has nothing online are uploaded and hidden
                 ' locally. Adding the id here means only the first such score per competition id,
                 ' in LocalScores order, is uploaded.
-                If Not LocalDeleteFilenamesList.Contains(LocalScore.CompetitionId) Then
+                If Not CompetitionIdsHandled.Contains(LocalScore.CompetitionId) Then
                     If LocalOutdatedFilenamesList.Contains(LocalScore.Filename) = False Then LocalOutdatedFilenamesList.Add(LocalScore.Filename)
                     If LocalIgnoreFilenamesList.Contains(LocalScore.Filename) = False Then LocalIgnoreFilenamesList.Add(LocalScore.Filename)
-                    LocalDeleteFilenamesList.Add(LocalScore.CompetitionId)
+                    CompetitionIdsHandled.Add(LocalScore.CompetitionId)
                 End If
             Next
         End If
@@ -412,8 +411,8 @@ Friend Class FrmScores
         For Each score In AllScores
             ' With synch off the Ignore flag has no effect. With synch on, local files that have
             ' an online copy are hidden and the copy is listed instead.
-            If score.RangeCode = CurrentRangeCode And (Not SettingsLocal(0, 21).Bool Or Not score.Ignore) Then
-                If score.Who = CurrentWho Or (score.Synched And SettingsLocal(0, 21).Bool) Then
+            If score.RangeCode = CurrentRangeCode And (Not SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool Or Not score.Ignore) Then
+                If score.Who = CurrentWho Or (score.Synched And SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool) Then
                     Dim StylesX = QuizProStylesGet(score.Target, EnumQuizProTool.Compete)
                     If StylesX.Contains(score.Style) Then
                         If score.Style <> CurrentStyle Then
@@ -496,8 +495,8 @@ Friend Class FrmScores
             If SortOrder = EnumSortOrder.QuizProScoreByHigh Then
                 Dim CurrentRange = String.Empty
                 Dim CurrentStyle As Integer
-                Dim CurrentScore As Integer
-                Dim Recent As Integer
+                Dim Position As Integer
+                Dim RecentRank As Integer
                 Dim RecentScore As Integer
                 For Each Score In ScoresArray
                     ' Ranking restarts at each new range or style. This relies on the comparer
@@ -505,20 +504,20 @@ Friend Class FrmScores
                     If Score.RangeCode <> CurrentRange Or CInt(Score.Style) <> CurrentStyle Then
                         CurrentRange = Score.RangeCode
                         CurrentStyle = CInt(Score.Style)
-                        CurrentScore = 0
+                        Position = 0
                         ' Setting this to -1 makes the first score of a group always start a new
                         ' rank.
                         RecentScore = -1
-                        Recent = -1
+                        RecentRank = -1
                     End If
-                    CurrentScore += 1
+                    Position += 1
                     ' Equal scores share the rank of the first in the run, and the next different
                     ' score skips ahead: scores 90, 80, 80, 70 get ranks 1, 2, 2, 4.
                     If Score.Score <> RecentScore Then
-                        Score.Rank = CurrentScore
-                        Recent = CurrentScore
+                        Score.Rank = Position
+                        RecentRank = Position
                     Else
-                        Score.Rank = Recent
+                        Score.Rank = RecentRank
                     End If
                     RecentScore = CInt(Score.Score)
                     Scores.Add(Score)

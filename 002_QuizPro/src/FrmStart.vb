@@ -51,7 +51,7 @@ Friend Class FrmStart
         'Initialize the Range control
         Select Case PublicTool
             Case ModQuizPro.EnumQuizProTool.Compete
-                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, 19).Str, False)
+                ModMain.QuizProRangeCodesCbo(CboExRanges.Cbo, 9, ModMain.SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str, False)
                 CboExRanges.Visible = True
             Case Else
                 Range1.Visible = True
@@ -63,17 +63,17 @@ Friend Class FrmStart
                     .ShowBreakdown = True
                     .ShowChapters = False
                     .ShowCustom = False
-                    .ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
                 Case Else
                     .ShowBreakdown = True
                     .ShowBreakdownFromTo = ForceBreakdownMode Or OrgcodexIn(EnumOrgcodex.BBB)
                     .ShowBreakdownChapters = True
                     .ShowBreakdownUnits = True
-                    .ShowChapters = CBool(Not ForceBreakdownMode)
-                    .ShowChaptersMulti = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                    .ShowCustom = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                    .ShowCustomVerses = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete) And CBool(Not ForceBreakdownMode)
-                    .ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowChapters = (Not ForceBreakdownMode)
+                    .ShowChaptersMulti = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowCustom = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                    .ShowCustomVerses = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete) And (Not ForceBreakdownMode)
+                    .ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
                     .EnableRangeFilter = .ShowRangeFilter
                     .RestrictFlag = (PublicTool = ModQuizPro.EnumQuizProTool.Compete And OrgcodexIn(ModCommon.EnumOrgcodex.UPCSR, ModCommon.EnumOrgcodex.UPCJR) And ForceBreakdownMode)
             End Select
@@ -87,8 +87,8 @@ Friend Class FrmStart
         End With
         ChkPredictedScore.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
         ChkMinuteWarning.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
-        ChkRepeatMode.Visible = CBool(PublicTool = ModQuizPro.EnumQuizProTool.Practice)
-        ChkQuoteBeeMode.Visible = CBool(PublicTool = ModQuizPro.EnumQuizProTool.Study) And OrgcodexIn(EnumOrgcodex.PH)
+        ChkRepeatMode.Visible = (PublicTool = ModQuizPro.EnumQuizProTool.Practice)
+        ChkQuoteBeeMode.Visible = (PublicTool = ModQuizPro.EnumQuizProTool.Study) And OrgcodexIn(EnumOrgcodex.PH)
         ChkSuppressPopups.Visible = (PublicTool <> ModQuizPro.EnumQuizProTool.Bibliobee)
         ChkMemoryPrompt.Visible = OrgcodexIn({EnumOrgcodex.BBT, EnumOrgcodex.BBB})
         ChkTypewriter.Checked = SettingsLocal(0, ModMain.EnumSettingsLocal.TypewriterFlag).Bool
@@ -223,8 +223,8 @@ Friend Class FrmStart
                 LsvExStyle.Items(0).Checked = True
                 Select Case ModCommon.ModInfo.Orgcodex
                     Case ModCommon.EnumOrgcodex.PH, ModCommon.EnumOrgcodex.BQF
-                        Range1.ShowRangeFilter = CBool(PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
-                        GbxQuesFilter.Visible = CBool(PublicTarget = ModQuizPro.EnumQuizProTarget.Questions)
+                        Range1.ShowRangeFilter = (PublicTool <> ModQuizPro.EnumQuizProTool.Compete)
+                        GbxQuesFilter.Visible = (PublicTarget = ModQuizPro.EnumQuizProTarget.Questions)
                 End Select
                 UpdateCursor(True, Cursors.Default)
             End If
@@ -243,7 +243,7 @@ Friend Class FrmStart
     ''' Builds the rules text from the current target. The point values are written into the text.
     ''' Example: passing with 4 words left costs 4 × -10 = -40 points.
     ''' </summary>
-    Private Sub ButtonExRules_Click(sender As Object, e As EventArgs) Handles ButExRules.Click
+    Private Sub ButExRules_Click(sender As Object, e As EventArgs) Handles ButExRules.Click
         Dim Target As String = ModQuizPro.QuizProTargetDescrip(PublicTarget, False, False).ToLower
         Dim Targetx As String = ModQuizPro.QuizProTargetDescrip(PublicTarget, False, True).ToLower
         Dim Msg As String = "Welcome to Quiz-Pro! Quiz-Pro is a fun and exiciting memory game over your assigned " & ModQuizPro.QuizProTargetDescrip(PublicTarget, True, False).ToLower & ". After choosing your range, you take a 5 minute quiz and complete verses from a list of words on the screen. After the quiz is over, you can synch your score to the leaderboard and see how your friends are doing!" & vbCrLf
@@ -278,7 +278,7 @@ Friend Class FrmStart
                 ' range type keeps its default.
                 Dim Item As MyListBoxItem = CType(CboExRanges.Cbo.SelectedItem, MyListBoxItem)
                 Dim Code As String = Item.Tag
-                SettingsLocal(0, 19).Str = Code
+                SettingsLocal(0, EnumSettingsLocal.ScoresRangeCode).Str = Code
                 SettingsSave(0, SettingsLocalFile, SettingsLocal)
                 Dim Range As New ModSt.StructRange
                 For I As Integer = 0 To TextData.Breakdowns.GetUpperBound(0)
@@ -309,13 +309,13 @@ Friend Class FrmStart
         ' The stored answer-style setting decides the final value. The radio handler keeps it in
         ' step with the radios.
         PublicAnswerStyle = ModMain.SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int
-        SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool = CBool(ChkAnswerStyleWordBankHide.Checked)
-        SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool = CBool(ChkTypewriter.Checked)
-        SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool = CBool(ChkMinuteWarning.Checked)
-        SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = CBool(ChkRepeatMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal.QuoteBeeModeFlag).Bool = CBool(ChkQuoteBeeMode.Checked)
-        SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool = CBool(ChkSuppressPopups.Checked)
-        SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool = CBool(ChkMemoryPrompt.Checked)
+        SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool = ChkAnswerStyleWordBankHide.Checked
+        SettingsLocal(0, EnumSettingsLocal.TypewriterFlag).Bool = ChkTypewriter.Checked
+        SettingsLocal(0, EnumSettingsLocal.ShowMinuteWarningFlag).Bool = ChkMinuteWarning.Checked
+        SettingsLocal(0, EnumSettingsLocal.RepeatModeFlag).Bool = ChkRepeatMode.Checked
+        SettingsLocal(0, EnumSettingsLocal.QuoteBeeModeFlag).Bool = ChkQuoteBeeMode.Checked
+        SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool = ChkSuppressPopups.Checked
+        SettingsLocal(0, EnumSettingsLocal.ShowMemoryVersePromptFlag).Bool = ChkMemoryPrompt.Checked
         SettingsLocal(0, EnumSettingsLocal.TimerMinutes).Int = UpdOptionsTimerMinutes.Value
         ' Settings are saved before gathering, so the choices are kept even if nothing is found
         ' and the dialog stays open.
@@ -328,9 +328,9 @@ Friend Class FrmStart
             Case ModQuizPro.EnumQuizProTarget.StudyQuestions : StartSelectSq()
             Case ModQuizPro.EnumQuizProTarget.Questions, ModQuizPro.EnumQuizProTarget.Test : StartSelectQues()
         End Select
-        ' Quizmaster needs global setting 22 switched on. This branch skips the none-found check.
+        ' Quizmaster needs AutoVoice switched on. This branch skips the none-found check.
         If PublicTarget = ModQuizPro.EnumQuizProTarget.Questions And PublicStyle = ModQuizPro.EnumQuizProStyle.Quizmaster Then
-            If SettingsGlobal(0, 22).Bool = False Then
+            If SettingsGlobal(0, Settings1k.AutoVoice).Bool = False Then
                 MessageBox.Show("SPEECH must be turned ON before you can use the QUIZMASTER style.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 DialogResult = DialogResult.Abort
             End If
@@ -392,14 +392,13 @@ Friend Class FrmStart
             Case ModCommon.EnumOrgcodex.JBQ
             Case Else : Range = "Range=1 chapter" & vbLf
         End Select
-        Dim format As String = String.Empty
+        Dim WorkWith As String = String.Empty
         Dim RepeatMode As String = "Repeat mode=Unchecked"
 
         Select Case ModCommon.ModInfo.Orgcodex
-            Case ModCommon.EnumOrgcodex.PH : format = "Work With=TEXT" & vbCrLf
+            Case ModCommon.EnumOrgcodex.PH : WorkWith = "Work With=TEXT" & vbCrLf
         End Select
-        Dim Notes As String = "Results of these Quizzes may be posted to the " & "internet for national ranking. To compete, you must choose:" & vbLf & vbCrLf & Range & Style & format & "Timer=" & "5 minutes" & IfNotNull(RepeatMode, vbLf & "Repeat mode=Unchecked")
-        Return Notes
+        Return "Results of these Quizzes may be posted to the " & "internet for national ranking. To compete, you must choose:" & vbLf & vbCrLf & Range & Style & WorkWith & "Timer=" & "5 minutes" & IfNotNull(RepeatMode, vbLf & "Repeat mode=Unchecked")
     End Function
     ''' <summary>
     ''' Makes one single-verse passage per verse in the range, so RefxLow always equals RefxHigh.
@@ -409,7 +408,7 @@ Friend Class FrmStart
         UpdateCursor(True, Cursors.WaitCursor)
         UpdateMessage(True, 13)
         PublicPassages = Nothing
-        Dim Prefs As New Collections.Generic.List(Of ModSt.StructPassage)
+        Dim Passages As New Collections.Generic.List(Of ModSt.StructPassage)
         Dim Refxs() As Integer = ModSt.RangeRefxs(Range1.ed, False)
         If Refxs IsNot Nothing Then
             For Each Refx As Integer In Refxs
@@ -427,10 +426,10 @@ Friend Class FrmStart
                 ' In Quote Bee mode each passage gets a key from RandomGet. The array is then
                 ' sorted on those keys, which shuffles the order.
                 If ChkQuoteBeeMode.Checked Then Passage.Sort = RandomGet(0, -1)
-                Prefs.Add(Passage)
+                Passages.Add(Passage)
             Next
-            PublicPassages = Prefs.ToArray
-            If ChkQuoteBeeMode.Checked And Prefs.Count > 0 Then Array.Sort(PublicPassages, New ModSt.IComparerSortPassage)
+            PublicPassages = Passages.ToArray
+            If ChkQuoteBeeMode.Checked And Passages.Count > 0 Then Array.Sort(PublicPassages, New ModSt.IComparerSortPassage)
         End If
         UpdateProgress(True, 0, 0)
         UpdateMessage(True, 0)
@@ -560,6 +559,6 @@ Friend Class FrmStart
         Else
             ChkTypewriter.Enabled = SettingsLocal(0, ModMain.EnumSettingsLocal.AnswerStyle).Int = ModQuizPro.EnumQuizProAnswerStyle.WordBank
         End If
-        ChkMemoryPrompt.Enabled = CBool(PublicTarget = ModQuizPro.EnumQuizProTarget.Memorys)
+        ChkMemoryPrompt.Enabled = (PublicTarget = ModQuizPro.EnumQuizProTarget.Memorys)
     End Sub
 End Class
