@@ -252,10 +252,10 @@ End Sub
    End Function
 
    Public Sub StartSelectQuesStrip(ByRef Qd() As ModQues.StructQuesQd)
-      For queslet As Integer = 0 To Qd.GetUpperBound(0)
+      For Qdx As Integer = 0 To Qd.GetUpperBound(0)
          Select Case ModCommon.ModInfo.Orgcodex
             Case EnumOrgcodex.PH
-               Qd(queslet).Answer = BracketsDelete("[]", Qd(queslet).Answer, "", 0, -1, False)
+               Qd(Qdx).Answer = BracketsDelete("[]", Qd(Qdx).Answer, "", 0, -1, False)
             Case Else
 
          End Select
@@ -286,15 +286,14 @@ End Sub
       Result.Answers.Add(CorrectAnswer)
       Dim listid As EnumListid
       listid = EnumListid.None
-      Dim Wordx As Integer = WordxKey
-      If Wordx < 10000 Then
-         Select Case TextData.Wordxs(Wordx).Listid
+      If WordxKey < 10000 Then
+         Select Case TextData.Wordxs(WordxKey).Listid
             Case EnumListid.MultiBoth
-               Dim Listids As List(Of EnumListid) = WordxListids(Wordx, False)
+               Dim Listids As List(Of EnumListid) = WordxListids(WordxKey, False)
                Listids.Sort()
                listid = Listids(0)
             Case Else
-               listid = TextData.Wordxs(Wordx).Listid
+               listid = TextData.Wordxs(WordxKey).Listid
          End Select
       End If
       Dim TargetLetter As String = String.Empty
@@ -340,9 +339,9 @@ End Sub
             Next
             If ListidMatches.Count > 0 Then
                ListidMatches = FalseAnswersSort(ListidMatches)
-               For Each wsx As String In ListidMatches
-                  If Array.IndexOf(HotWords, wsx) = -1 And Not Result.Contains(wsx) Then
-                     Result.Add(wsx)
+               For Each Candidate As String In ListidMatches
+                  If Array.IndexOf(HotWords, Candidate) = -1 And Not Result.Contains(Candidate) Then
+                     Result.Add(Candidate)
                      CountFalse += 1
                      If CountFalse = FalseLimit Then
                         Exit For
@@ -354,9 +353,9 @@ End Sub
       If CountFalse < 3 Then
          If ProperListids.Contains(HotListid) Then
             ProperFalseAnswers = FalseAnswersSort(ProperFalseAnswers)
-            For Each wsx As String In ProperFalseAnswers
-               If Array.IndexOf(HotWords, wsx) = -1 And Not Result.Contains(wsx) Then
-                  Result.Add(wsx)
+            For Each Candidate As String In ProperFalseAnswers
+               If Array.IndexOf(HotWords, Candidate) = -1 And Not Result.Contains(Candidate) Then
+                  Result.Add(Candidate)
                   CountFalse += 1
                   If CountFalse = FalseLimit Then
                      Exit For
@@ -388,8 +387,8 @@ End Sub
       Dim Result As New List(Of String)
       If Arg.Count > 0 Then
          Dim Resultx As New List(Of String)
-         Dim iX() As Integer = ModCommon.IntegerRandomizers(Arg.Count)
-         For Each index As Integer In iX
+         Dim RandomOrder() As Integer = ModCommon.IntegerRandomizers(Arg.Count)
+         For Each index As Integer In RandomOrder
             Resultx.Add(Arg.Item(index))
          Next
          Result = Resultx
