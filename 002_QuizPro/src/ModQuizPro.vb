@@ -108,14 +108,12 @@ Module ModQuizPro
   Public Function QuizProScoresGetRemoteFiles(ByVal SeasonAndSub As String, ByVal TargetOrgcodexs() As EnumOrgcodex, ByVal ValidTargets As List(Of EnumQuizProTarget), ByVal ValidCodes As List(Of String)) As List(Of StructQuizProScore)
     Dim sResult As New List(Of StructQuizProScore)
     Dim sFolder As String
-    Dim iLocation As Integer = 1
+    Dim iLocation As Integer = EnumFtpConnectTo.BrideRexCom
     Dim lsFiles As List(Of StructFtpFile)
-    Dim sScores As String
 
     sFolder = "/Quiz-Pro/" & SeasonAndSub
-    sScores = sFolder
 
-    lsFiles = FtpDirFiles(iLocation, sScores, "", False, False, False)
+    lsFiles = FtpDirFiles(iLocation, sFolder, "", False, False, False)
     For Each sFile As StructFtpFile In lsFiles
       Dim sMap As StructQuizProScore
       Dim iOrgcodex As EnumOrgcodex
