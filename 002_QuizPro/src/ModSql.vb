@@ -200,7 +200,7 @@ Module ModSql
     'preserve last name for error handling
     ExceptionFileLast = File
 
-    Dim R As New SQLiteConnection
+    Dim Conn As New SQLiteConnection
     Dim FI As New FileInfo(File)
 
     If FI.Exists Then
@@ -213,15 +213,15 @@ Module ModSql
 
       'file exists; open it
       Dim ConnectionString As String = SQLiteConnString(File, True)
-      R = New SQLiteConnection(ConnectionString)
-      R.Open()
+      Conn = New SQLiteConnection(ConnectionString)
+      Conn.Open()
     Else
       'file does not exist
       MessageBox.Show("File not found:" & vbCrLf & FI.FullName, ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End If
 
-    Return R
+    Return Conn
 
   End Function
 
@@ -241,12 +241,12 @@ Module ModSql
 
     'create the file; credentials are not checked since the file doesn't exist yet
     Dim UsePassword As Boolean = Password <> ""
-    Dim R As New SQLiteConnection(SQLiteConnString(File, UsePassword))
+    Dim Conn As New SQLiteConnection(SQLiteConnString(File, UsePassword))
 
     ' Opening and closing the connection creates the empty database file before the table is
     ' added.
-    R.Open()
-    R.Close()
+    Conn.Open()
+    Conn.Close()
 
     ' These column names must match the ones used in SQLiteDbControlSave and SQLiteDbControlRead.
     Dim Sql As String = "CREATE TABLE Control " &
@@ -280,10 +280,10 @@ Module ModSql
     SQLiteDbControlSave(File, SqlControl, True)
 
     ' All three timestamps get one identical moment.
-    Dim Temp As Date = Date.Now
-    FI.CreationTime = Temp
-    FI.LastWriteTime = Temp
-    FI.LastAccessTime = Temp
+    Dim Stamp As Date = Date.Now
+    FI.CreationTime = Stamp
+    FI.LastWriteTime = Stamp
+    FI.LastAccessTime = Stamp
 
   End Sub
 
@@ -582,10 +582,10 @@ Module ModSql
     Cmd.CommandText = Sql
     Cmd.CommandType = CommandType.Text
 
-    Dim Temp As Object = Cmd.ExecuteScalar
-    If TypeOf Temp Is DBNull Then
+    Dim Value As Object = Cmd.ExecuteScalar
+    If TypeOf Value Is DBNull Then
     Else
-      SQLiteScalar = Convert.ToInt32(Temp)
+      SQLiteScalar = Convert.ToInt32(Value)
     End If
 
     Cmd.Dispose()
@@ -663,7 +663,7 @@ Module ModSql
     Dim Cmd As New SQLiteCommand(Conn)
     Dim FieldList As String = String.Empty
     Dim ValueList As String = String.Empty
-    Dim Temp As String = "UPDATE " & Table & " SET "
+    Dim UpdateSql As String = "UPDATE " & Table & " SET "
 
     For FieldX As Integer = 0 To Fields.Length - 1
 
@@ -672,7 +672,7 @@ Module ModSql
       If FieldX > 0 Then
         FieldList &= ", "
         ValueList &= ", "
-        Temp &= ", "
+        UpdateSql &= ", "
       End If
 
       'insert
@@ -680,20 +680,20 @@ Module ModSql
       ValueList &= "@" & Fields(FieldX)
 
       'update
-      Temp &= Fields(FieldX) & "=@" & Fields(FieldX)
+      UpdateSql &= Fields(FieldX) & "=@" & Fields(FieldX)
 
       Cmd.Parameters.Add(New SQLiteParameter("@" & Fields(FieldX)))
 
     Next
 
     If Not SqlWhere = "" Then
-      Temp &= " WHERE " & SqlWhere
+      UpdateSql &= " WHERE " & SqlWhere
     End If
 
     If Init Then
       Cmd.CommandText = "INSERT INTO " & Table & " (" & FieldList & ") VALUES (" & ValueList & ")"
     Else
-      Cmd.CommandText = Temp
+      Cmd.CommandText = UpdateSql
     End If
 
     'return instance
@@ -712,7 +712,7 @@ Module ModSql
   ''' </summary>
   Function SqlGetValueInt(ByVal Dr As SQLiteDataReader, ByVal Field As String) As Long
 
-    Dim Ordinal As Long = Dr.GetOrdinal(Field)
+    Dim Ordinal As Integer = Dr.GetOrdinal(Field)
     If Ordinal >= 0 Then
       If Not IsDBNull(Dr.GetValue(Ordinal)) Then
         Return CLng(Dr.GetValue(Ordinal))
