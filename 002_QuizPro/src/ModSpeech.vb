@@ -22,14 +22,14 @@ Public Module ModSpeech
     UpdateMessage(True, "Initializing speech...", False)
 
     'select the voice
-    Dim Temp As Integer
+    Dim VoiceNumber As Integer
     For Each SpeechVoice As InstalledVoice In Speech.GetInstalledVoices
       If SpeechVoice.VoiceInfo.Name.ToUpper.IndexOf("SAMPLE") >= 0 Then Continue For
-      If Temp = Voicex Then
+      If VoiceNumber = Voicex Then
         Speech.SelectVoice(SpeechVoice.VoiceInfo.Name)
         Exit For
       End If
-      Temp += 1
+      VoiceNumber += 1
     Next
 
     'set rate of speech
@@ -75,7 +75,7 @@ Public Module ModSpeech
                         "(1) No speech recognition engine Is installed On this PC, Or" & vbLf &
                         "(2) This PC has no sound card" & vbLf & vbLf &
                         "Speech has been turned OFF.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        SettingsGlobal(0, 22).Bool = False
+        SettingsGlobal(0, Settings1k.AutoVoice).Bool = False
         SettingsSave(0, SettingsGlobalFile, SettingsGlobal)
       End If
 
@@ -106,20 +106,20 @@ Public Module ModSpeech
     Dim Parse() As StructParse = ParseText(Arg, True, 0, False)
 
     'put the words back into the sentence position, including the override text
-    Dim Temp As String = String.Empty
+    Dim SpeechText As String = String.Empty
     ' Parsed words start at index 1. Each word keeps its text before and after it.
     For Wpos As Integer = 1 To Parse.GetUpperBound(0)
-      Temp &= Parse(Wpos).Bef & SpeechPronounce(Refx, Wpos, Parse(Wpos).WordxKey, Parse(Wpos).Word) & Parse(Wpos).Aft
+      SpeechText &= Parse(Wpos).Bef & SpeechPronounce(Refx, Wpos, Parse(Wpos).WordxKey, Parse(Wpos).Word) & Parse(Wpos).Aft
     Next
 
     'remove junk characters so the voices don't pronounce it during read
-    Temp = Temp.Replace(Chr(34), "") 'double quote 
-    Temp = Temp.Replace(Chr(39), "") 'single quote 
-    Temp = Temp.Replace(ChrW(8212), "") 'em dash
-    Temp = Temp.Replace(Chr(10), " ") 'newline
+    SpeechText = SpeechText.Replace(Chr(34), "") 'double quote 
+    SpeechText = SpeechText.Replace(Chr(39), "") 'single quote 
+    SpeechText = SpeechText.Replace(ChrW(8212), "") 'em dash
+    SpeechText = SpeechText.Replace(Chr(10), " ") 'newline
 
     'speak the whole quote
-    SpeechSpeak(Speech, Temp, True)
+    SpeechSpeak(Speech, SpeechText, True)
 
   End Sub
 
@@ -198,7 +198,7 @@ Public Module ModSpeech
 
   End Function
 
-  Sub SpeechSayWord(ByVal Speech As Object, ByVal Refx As Integer, ByVal Wpos As Integer, ByVal WordxKey As Integer, ByVal Word As String, ByVal Wait As Boolean)
+  Sub SpeechSayWord(ByVal Speech As SpeechSynthesizer, ByVal Refx As Integer, ByVal Wpos As Integer, ByVal WordxKey As Integer, ByVal Word As String, ByVal Wait As Boolean)
     'Purpose: Pronounce a word
     'Input: Speech        - speech engine
     '       Refx          - position of the word object
@@ -234,7 +234,7 @@ Public Module ModSpeech
         'add to listview
         LsvItem = LsvEx.Items.Add(SpeechVoice.VoiceInfo.Name)
         LsvItem.Tag = VoiceX.ToString
-        If VoiceX = SettingsGlobal(0, 23).Int Then
+        If VoiceX = SettingsGlobal(0, Settings1k.AutoVoicex).Int Then
           Selected = LsvItem.Index
         End If
         VoiceX += 1
