@@ -76,11 +76,11 @@ Public Class CustomTip
 
    End Sub
    Private Sub SetToolTipForeColor(Tip As NativeWindow, c As Color)
-      Dim backc As Integer = _
+      Dim forec As Integer = _
        System.Drawing.ColorTranslator.ToWin32(Color.FromArgb( _
        Convert.ToInt32(c.R), Convert.ToInt32(c.G), Convert.ToInt32(c.B)))
 
-      Win32.SetToolColors(Tip.Handle, EnumToolTipStyle.TTM_SETTIPTEXTCOLOR, backc, 0)
+      Win32.SetToolColors(Tip.Handle, EnumToolTipStyle.TTM_SETTIPTEXTCOLOR, forec, 0)
 
    End Sub
 
