@@ -72,8 +72,8 @@ Public Class FrmProfile
                 Case 1, 2
                     ' Positions 2 and 3 of the ID must match characters 3 and 4 of the major
                     ' version number text, e.g. major 1234 requires "34" there.
-                    Dim FromQuizPro As String = My.Application.Info.Version.Major.ToString
-                    If e.Label.Substring(A, 1) <> FromQuizPro.Substring(A + 1, 1) Then Message = "a " & FromQuizPro.Substring(A + 1, 1)
+                    Dim VersionMajor As String = My.Application.Info.Version.Major.ToString
+                    If e.Label.Substring(A, 1) <> VersionMajor.Substring(A + 1, 1) Then Message = "a " & VersionMajor.Substring(A + 1, 1)
                 Case Else
                     If Not IsNumeric(e.Label.Substring(A, 1)) Then Message = "a number."
             End Select
@@ -106,23 +106,23 @@ Public Class FrmProfile
         Else
             Temp = TxtExName.Txt.Text.ToUpper
             ' An empty name is saved as "YourName", never as blank.
-            If Temp = "" Then Temp = "YourName"
-            ' A change to the name or state resets setting 21; an unchanged value leaves it as it
+            If Temp = "" Then Temp = ModMain.ProfileDefaultName
+            ' A change to the name or state resets ScoresSynch; an unchanged value leaves it as it
             ' was.
-            If Temp <> SettingsLocal(0, 4).Str Then
-                SettingsLocal(0, 4).Str = Temp
-                SettingsLocal(0, 21).Bool = False
+            If Temp <> SettingsLocal(0, EnumSettingsLocal.ProfileName).Str Then
+                SettingsLocal(0, EnumSettingsLocal.ProfileName).Str = Temp
+                SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = False
             End If
             ' Keep only the two-letter code; InitWho appends a space and a bracketed name to each
             ' item.
             Temp = CboExState.Cbo.Text.Substring(0, 2)
-            If Temp <> SettingsLocal(0, 3).Str Then
-                SettingsLocal(0, 3).Str = Temp
-                SettingsLocal(0, 21).Bool = False
+            If Temp <> SettingsLocal(0, EnumSettingsLocal.ProfileState).Str Then
+                SettingsLocal(0, EnumSettingsLocal.ProfileState).Str = Temp
+                SettingsLocal(0, EnumSettingsLocal.ScoresSynch).Bool = False
             End If
             ' The choices are only loaded when this combo is visible, so its index means nothing
             ' otherwise.
-            If CboExWhat.Visible Then SettingsLocal(0, 5).Int = CboExWhat.Cbo.SelectedIndex
+            If CboExWhat.Visible Then SettingsLocal(0, EnumSettingsLocal.ProfilePerson).Int = CboExWhat.Cbo.SelectedIndex
             SettingsSave(0, SettingsLocalFile, SettingsLocal)
         End If
     End Sub
@@ -141,12 +141,12 @@ Public Class FrmProfile
 
         'initialize my control choices and set to current saved settings value on form
         Dim I As Integer, WhoStateIndex As Integer
-        Me.TxtExName.Txt.Text = SettingsLocal(0, 4).Str
+        Me.TxtExName.Txt.Text = SettingsLocal(0, EnumSettingsLocal.ProfileName).Str
         If CboExWhat.Visible Then
             For I = 0 To 1
                 CboExWhat.Cbo.Items.Add(ModCommon.PersonDescrip(I))
             Next I
-            CboExWhat.Cbo.SelectedIndex = SettingsLocal(0, 5).Int
+            CboExWhat.Cbo.SelectedIndex = SettingsLocal(0, EnumSettingsLocal.ProfilePerson).Int
         End If
         With CboExState.Cbo.Items
             ' As index 0 this entry is also selected when the saved code matches no item, since
@@ -221,10 +221,10 @@ Public Class FrmProfile
         End With
         For I = 0 To Me.CboExState.Cbo.Items.Count - 1
             ' Compare before the item text is extended below; on duplicates the last match wins.
-            If CboExState.Cbo.Items(I) = SettingsLocal(0, 3).Str Then WhoStateIndex = I
+            If CboExState.Cbo.Items(I) = SettingsLocal(0, EnumSettingsLocal.ProfileState).Str Then WhoStateIndex = I
             CboExState.Cbo.Items(I) = CboExState.Cbo.Items(I) & " " & Brackets(State(CStr(Me.CboExState.Cbo.Items(I))))
         Next I
-        Me.CboExState.Cbo.Text = SettingsLocal(0, 3).Str
+        Me.CboExState.Cbo.Text = SettingsLocal(0, EnumSettingsLocal.ProfileState).Str
         ' SelectedIndex is set after Text so the combo shows the full item text.
         Me.CboExState.Cbo.SelectedIndex = WhoStateIndex
 
@@ -236,7 +236,7 @@ Public Class FrmProfile
         FlowLayoutPanelMain.Height = PanContestant.Height + 5
         Me.Height = Me.Height - Me.ClientSize.Height + FlowLayoutPanelMain.Height + PanBottom.Height + 5
 
-        Me.TxtIdsInitials.Text = SettingsLocal(0, 4).Str
+        Me.TxtIdsInitials.Text = SettingsLocal(0, EnumSettingsLocal.ProfileName).Str
 
         Dim Index As Integer
 
@@ -244,20 +244,20 @@ Public Class FrmProfile
         LsvColAdd(LsvExIds, "ColInitials", "Initials", 50, HorizontalAlignment.Left, CStr(-1), False)
         LsvColWidth(LsvExIds, "ColId", True)
 
-        If SettingsLocal(0, 6).Str <> "" Then
+        If SettingsLocal(0, EnumSettingsLocal.ProfileIds).Str <> "" Then
             'I have some existing contestant numbers I can use
-            Dim Temp1() As String
-            Dim Temp2() As String
+            Dim Entries() As String
+            Dim Parts() As String
 
-            ' Setting 6 holds entries as "initials/id" joined by "~"; Index stays 0 when no entry
-            ' matches the current ID in setting 7.
-            Temp1 = SettingsLocal(0, 6).Str.Split(CChar("~"))
-            For Each Value As String In Temp1
-                Temp2 = Value.Split(CChar("/"))
+            ' ProfileIds holds entries as "initials/id" joined by "~"; Index stays 0 when no entry
+            ' matches the current ID in ProfileLast.
+            Entries = SettingsLocal(0, EnumSettingsLocal.ProfileIds).Str.Split("~"c)
+            For Each Value As String In Entries
+                Parts = Value.Split("/"c)
                 With LsvItemAdd(LsvExIds, False, "")
-                    .SubItems("ColId").Text = Temp2(1)
-                    .SubItems("ColInitials").Text = Temp2(0)
-                    If Temp2(1) = SettingsLocal(0, 7).Str Then Index = .Index
+                    .SubItems("ColId").Text = Parts(1)
+                    .SubItems("ColInitials").Text = Parts(0)
+                    If Parts(1) = SettingsLocal(0, EnumSettingsLocal.ProfileLast).Str Then Index = .Index
                 End With
             Next Value
             If LsvExIds.Items.Count > 0 Then LsvExIds.Items(Index).Checked = True
@@ -266,7 +266,7 @@ Public Class FrmProfile
 
         ' Start in ID mode only when the saved ID differs from the saved name and there is at
         ' least one ID to choose.
-        If SettingsLocal(0, 7).Str <> SettingsLocal(0, 4).Str AndAlso LsvExIds.Items.Count > 0 Then
+        If SettingsLocal(0, EnumSettingsLocal.ProfileLast).Str <> SettingsLocal(0, EnumSettingsLocal.ProfileName).Str AndAlso LsvExIds.Items.Count > 0 Then
             Me.RadIdsUseId.Checked = True
         Else
             Me.RadIdsUseInitials.Checked = True
