@@ -386,12 +386,10 @@ End Sub
    Private Function FalseAnswersSort(ByVal Arg As List(Of String)) As List(Of String)
       Dim Result As New List(Of String)
       If Arg.Count > 0 Then
-         Dim Resultx As New List(Of String)
          Dim RandomOrder() As Integer = ModCommon.IntegerRandomizers(Arg.Count)
          For Each index As Integer In RandomOrder
-            Resultx.Add(Arg.Item(index))
+            Result.Add(Arg.Item(index))
          Next
-         Result = Resultx
       End If
       Return Result
    End Function
