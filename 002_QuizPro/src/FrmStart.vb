@@ -330,7 +330,7 @@ Friend Class FrmStart
         End Select
         ' Quizmaster needs AutoVoice switched on. This branch skips the none-found check.
         If PublicTarget = ModQuizPro.EnumQuizProTarget.Questions And PublicStyle = ModQuizPro.EnumQuizProStyle.Quizmaster Then
-            If SettingsGlobal(0, Settings1k.AutoVoice).Bool = False Then
+            If SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool = False Then
                 MessageBox.Show("SPEECH must be turned ON before you can use the QUIZMASTER style.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 DialogResult = DialogResult.Abort
             End If

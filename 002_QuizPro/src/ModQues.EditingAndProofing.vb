@@ -287,7 +287,7 @@ Partial Module ModQues
 
     Public Function QuesPointsFromNbr(Driver As String, Nbr As Integer) As EnumQuesPointsAG
         Dim points As EnumQuesPointsAG
-        Select Case DivisionFromString(SettingsGlobal(0, 0).Str)
+        Select Case DivisionFromString(SettingsGlobal(0, EnumSettingsGlobal.Division).Str)
             Case EnumDivision.JbqTwelve, EnumDivision.JbqTwelveX
                 ' Twelve-question divisions use 1–6, 7–12, and everything else (including 0 and
                 ' numbers above 12) as the top tier.

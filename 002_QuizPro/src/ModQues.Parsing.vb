@@ -95,7 +95,7 @@ End Function
 Public Function QuesHeaderParse_UPCI(Qd As StructQuesQd) As StructQuesQd
     Qd.ModdUPCI_CrossReference = (Qd.Header <> "") AndAlso (Qd.Header.IndexOf(QuesModdTag(EnumQuesModd.UPCI_CrossReference)) >= 0)
     Qd.XPartsQ = 1
-    Dim Div As EnumDivision = DivisionFromString(SettingsGlobal(0, 0).Str)
+    Dim Div As EnumDivision = DivisionFromString(SettingsGlobal(0, EnumSettingsGlobal.Division).Str)
     Select Case True
         ' QUOTATION COMPLETION must be tested before QUOTATION, and TWO-PART before -PART, because
         ' the shorter text is found inside the longer one. These matches are case-sensitive.

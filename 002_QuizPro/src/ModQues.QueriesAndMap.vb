@@ -449,7 +449,7 @@ Partial Module ModQues
     ''' </summary>
     Public Function FileDriver(File As String, Alternate As Boolean) As String
         If File <> "" Then Return SQLiteDbControlRead(File).Driver
-        Return SettingsGlobal(0, 0).Str
+        Return SettingsGlobal(0, EnumSettingsGlobal.Division).Str
     End Function
 
     ''' <summary>

@@ -1,12 +1,12 @@
 ''' <summary>
 ''' Settings shared by every quiz: global options and sounds, colours, fonts, and the question
-''' files, each kept in its own file in the settings folder. The code also reads some slots by
-''' number (global 0, 22 and 23, font 5), so the enums keep those numbers; a slot no member names
-''' is kept under its number.
+''' files, each kept in its own file in the settings folder. The slots keep fixed numbers (global
+''' Division 0, AutoVoice 22 and AutoVoicex 23, font Printed 5); a slot no member names is kept
+''' under its number.
 ''' </summary>
 Module ModSettings
 
-    Public Enum Settings1k
+    Public Enum EnumSettingsGlobal
         Division
         WrongClick
         Ding
@@ -50,7 +50,7 @@ Module ModSettings
         FileSegs
     End Enum
 
-    Public SettingsGlobal(0, Settings1k.AutoRate) As ModSettingsFile.StructSettings
+    Public SettingsGlobal(0, EnumSettingsGlobal.AutoRate) As ModSettingsFile.StructSettings
     Public SettingsGlobalFile As String
     Public SettingsColors(0, EnumSettingsColors.Black) As ModSettingsFile.StructSettings
     Public SettingsColorsFile As String
@@ -71,14 +71,14 @@ Module ModSettings
     ''' </summary>
     Public Sub SettingsStart()
         SettingsGlobalFile = PathAppDataSettings & "\Global" & ExtWithDot(EnumExt.txt)
-        SettingsSlots(SettingsGlobal, GetType(Settings1k), ModSettingsFile.EnumSettingsType.Str, "")
-        For Each Sound As Settings1k In {Settings1k.WrongClick, Settings1k.Ding, Settings1k.OhGo, Settings1k.TimesUp,
-                                         Settings1k.ShusshGo1, Settings1k.ShusshGo2, Settings1k.ShusshGo3, Settings1k.GroupApplause}
+        SettingsSlots(SettingsGlobal, GetType(EnumSettingsGlobal), ModSettingsFile.EnumSettingsType.Str, "")
+        For Each Sound As EnumSettingsGlobal In {EnumSettingsGlobal.WrongClick, EnumSettingsGlobal.Ding, EnumSettingsGlobal.OhGo, EnumSettingsGlobal.TimesUp,
+                                         EnumSettingsGlobal.ShusshGo1, EnumSettingsGlobal.ShusshGo2, EnumSettingsGlobal.ShusshGo3, EnumSettingsGlobal.GroupApplause}
             ModSettingsFile.SettingsField(0, SettingsGlobal, Sound, ModSettingsFile.EnumSettingsType.Str, Sound.ToString & ExtWithDot(EnumExt.wav))
         Next
-        ModSettingsFile.SettingsField(0, SettingsGlobal, Settings1k.AutoVoice, ModSettingsFile.EnumSettingsType.Bool, True)
-        ModSettingsFile.SettingsField(0, SettingsGlobal, Settings1k.AutoVoicex, ModSettingsFile.EnumSettingsType.Int, 0)
-        ModSettingsFile.SettingsField(0, SettingsGlobal, Settings1k.AutoRate, ModSettingsFile.EnumSettingsType.Int, 0)
+        ModSettingsFile.SettingsField(0, SettingsGlobal, EnumSettingsGlobal.AutoVoice, ModSettingsFile.EnumSettingsType.Bool, True)
+        ModSettingsFile.SettingsField(0, SettingsGlobal, EnumSettingsGlobal.AutoVoicex, ModSettingsFile.EnumSettingsType.Int, 0)
+        ModSettingsFile.SettingsField(0, SettingsGlobal, EnumSettingsGlobal.AutoRate, ModSettingsFile.EnumSettingsType.Int, 0)
         ModSettingsFile.SettingsRead(0, SettingsGlobalFile, SettingsGlobal)
 
         SettingsColorsFile = PathAppDataSettings & "\Colors" & ExtWithDot(EnumExt.txt)

@@ -75,7 +75,7 @@ Public Module ModSpeech
                         "(1) No speech recognition engine Is installed On this PC, Or" & vbLf &
                         "(2) This PC has no sound card" & vbLf & vbLf &
                         "Speech has been turned OFF.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        SettingsGlobal(0, Settings1k.AutoVoice).Bool = False
+        SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool = False
         SettingsSave(0, SettingsGlobalFile, SettingsGlobal)
       End If
 
@@ -234,7 +234,7 @@ Public Module ModSpeech
         'add to listview
         LsvItem = LsvEx.Items.Add(SpeechVoice.VoiceInfo.Name)
         LsvItem.Tag = VoiceX.ToString
-        If VoiceX = SettingsGlobal(0, Settings1k.AutoVoicex).Int Then
+        If VoiceX = SettingsGlobal(0, EnumSettingsGlobal.AutoVoicex).Int Then
           Selected = LsvItem.Index
         End If
         VoiceX += 1

@@ -16,7 +16,7 @@ Public Class SettingsTests
         Assert.Contains("Ding=Ding.wav" & vbCrLf, Text)
         IO.File.WriteAllText(SettingsGlobalFile, Text.Replace("AutoVoice=True", "AutoVoice=False"))
         SettingsStart()
-        Dim Voice As Boolean = SettingsGlobal(0, Settings1k.AutoVoice).Bool
+        Dim Voice As Boolean = SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool
         IO.File.WriteAllText(SettingsGlobalFile, Text)
         SettingsStart()
         Assert.False(Voice)
