@@ -302,9 +302,9 @@ Partial Module ModCommon
     Public Sub LsvAutoSizeHeight(Lsv As ListView)
         If Lsv.Items.Count > 0 Then
             Dim Height As Integer
-            ' The checkbox column width serves as the header height allowance. E.g. 5 items with a
+            ' The header is allowed 20 pixels and each item 18. E.g. 5 items with a
             ' header: 20 + 5 * 18 = 110.
-            If Lsv.HeaderStyle <> ColumnHeaderStyle.None Then Height = IndexColWidthCheckbox
+            If Lsv.HeaderStyle <> ColumnHeaderStyle.None Then Height = 20
             Height += Lsv.Items.Count * 18
             Lsv.Height = Height
         End If

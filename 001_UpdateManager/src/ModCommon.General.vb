@@ -187,11 +187,10 @@ Partial Module ModCommon
    Public Sub Wait(Seconds As Single, DoDoevents As Boolean)
       ' Interval is in 10 ms ticks, and the loop runs from 0 to Interval inclusive, so it does
       ' Interval + 1 sleeps. For example, 1.5 seconds gives 150 and 151 sleeps, about 1.51 s plus
-      ' DoEvents time. The sleep length comes from IndexColWidthImageMid, so changing that
-      ' constant changes the timing.
+      ' DoEvents time.
       Dim Interval As Integer = CInt(Seconds * 100.0F)
       For Ix As Integer = 0 To Interval
-         System.Threading.Thread.Sleep(IndexColWidthImageMid)
+         System.Threading.Thread.Sleep(10)
          If DoDoevents Then Application.DoEvents()
       Next
    End Sub
@@ -338,9 +337,9 @@ Partial Module ModCommon
 
    Public Sub ClipboardSetText(Arg As String, Optional TextDataFormatTemp As System.Windows.Forms.TextDataFormat = Windows.Forms.TextDataFormat.Text)
       Dim Tries As Integer
-      ' Each clipboard step gets at most IndexColWidthImageMid (10) tries with no delay between
+      ' Each clipboard step gets at most 10 tries with no delay between
       ' them, only DoEvents. After the last failure it gives up without raising an error.
-      While Tries < IndexColWidthImageMid
+      While Tries < 10
          Try
             Clipboard.Clear()
          Catch ex As Exception
@@ -354,7 +353,7 @@ Partial Module ModCommon
       ' clipboard.
       If Arg <> "" Then
          Tries = 0
-         While Tries < IndexColWidthImageMid
+         While Tries < 10
             Try
                Clipboard.SetText(Arg, TextDataFormatTemp)
             Catch ex As Exception
