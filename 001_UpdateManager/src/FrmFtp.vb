@@ -20,7 +20,7 @@ Friend Class FrmFtp
 
         ' These zero-width columns hold the remote name, path and date. ButExOk_Click reads them
         ' back to rebuild each Ftp2File.
-        LsvColAdd(LsvExFile, "Checkbox", "", 20, HorizontalAlignment.Left, -1, False)
+        LsvColAdd(LsvExFile, "Checkbox", "", IndexColWidthCheckbox, HorizontalAlignment.Left, -1, False)
         LsvColAdd(LsvExFile, "FileLocalFilename", "File", 0, HorizontalAlignment.Left, -1, False)
         LsvColAdd(LsvExFile, "FileRemoteFilename", "", 0, HorizontalAlignment.Left, -1, False)
         LsvColAdd(LsvExFile, "FileRemotePath", "", 0, HorizontalAlignment.Left, -1, False)

@@ -61,8 +61,8 @@ Friend Class FrmOrg
 
         lsvExOrg.SmallImageList = FrmBitmaps.ImlOrg
 
-		LsvColAdd(LsvExOrg, "Checkbox", "", 20, HorizontalAlignment.Left, "", False)
-        LsvColAdd(LsvExOrg, "Orgcodex", "", 32, HorizontalAlignment.Left, "", True)
+		LsvColAdd(LsvExOrg, "Checkbox", "", IndexColWidthCheckbox, HorizontalAlignment.Left, "", False)
+        LsvColAdd(LsvExOrg, "Orgcodex", "", IndexColWidthOrgImage, HorizontalAlignment.Left, "", True)
         ' Zero-width columns stay hidden but still hold the values read back by name.
         LsvColAdd(LsvExOrg, "Orgcode", "", 0, HorizontalAlignment.Left, "", False)
         LsvColAdd(LsvExOrg, "Season", "", 75, HorizontalAlignment.Left, "", False)

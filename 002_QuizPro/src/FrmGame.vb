@@ -155,14 +155,14 @@ Friend Class FrmGame
 
         'Initiate Speech
         Try
-            If SettingsGlobal(0, Settings1k.AutoVoice).Bool Then
+            If SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool Then
                 Speech = New SpeechSynthesizer
-                SpeechInit(Speech, SettingsGlobal(0, Settings1k.AutoVoicex).Int, SettingsGlobal(0, Settings1k.AutoRate).Int)
+                SpeechInit(Speech, SettingsGlobal(0, EnumSettingsGlobal.AutoVoicex).Int, SettingsGlobal(0, EnumSettingsGlobal.AutoRate).Int)
             End If
         Catch ex As Exception
             ' If the voice cannot start, AutoVoice is switched off and saved, so later code gated
             ' on it never touches Speech.
-            SettingsGlobal(0, Settings1k.AutoVoice).Bool = False
+            SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool = False
             SettingsSave(0, SettingsGlobalFile, SettingsGlobal)
         End Try
 
@@ -206,13 +206,13 @@ Friend Class FrmGame
             Case EnumQuizProTarget.Questions
                 Select Case ModInfo.Orgcodex
                     Case EnumOrgcodex.BBT, EnumOrgcodex.BBB
-                        LsvColAdd(LsvExIndex, "Ref", "", 65, HorizontalAlignment.Left, -1, False)
+                        LsvColAdd(LsvExIndex, "Ref", "", IndexColWidthRef, HorizontalAlignment.Left, -1, False)
 
                     Case EnumOrgcodex.PH
                         LsvColAdd(LsvExIndex, "Points", "", 17, HorizontalAlignment.Left, -1, True)
                         LsvColAdd(LsvExIndex, "Kind", "", 17, HorizontalAlignment.Left, -1, True)
                         LsvColAdd(LsvExIndex, "Category", "", 17, HorizontalAlignment.Left, -1, True)
-                        LsvColAdd(LsvExIndex, "Ref", "", 65, HorizontalAlignment.Left, -1, False)
+                        LsvColAdd(LsvExIndex, "Ref", "", IndexColWidthRef, HorizontalAlignment.Left, -1, False)
 
                     Case EnumOrgcodex.BQF
                         LsvColAdd(LsvExIndex, "Kind", "", 17, HorizontalAlignment.Left, -1, True)
@@ -282,8 +282,8 @@ Friend Class FrmGame
                             (PublicTool = EnumQuizProTool.Test) Or _
                            (Not PublicStyle = EnumQuizProStyle.Quote) Or _
                             DevelopmentMode)
-                ButGo.Visible = (SettingsGlobal(0, Settings1k.AutoVoice).Bool And (PublicTarget = EnumQuizProTarget.Questions) And (PublicStyle = EnumQuizProStyle.Quizmaster))
-                ButHalt.Visible = (SettingsGlobal(0, Settings1k.AutoVoice).Bool And (PublicTarget = EnumQuizProTarget.Questions) And (PublicStyle = EnumQuizProStyle.Quizmaster))
+                ButGo.Visible = (SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool And (PublicTarget = EnumQuizProTarget.Questions) And (PublicStyle = EnumQuizProStyle.Quizmaster))
+                ButHalt.Visible = (SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool And (PublicTarget = EnumQuizProTarget.Questions) And (PublicStyle = EnumQuizProStyle.Quizmaster))
                 Select Case PublicTool
                     Case EnumQuizProTool.Study, EnumQuizProTool.Practice
                         LstWordBank.Visible = (Not SettingsLocal(0, EnumSettingsLocal.HideWordBankFlag).Bool)
@@ -573,7 +573,7 @@ Friend Class FrmGame
         ' A hint costs 25 points and breaks the ten-word streak. Setting VerseWordsTarget to -1
         ' stops the whole-passage bonus, because VerseWordsRight never goes below 0. Hinting also
         ' keeps WordBankCheck from awarding the right answer.
-        ScoreCount -= 25
+        ScoreCount += SCORE_HINT
         CorrectWordCount = 0
         VerseWordsTarget = -1
         Hinting = True
@@ -588,7 +588,7 @@ Friend Class FrmGame
         ' The penalty is 10 points for each word not yet answered. With 20 words and the 13th
         ' due, 80 points are taken off.
         WordsLeft = WordsMax - WordsCount + 1
-        ScoreCount -= (10 * WordsLeft)
+        ScoreCount += (SCORE_PASS_FACTOR * WordsLeft)
         CorrectWordCount = 0
         VerseWordsTarget = -1
         QuizproAdvance(True)
@@ -596,7 +596,7 @@ Friend Class FrmGame
 
     Private Sub ButHalt_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButHalt.Click
         Status = EnumQuizProStatus.Halted
-        If SettingsGlobal(0, Settings1k.AutoVoice).Bool Then SpeechReset(Speech)
+        If SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool Then SpeechReset(Speech)
         ' Pending events run before the switch to answering. PH moves to the answer phase, and BQF
         ' and NAZ compact and show the bank.
         Application.DoEvents()
@@ -709,11 +709,11 @@ Friend Class FrmGame
         ' word, 2 a right word with more to come, and 3 that the item is finished.
         Select Case True
             Case TestWordKey = -1 And Not KeypressedFlag 'Wrong spot clicked 
-                SoundPlay(SettingsGlobal(0, Settings1k.WrongClick).Str, AudioPlayMode.Background, False)
+                SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.WrongClick).Str, AudioPlayMode.Background, False)
                 Ret = 0
             Case TestWordKey <> WordBankx(WordsCount) Or KeypressedFlag
                 If Not PublicStyle = EnumQuizProStyle.Quote Then ScoreWrongDo()
-                SoundPlay(SettingsGlobal(0, Settings1k.Ding).Str, AudioPlayMode.Background, False)
+                SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.Ding).Str, AudioPlayMode.Background, False)
                 Ret = 1
             Case Else 'Right spot
                 If Not Hinting Then ScoreRightDo()
@@ -725,7 +725,7 @@ Friend Class FrmGame
                 ' IndexBypass is held during the final Quizmaster word and cleared below.
                 If PublicStyle = EnumQuizProStyle.Quizmaster And WordsCount = WordsMax Then IndexBypass = True
                 LstWordBank.Enabled = Not (WordsCount = WordsMax)
-                If Not Status = EnumQuizProStatus.Reading And SettingsGlobal(0, Settings1k.AutoVoice).Bool Then
+                If Not Status = EnumQuizProStatus.Reading And SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool Then
                     Dim WordItem As MyListBoxItem = DirectCast(LstWordBank.Items(Ix), MyListBoxItem)
                     ' This passes the array index from Tag and the word position counted from the
                     ' start of the text.
@@ -925,7 +925,7 @@ Friend Class FrmGame
                 MessageBox.Show("Ready? Click OK to start time and begin!", ProgTitle, MessageBoxButtons.OK)
                 Me.Refresh()
                 TimerGame.Start()
-                SoundPlay(SettingsGlobal(0, Settings1k.OhGo).Str, AudioPlayMode.WaitToComplete, False)
+                SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.OhGo).Str, AudioPlayMode.WaitToComplete, False)
                 TimeStart = Date.Now
                 MyBase.Show()
                 QuizproAdvance(False)
@@ -1477,17 +1477,17 @@ Friend Class FrmGame
         ' reaches 0:00.
         If ((PublicStyle = EnumQuizProStyle.Quote) AndAlso (Not QuotingDone)) OrElse
            (Not QuotingDone AndAlso (Not TimeMin = 0 OrElse Not TimeSec = 0)) Then Exit Sub
-        If SettingsGlobal(0, Settings1k.AutoVoice).Bool Then SpeechReset(Speech)
+        If SettingsGlobal(0, EnumSettingsGlobal.AutoVoice).Bool Then SpeechReset(Speech)
         TimerGame.Stop()
         UpdateScore()
         If Not PublicStyle = EnumQuizProStyle.Quote Then
-            SoundPlay(SettingsGlobal(0, Settings1k.TimesUp).Str, AudioPlayMode.WaitToComplete, False)
+            SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.TimesUp).Str, AudioPlayMode.WaitToComplete, False)
             Dim Clap As String = String.Empty
             ' The highest threshold met picks the applause sound. A score below 200 plays none.
             Select Case True
-                Case ScoreI >= 300 : Clap = SettingsGlobal(0, Settings1k.ShusshGo3).Str
-                Case ScoreI >= 250 : Clap = SettingsGlobal(0, Settings1k.ShusshGo2).Str
-                Case ScoreI >= 200 : Clap = SettingsGlobal(0, Settings1k.ShusshGo1).Str
+                Case ScoreI >= 300 : Clap = SettingsGlobal(0, EnumSettingsGlobal.ShusshGo3).Str
+                Case ScoreI >= 250 : Clap = SettingsGlobal(0, EnumSettingsGlobal.ShusshGo2).Str
+                Case ScoreI >= 200 : Clap = SettingsGlobal(0, EnumSettingsGlobal.ShusshGo1).Str
             End Select
             If Not Clap = "" Then SoundPlay(Clap, AudioPlayMode.WaitToComplete, False)
         End If
@@ -1578,7 +1578,7 @@ Friend Class FrmGame
             Ret = 3
         End If
 
-        If Not PublicTool = EnumQuizProTool.Study And Not PublicTool = EnumQuizProTool.Test Then SoundPlay(SettingsGlobal(0, Settings1k.OhGo).Str, AudioPlayMode.Background, False)
+        If Not PublicTool = EnumQuizProTool.Study And Not PublicTool = EnumQuizProTool.Test Then SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.OhGo).Str, AudioPlayMode.Background, False)
         Return Ret
     End Function
 
@@ -1880,7 +1880,7 @@ Friend Class FrmGame
                 End If
             Case EnumQuizProAction.Wrong
                 ScoreWrongDo()
-                SoundPlay(SettingsGlobal(0, Settings1k.Ding).Str, AudioPlayMode.Background, False)
+                SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.Ding).Str, AudioPlayMode.Background, False)
                 If Not But Is Nothing Then But.Text = ""
         End Select
         UpdateScore()
@@ -1961,7 +1961,7 @@ Friend Class FrmGame
         RightCount += 1
         VerseWordsRight += 1
         CorrectWordCount += 1
-        ScoreCount += 100
+        ScoreCount += SCORE_WORD_RIGHT
 
         Select Case PublicTool
             Case EnumQuizProTool.Practice, EnumQuizProTool.Compete
@@ -1972,7 +1972,7 @@ Friend Class FrmGame
 
                 If CorrectWordCount = 10 Then
                     ToastMessages.Add("Tenth Word: +10 points")
-                    ScoreCount += 10
+                    ScoreCount += SCORE_BONUS_TENTHWORD
                     CorrectWordCount = 0
                 End If
 
@@ -1981,14 +1981,14 @@ Friend Class FrmGame
                     BonusMsg = String.Empty
                     Select Case VerseWordsWrong
                         Case 0
-                            BonusScore = VerseWordsRight * 10
+                            BonusScore = VerseWordsRight * SCORE_BONUS_PERFECTVERSE_FACTOR
                             BonusMsg = "Perfect " & QuizProTargetDescrip(PublicTarget, False, True)
                         Case 1
-                            BonusScore = VerseWordsRight * 7
+                            BonusScore = VerseWordsRight * SCORE_BONUS_ALMOSTPERFECT_FACTOR
                             BonusMsg = "Almost Perfect"
                         Case Else
                             If VerseWordsWrong <= CInt(VerseWordsTarget / 2) Then 'at most half of the words were wrong
-                                BonusScore = VerseWordsRight * 3
+                                BonusScore = VerseWordsRight * SCORE_BONUS_NEVERGIVEUP_FACTOR
                                 BonusMsg = "Never Give Up"
                             End If
                     End Select
@@ -2004,7 +2004,7 @@ Friend Class FrmGame
                     ' window.
                     If SettingsLocal(0, EnumSettingsLocal.SuppressPopupsFlag).Bool Then
                         UpdateMessage(True, Join(ToastMessages.ToArray, " / "), False)
-                        SoundPlay(SettingsGlobal(0, Settings1k.GroupApplause).Str, AudioPlayMode.Background, False)
+                        SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.GroupApplause).Str, AudioPlayMode.Background, False)
                     Else
                         Dim bw As New BackgroundWorker
                         ' Add the event handler.
@@ -2021,7 +2021,7 @@ Friend Class FrmGame
         Dim Toast As FrmToast
         Toast = New FrmToast("Bonus", ToastMessages)
         Toast.Show()
-        SoundPlay(SettingsGlobal(0, Settings1k.GroupApplause).Str, AudioPlayMode.Background, False)
+        SoundPlay(SettingsGlobal(0, EnumSettingsGlobal.GroupApplause).Str, AudioPlayMode.Background, False)
         Wait(3, True)
         Toast.Close()
     End Sub
@@ -2033,6 +2033,6 @@ Friend Class FrmGame
         WrongCount += 1
         VerseWordsWrong += 1
         CorrectWordCount = 0
-        ScoreCount -= 50
+        ScoreCount += SCORE_WORD_WRONG
     End Sub
 End Class

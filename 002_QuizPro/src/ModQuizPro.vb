@@ -462,7 +462,7 @@ Module ModQuizPro
     LsvEx.Columns.Clear()
 
     If ProgInfo.Id = EnumProgId.Admin Then
-      LsvColAdd(LsvEx, "Checkbox", "", 20, HorizontalAlignment.Left, -1, False)
+      LsvColAdd(LsvEx, "Checkbox", "", IndexColWidthCheckbox, HorizontalAlignment.Left, -1, False)
       LsvColAdd(LsvEx, "Orgcodex", "", 40, HorizontalAlignment.Left, -1, True)
       LsvColAdd(LsvEx, ColnameQuizProScoresRoute, "", 0, HorizontalAlignment.Left, -1, True)
       LsvColAdd(LsvEx, ColnameQuizProScoresFilename, "", 0, HorizontalAlignment.Left, -1, True)
