@@ -383,8 +383,8 @@ Partial Module ModCommon
         Next
 
         ' Brelease is False throughout, so this branch runs only in DevelopmentMode.
-        Dim BdevelopOrDebug As Boolean = DevelopmentMode Or Brelease
-        Select Case BdevelopOrDebug
+        Dim BdevelopOrRelease As Boolean = DevelopmentMode Or Brelease
+        Select Case BdevelopOrRelease
             Case True
                 Dim InstallTo As String = String.Empty
                 If DevelopmentMode Then
