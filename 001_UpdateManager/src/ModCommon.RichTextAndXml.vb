@@ -134,21 +134,21 @@ Partial Module ModCommon
     End Sub
     Public Function RtxParText(ByVal Rtx As RichTextBox, ByVal Selstart As Integer) As String
         Dim mRet As String
-        Dim ary() As String
-        Dim idx As Integer, cnt As Integer
+        Dim Lines() As String
+        Dim idx As Integer, CharCount As Integer
         mRet = String.Empty
         ' Split always returns at least one element. Each line counts its length plus 1 for the
         ' LF.
-        ary = Rtx.Text.Split(vbLf)
-        If ary IsNot Nothing Then
+        Lines = Rtx.Text.Split(vbLf)
+        If Lines IsNot Nothing Then
             idx = -1
-            For LineIdx As Integer = 0 To ary.Length - 1
+            For LineIdx As Integer = 0 To Lines.Length - 1
                 idx += 1
-                cnt += ary(LineIdx).Length + 1
-                If cnt > Selstart Then Exit For
+                CharCount += Lines(LineIdx).Length + 1
+                If CharCount > Selstart Then Exit For
             Next
             ' If Selstart lies past the end, the last line is returned.
-            mRet = ary(idx)
+            mRet = Lines(idx)
         End If
         Return mRet
     End Function
@@ -300,7 +300,7 @@ Partial Module ModCommon
     End Function
     Public Function XmlRemove(Arg As String) As String
         Dim idxStart As Integer, idxStop As Integer
-        Dim tStart As String
+        Dim TagName As String
         Dim tStop As String
         Dim mRet As String = String.Empty
         ' Line breaks become spaces. Every other element is then removed together with its
@@ -313,8 +313,8 @@ Partial Module ModCommon
                 Exit Do
             End If
             idxStop = IndexOfAny(Arg, {" ", ">"}, idxStart)
-            tStart = Arg.Substring(idxStart + 1, idxStop - idxStart - 1)
-            tStop = "</" & tStart & ">"
+            TagName = Arg.Substring(idxStart + 1, idxStop - idxStart - 1)
+            tStop = "</" & TagName & ">"
             ' A stray closing tag gives a tag name that starts with "/". Collapsing "//" makes it
             ' match itself, so it is removed too.
             tStop = tStop.Replace("//", "/")
