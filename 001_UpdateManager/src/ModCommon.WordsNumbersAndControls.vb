@@ -733,9 +733,9 @@ Partial Module ModCommon
                 Case 9 : Result = "Ninety"
                 Case Else
             End Select
-            Dim TempString As String = NumericToEnglishDigit(MyTens.Substring(MyTens.Length - 1))
-            If TempString <> "" Then
-                Result = Result & "-" & TempString
+            Dim UnitWord As String = NumericToEnglishDigit(MyTens.Substring(MyTens.Length - 1))
+            If UnitWord <> "" Then
+                Result = Result & "-" & UnitWord
             Else
                 Result += " "
             End If
