@@ -214,8 +214,8 @@ Partial Module ModCommon
         Retval.Tag = TagTemp
         ' The list needs at least one column. The item name is the first column's name.
         Retval.Name = Lsv.Columns(0).Name
-        Dim Frc As Color = Lsv.ForeColor
-        Dim Bcc As Color = Lsv.BackColor
+        Dim ListFore As Color = Lsv.ForeColor
+        Dim ListBack As Color = Lsv.BackColor
         For Each Col As ColumnHeader In Lsv.Columns
             ' Column 0 styles the item's own text; every later column adds a blank subitem, so the
             ' subitem count equals the column count.
@@ -223,11 +223,11 @@ Partial Module ModCommon
             With Retval.SubItems(Retval.SubItems.Count - 1)
                 .Name = Col.Name
                 If Reversecolor Then
-                    .ForeColor = Bcc
-                    .BackColor = Frc
+                    .ForeColor = ListBack
+                    .BackColor = ListFore
                 Else
-                    .ForeColor = Frc
-                    .BackColor = Bcc
+                    .ForeColor = ListFore
+                    .BackColor = ListBack
                 End If
             End With
         Next
