@@ -55,12 +55,12 @@ Partial Module ModQues
                 Const K1 As String = "KEYWORD"
                 Const K2 As String = "KEYWORDS"
 
-                Dim Waypoints() As String = {W1, W2, K1, K2}
-                For Each Waypoint As String In Waypoints
+                Dim WordForms() As String = {W1, W2, K1, K2}
+                For Each WordForm As String In WordForms
                     ' Each pass swaps "WORDS" in the title for one variant. Because "WORDS" is
                     ' among them, the unchanged title is included. A title without "WORDS" yields
                     ' four copies of itself.
-                    Result.Add(CategoryTitle.Replace(W2, Waypoint))
+                    Result.Add(CategoryTitle.Replace(W2, WordForm))
                 Next
             Case EnumQuesCategoryBBX.BuildA
                 Result.Add("BUILD-A-BONUS")

@@ -349,7 +349,7 @@ Partial Module ModQues
         Return Length
     End Function
     Public Function QuesCategoryList(Orgcodex As EnumOrgcodex, Kind As EnumQuesKindBBX, IncludeWordsInCategory As Boolean, ExcludeCats() As EnumQuesCategoryBBX) As EnumQuesCategoryBBX()
-        Dim lc As New List(Of Integer)
+        Dim AllCats As New List(Of Integer)
         Dim Pats() As EnumQuesCategoryBBX = Nothing
         Dim Bklt() As EnumQuesCategoryBBX = Nothing
         Dim Script() As EnumQuesCategoryBBX = Nothing
@@ -413,15 +413,15 @@ Partial Module ModQues
         End Select
         ' The result keeps Pats first, then Bklt, then Script, and QuesCategoryFromArg depends on
         ' that order. The array casts rely on EnumQuesCategoryBBX being backed by Integer.
-        If Pats Is Nothing = False Then lc.AddRange(CType(Pats, Integer()))
+        If Pats Is Nothing = False Then AllCats.AddRange(CType(Pats, Integer()))
         If IncludeWordsInCategory = True Then
-            If Bklt Is Nothing = False Then lc.AddRange(CType(Bklt, Integer()))
+            If Bklt Is Nothing = False Then AllCats.AddRange(CType(Bklt, Integer()))
         End If
         If AdminMode = True Then
-            If Script Is Nothing = False Then lc.AddRange(CType(Script, Integer()))
+            If Script Is Nothing = False Then AllCats.AddRange(CType(Script, Integer()))
         End If
         Dim OutCats As New List(Of Integer)
-        For Each category As EnumQuesCategoryBBX In lc
+        For Each category As EnumQuesCategoryBBX In AllCats
             ' A Nothing ExcludeCats excludes nothing.
             If ExcludeCats Is Nothing OrElse Array.IndexOf(ExcludeCats, category) = -1 Then OutCats.Add(category)
         Next
