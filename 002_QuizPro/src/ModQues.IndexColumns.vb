@@ -225,9 +225,9 @@ Partial Module ModQues
             Case Is = ColNameQuesCategoryDescrip
                Select Case ModInfo.Orgcodex
                   Case EnumOrgcodex.CMA
-                     ' CMA shows a category title only for Kind 0 or 1.
+                     ' CMA shows a category title only for the Interrogative and Multiple Answer kinds.
                      Select Case Qd.Kind
-                        Case 0, 1
+                        Case EnumQuesKindCMA.I_Interrogative, EnumQuesKindCMA.M_Multiple_Answer
                            DataText = QuesCategoryTitle(ModInfo.Orgcodex, 0, Qd.Category, False, False)
                      End Select
                   Case Else

@@ -398,8 +398,8 @@ Partial Module ModQues
                 Dim KindAACS As EnumQuesKindAACS
                 KindAACS = CType(Kind, EnumQuesKindAACS)
                 Select Case Kind
-                    Case 4 : Result = "Quote (Keyword)"
-                    Case 5 : Result = "Quote (Reference)"
+                    Case EnumQuesKindAACS.K_Quote_Keyword : Result = "Quote (Keyword)"
+                    Case EnumQuesKindAACS.Q_Quote_Reference : Result = "Quote (Reference)"
                     ' Kind should be a defined enum member. For an undefined value ToString gives
                     ' digits, and Substring(2) then cuts them or throws on a single digit.
                     Case Else : Result = KindAACS.ToString.Substring(2).Replace("_", " ")
@@ -410,7 +410,7 @@ Partial Module ModQues
                 KindFM = CType(Kind, EnumQuesKindFM)
 
                 Select Case Kind
-                    Case 1 : Result = "Quote/Reference"
+                    Case EnumQuesKindFM.Q_Quote_Reference : Result = "Quote/Reference"
                     Case Else : Result = KindFM.ToString.Substring(2).Replace("_", " ")
                 End Select
 
@@ -438,9 +438,9 @@ Partial Module ModQues
                 KindNZ = CType(Kind, EnumQuesKindNZ)
 
                 Select Case Kind
-                    Case 3 : Result = "Finish Verse"
-                    Case 4 : Result = "Finish Verse/Ref."
-                    Case 5 : Result = "Book/chapter"
+                    Case EnumQuesKindNZ.V_Finish_Verse : Result = "Finish Verse"
+                    Case EnumQuesKindNZ.X_Finish_Verse_Reference : Result = "Finish Verse/Ref."
+                    Case EnumQuesKindNZ.BC_Book_Chapter : Result = "Book/chapter"
                     Case Else : Result = KindNZ.ToString.Substring(2).Replace("_", " ")
                 End Select
         End Select
