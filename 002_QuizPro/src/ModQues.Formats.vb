@@ -138,12 +138,12 @@ Partial Module ModQues
                             ' This is the row count of the left column, which is half the line
                             ' count rounded up: 5 lines give Int(3.4) = 3 rows, paired as (0,3),
                             ' (1,4), (2); 4 lines give Int(2.9) = 2 rows.
-                            Dim LineCount As Integer = Int((AnsverseLines.Length / 2) + 0.9)
-                            For i = 0 To LineCount - 1
+                            Dim RowCount As Integer = Int((AnsverseLines.Length / 2) + 0.9)
+                            For i = 0 To RowCount - 1
                                 ModCommon.StringAddDelim(TabsHangingIfUsed, vbLf)
                                 TabsHangingIfUsed &= "├X" & FormatSettings.Tabs(3).ToString & "┤" & AnsverseLines(i)
-                                If i + LineCount < AnsverseLines.Length Then
-                                    TabsHangingIfUsed &= "├X" & FormatSettings.Tabs(4).ToString & "┤" & AnsverseLines(i + LineCount)
+                                If i + RowCount < AnsverseLines.Length Then
+                                    TabsHangingIfUsed &= "├X" & FormatSettings.Tabs(4).ToString & "┤" & AnsverseLines(i + RowCount)
                                 End If
                             Next
                         End If
