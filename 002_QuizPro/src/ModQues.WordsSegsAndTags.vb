@@ -150,31 +150,31 @@ Partial Module ModQues
 
   End Sub
 
-  Private Function QuesWordSubjectCreateSave(Tests As List(Of String), Tag As String) As List(Of String)
+  Private Function QuesWordSubjectCreateSave(Fragments As List(Of String), Tag As String) As List(Of String)
 
     ' This sorts the caller's list in place.
-    Tests.Sort()
+    Fragments.Sort()
 
     Dim KeptFragments As New List(Of String)
     Dim LastCount As Integer
     ' The loop runs one past the last index on purpose: the extra pass has an empty Line, which
     ' flushes the count of the final run of equal fragments. An empty list makes one pass and
     ' returns an empty list.
-    For i = 0 To Tests.Count
+    For i = 0 To Fragments.Count
       Dim Line As String = String.Empty
-      If Not i > Tests.Count - 1 Then
-        Line = Tests(i)
+      If Not i > Fragments.Count - 1 Then
+        Line = Fragments(i)
       End If
       Dim LastLine As String = String.Empty
       If i > 0 Then
-        LastLine = Tests(i - 1)
+        LastLine = Fragments(i - 1)
       End If
       If i > 0 And Line <> LastLine Then
-        ' Tests is sorted, so equal fragments sit together and LastCount is the length of their
+        ' Fragments is sorted, so equal fragments sit together and LastCount is the length of their
         ' run. For example, four "AB" followed by "AC" keeps "AB" when "AC" is reached, while
         ' three "AB" would drop it. QuesNaughtys must be set before this runs, since Array.IndexOf
         ' throws on Nothing.
-        If LastCount >= 4 Then ' if Tests were used in enough words
+        If LastCount >= 4 Then ' if Fragments were used in enough words
           If LastLine.IndexOf("'") = -1 And Array.IndexOf(QuesNaughtys, LastLine) = -1 Then ' naughty like SHAM
             KeptFragments.Add(LastLine)
           End If
