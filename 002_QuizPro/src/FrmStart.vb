@@ -249,18 +249,18 @@ Friend Class FrmStart
         Dim Msg As String = "Welcome to Quiz-Pro! Quiz-Pro is a fun and exiciting memory game over your assigned " & ModQuizPro.QuizProTargetDescrip(PublicTarget, True, False).ToLower & ". After choosing your range, you take a 5 minute quiz and complete verses from a list of words on the screen. After the quiz is over, you can synch your score to the leaderboard and see how your friends are doing!" & vbCrLf
         Msg &= vbCrLf
         Msg &= "BASIC SCORING:" & vbCrLf
-        Msg &= "♦ +" & (100).ToString & " points for each correct word" & vbCrLf
-        Msg &= "♦ " & (-50).ToString & " points for each incorrect word" & vbCrLf
+        Msg &= "♦ +" & SCORE_WORD_RIGHT.ToString & " points for each correct word" & vbCrLf
+        Msg &= "♦ " & SCORE_WORD_WRONG.ToString & " points for each incorrect word" & vbCrLf
         Msg &= vbCrLf
         Msg &= "HINTS & PASSES:" & vbCrLf
-        Msg &= "♦ If you don't know the next word, you can tap HINT, and the computer will give you the next word. This will cost you " & (-25).ToString & " points." & vbCrLf
-        Msg &= "♦ If you want to pass the " & Targetx & ", tap PASS. This will cost you " & (-10).ToString & " points for each word remaining in the " & Target & "." & vbCrLf
+        Msg &= "♦ If you don't know the next word, you can tap HINT, and the computer will give you the next word. This will cost you " & SCORE_HINT.ToString & " points." & vbCrLf
+        Msg &= "♦ If you want to pass the " & Targetx & ", tap PASS. This will cost you " & SCORE_PASS_FACTOR.ToString & " points for each word remaining in the " & Target & "." & vbCrLf
         Msg &= vbCrLf
         Msg &= "BONUSES:" & vbCrLf
-        Msg &= "♦ Tenth Word Bonus: If you get ten words in a row correct, you get +" & (10).ToString & " points. This is a continuous counter, and does not reset at the end of a " & Targetx & "." & vbCrLf
-        Msg &= "♦ PERFECT " & Target.ToUpper & " BONUS: If you get a " & Targetx & " perfect, you get +" & (10).ToString & " points per word in the " & Targetx & "." & vbCrLf
-        Msg &= "♦ ALMOST PERFECT BONUS: If you miss only one word in the " & Targetx & ", you get +" & (7).ToString & " points per word you got correct." & vbCrLf
-        Msg &= "♦ NEVER GIVE UP BONUS: If you get more than half the words correct in the " & Targetx & ", you get +" & (3).ToString & " points per word you got correct." & vbCrLf
+        Msg &= "♦ Tenth Word Bonus: If you get ten words in a row correct, you get +" & SCORE_BONUS_TENTHWORD.ToString & " points. This is a continuous counter, and does not reset at the end of a " & Targetx & "." & vbCrLf
+        Msg &= "♦ PERFECT " & Target.ToUpper & " BONUS: If you get a " & Targetx & " perfect, you get +" & SCORE_BONUS_PERFECTVERSE_FACTOR.ToString & " points per word in the " & Targetx & "." & vbCrLf
+        Msg &= "♦ ALMOST PERFECT BONUS: If you miss only one word in the " & Targetx & ", you get +" & SCORE_BONUS_ALMOSTPERFECT_FACTOR.ToString & " points per word you got correct." & vbCrLf
+        Msg &= "♦ NEVER GIVE UP BONUS: If you get more than half the words correct in the " & Targetx & ", you get +" & SCORE_BONUS_NEVERGIVEUP_FACTOR.ToString & " points per word you got correct." & vbCrLf
         Msg &= vbCrLf
         Select Case ModCommon.ModInfo.Orgcodex
             Case ModCommon.EnumOrgcodex.PH
