@@ -359,7 +359,7 @@ Friend Class FrmStart
                             .Dispose()
                             Select Case .DialogResult
                                 Case System.Windows.Forms.DialogResult.OK
-                                    If ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileName).Str = "YourName" Or ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileState).Str = "ZZ" Then
+                                    If ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileName).Str = ModMain.ProfileDefaultName Or ModMain.SettingsLocal(0, EnumSettingsLocal.ProfileState).Str = "ZZ" Then
                                         MessageBox.Show("Please enter valid state/province and name.", ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                         DialogResult = DialogResult.Abort
                                     Else
