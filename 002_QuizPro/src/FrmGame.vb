@@ -1932,8 +1932,8 @@ Friend Class FrmGame
         End If
         Ret = New ModQues.StructQuesQd
         Select Case PublicTarget
-            Case EnumQuizProTarget.StudyQuestions : Ret.Kind = 2
-            Case EnumQuizProTarget.Test : Ret.Kind = 0
+            Case EnumQuizProTarget.StudyQuestions : Ret.Kind = ModQues.EnumQuesKindBBX.BoContext
+            Case EnumQuizProTarget.Test : Ret.Kind = ModQues.EnumQuesKindBBX.Seg
         End Select
 
         Ret.Question = Line
