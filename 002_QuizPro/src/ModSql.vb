@@ -167,11 +167,11 @@ Module ModSql
     'Output:         - configured connection string
 
     ' The native SQLite library takes no backslash paths outside Windows (MONO_IOMAP covers managed file calls only).
-    Dim Temp As String = "Data Source=" & Quotes(File.Replace("\"c, IO.Path.DirectorySeparatorChar))
+    Dim ConnString As String = "Data Source=" & Quotes(File.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
     ' A password is added only when the global switch and the argument both allow it.
     If SqlAllowPassword And Password Then
-      Temp &= ";Password=" & SqlDbPassword
+      ConnString &= ";Password=" & SqlDbPassword
     End If
 
     'open certain files in read-only mode
@@ -182,10 +182,10 @@ Module ModSql
     ' Read-only applies outside development mode, to any path containing PROGRAM FILES in any
     ' case, except in the Pririlor program.
     If IsReadOnly Then
-      Temp &= ";Read Only=True;"
+      ConnString &= ";Read Only=True;"
     End If
 
-    Return Temp
+    Return ConnString
 
   End Function
 
