@@ -14,7 +14,7 @@ Public Class FrmProfile
         Me.CenterToScreen()
     End Sub
 
-    Private Sub TxtInitials_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtIdsInitials.KeyPress
+    Private Sub TxtIdsInitials_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtIdsInitials.KeyPress
         Call ControlKeypressAlpha(e)
     End Sub
 
